@@ -1,0 +1,4 @@
+Partial Class forXlsRepo_bj
+    Inherits dllEvrerel_cj2.for_Mod1
+
+End Class
