@@ -1,6 +1,6 @@
 Imports SchoolAll.modToolStrip
-Imports dllLihe_cj
-Imports dllLihe_cj2
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj2
 Imports SchoolAll.modCheckOpenFj
 Imports SchoolAll.claDatumBusi
 Imports SchoolAll.modXxkCMStripCrea

@@ -1,23 +1,23 @@
 Imports System.IO
 Imports System.Data.SqlServerCe
-Imports dllLihe_cj.Sjk_wj8
-Imports dllLihe_cj.DatumDea_
-Imports dllLihe_cj.DatumDea_2
-Imports dllLihe_cj.DatumDea_s
-Imports dllLihe_cj.namVersion
-Imports dllLihe_cj.Enums
-Imports dllLihe_cj.Sjk_dm
-Imports dllLihe_cj.modLiheJudge
-Imports dllLihe_cj2.modGloba2
+Imports dllEvrerel_cj.Sjk_wj8
+Imports dllEvrerel_cj.DatumDea_
+Imports dllEvrerel_cj.DatumDea_2
+Imports dllEvrerel_cj.DatumDea_s
+Imports dllEvrerel_cj.namVersion
+Imports dllEvrerel_cj.Enums
+Imports dllEvrerel_cj.Sjk_dm
+Imports dllEvrerel_cj.modEvrerelJudge
+Imports dllEvrerel_cj2.modGloba2
 Imports dllCommon_cj.namStrings
 Imports dllCommon_cj.namDates
 Imports dllCommon_cj.namArrays
-Imports dllLihe_cj.modFileSystem
-Imports dllLihe_cj.modGlobal
+Imports dllEvrerel_cj.modFileSystem
+Imports dllEvrerel_cj.modGlobal
 Imports dllCommon_cj.namLog
-Imports dllLihe_cj.DatumBusin
-Imports dllLihe_cj2.modBmc_Xmml
-Imports dllLihe_cj.modCndOpers
+Imports dllEvrerel_cj.DatumBusin
+Imports dllEvrerel_cj2.modBmc_Xmml
+Imports dllEvrerel_cj.modCndOpers
 Imports dllCommon_cj.namNumberConvert
 
 
@@ -37,7 +37,7 @@ Partial Public Class claDatumBusi
         Dim cLink As String = Nothing
 
         '机器码
-        cZchm = dllLihe_cj.claZchm.GetZCHM1
+        cZchm = dllEvrerel_cj.claZchm.GetZCHM1
 
         cConnPara_jh = cZchm & vbCrLf & "2" & (5).ToString() & vbCrLf & "5.0.0.1"
 
@@ -337,7 +337,7 @@ Partial Public Class claDatumBusi
 
             End If
 
-            nRows_add = AddFromTable(ConnObj2, cTbName1, tabDatum)
+            nRows_add = DatumDea_s.AddFromTable(ConnObj2, cTbName1, tabDatum)
 
             ' An insert that adds no rows counts as a failure. An empty page for a range inside
             ' RowCount therefore stops this table.
@@ -693,7 +693,7 @@ Partial Public Class claDatumBusi
     '附件备份日志文件的路径
     Private Shared Function z_GetBackLogFile2(oWj8RowV As DataRowView) As String
         ' There is one log file per library number (xxkbh) under PriPara.
-        Return dllLihe_cj.modGlobal.shaDataConllPath & "\PriPara\BackLog_" & oWj8RowV("xxkbh").ToString & "_fj.txt"
+        Return dllEvrerel_cj.modGlobal.shaDataConllPath & "\PriPara\BackLog_" & oWj8RowV("xxkbh").ToString & "_fj.txt"
     End Function
 
 #Region "差异备份"
@@ -801,7 +801,7 @@ Partial Public Class claDatumBusi
                     ' without that marker become "" and are still passed on.
                     Dim oFjOperat As XmAccessQx = XmAccessQx.FjWriteFile
                     For nLine = 0 To arrCommand2.Length - 1
-                        dllLihe_cj.DatumDea_.z_FjOperat1(oFjOperat, arrCommand2(nLine), cCaoZuoJL)
+                        dllEvrerel_cj.DatumDea_.z_FjOperat1(oFjOperat, arrCommand2(nLine), cCaoZuoJL)
                     Next
 
                 Else
@@ -815,7 +815,7 @@ Partial Public Class claDatumBusi
                             ' A single Update whose SET part uses a "= ?" parameter takes its one
                             ' value from Content_m.
                             If arrCommand.Length = 1 AndAlso arrCommand(0).StartsWith("Update ", StringComparison.CurrentCultureIgnoreCase) Then
-                                If dllLihe_cj.DatumDea_.ExtractFromSQL(arrCommand(0), 2).IndexOf("= ?") > 0 Then
+                                If dllEvrerel_cj.DatumDea_.ExtractFromSQL(arrCommand(0), 2).IndexOf("= ?") > 0 Then
                                     '从第二条操作的参数中提取要恢复的附件
                                     Dim arrParameter2 As String()
                                     ReDim arrParameter2(0)

@@ -5,10 +5,10 @@ Option Explicit On
 Imports System.Data.SqlClient
 
 Imports dllCommon_cj
-Imports dllLihe_cj
-Imports dllLihe_cj2
-Imports dllLihe_cj.DatumDea_s
-Imports dllLihe_cj.DataBase
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj2
+Imports dllEvrerel_cj.DatumDea_s
+Imports dllEvrerel_cj.DataBase
 
 
 Imports System.Data.SqlServerCe
@@ -41,7 +41,7 @@ Partial Public Class claDatumBusi
         Dim cConnPara_jh As String
         Dim cReturn As String
         Dim cMm As String
-        Dim oDatBusin As dllLihe_cj.DatumBusin.DatumBusin
+        Dim oDatBusin As dllEvrerel_cj.DatumBusin.DatumBusin
 
         For i = 0 To aBmc1.Length - 1
             cFileName = aFilenames1(i)
@@ -65,7 +65,7 @@ Partial Public Class claDatumBusi
         If Not arrFolder Is Nothing AndAlso arrFolder.Length > 0 Then
             cMm = z_GetXxkMM(oWj8RowV)
             cConnPara_jh = XxkConnPara_jh(oWj8RowV)
-            oDatBusin = New dllLihe_cj.DatumBusin.DatumBusin(oXxklj.cUrlDatumFile)
+            oDatBusin = New dllEvrerel_cj.DatumBusin.DatumBusin(oXxklj.cUrlDatumFile)
 
             cReturn = oDatBusin.DatumOpera2(cMm, cConnPara_jh, arrFolder, 42)
             arrFiles = namArrays.StrToArr(cReturn, False)
@@ -87,7 +87,7 @@ Partial Public Class claDatumBusi
                                         ByVal   cConnPara_jh2  As String, _
                                         ByVal   cBmc           As String) As String
         Dim cMess As String = ""
-        Dim tConn_bf As SqlCeConnection = dllLihe_cj.DatumDea_s.GetConnectObj(cConnPara_jh2)
+        Dim tConn_bf As SqlCeConnection = dllEvrerel_cj.DatumDea_s.GetConnectObj(cConnPara_jh2)
 
         Try
 
@@ -112,8 +112,8 @@ Partial Public Class claDatumBusi
 
             ' The existing rows for this bmc are deleted before adding, so running again does not
             ' duplicate them.
-            dllLihe_cj.DatumDea_s.DelXmTb_bmc(tConn_bf, cTable, cBmc)
-            iReturn = dllLihe_cj.DatumDea_s.AddFromTable(tConn_bf, cTable, tTable)
+            dllEvrerel_cj.DatumDea_s.DelXmTb_bmc(tConn_bf, cTable, cBmc)
+            iReturn = dllEvrerel_cj.DatumDea_s.AddFromTable(tConn_bf, cTable, tTable)
             If iReturn <= 0 Then
                 tConn_bf.Close()
                 Return "z_CopyNewXm  --备份库的表" & cTable & "有误！"
@@ -128,8 +128,8 @@ Partial Public Class claDatumBusi
             ' wj1d is optional. A missing or empty source table is skipped.
             If Not (tTable Is Nothing OrElse tTable.Rows.Count = 0) Then
 
-                dllLihe_cj.DatumDea_s.DelXmTb_bmc(tConn_bf, cTable, cBmc)
-                iReturn = dllLihe_cj.DatumDea_s.AddFromTable(tConn_bf, cTable, tTable)
+                dllEvrerel_cj.DatumDea_s.DelXmTb_bmc(tConn_bf, cTable, cBmc)
+                iReturn = dllEvrerel_cj.DatumDea_s.AddFromTable(tConn_bf, cTable, tTable)
             End If
             'wj1b
             cTable = "wj1b"
@@ -148,8 +148,8 @@ Partial Public Class claDatumBusi
                 Return "z_CopyNewXm  --调用源表" & cTable & "有误！"
             End If
 
-            dllLihe_cj.DatumDea_s.DelXmTb_bmc(tConn_bf, cTable, cBmc)
-            iReturn = dllLihe_cj.DatumDea_s.AddFromTable(tConn_bf, cTable, tTable_wj1b)
+            dllEvrerel_cj.DatumDea_s.DelXmTb_bmc(tConn_bf, cTable, cBmc)
+            iReturn = dllEvrerel_cj.DatumDea_s.AddFromTable(tConn_bf, cTable, tTable_wj1b)
 
             If iReturn <= 0 Then
                 tConn_bf.Close()
@@ -164,13 +164,13 @@ Partial Public Class claDatumBusi
             End If
 
             '新建wj1数据表
-            cCommand = dllLihe_cj.DataBase.Wj1CreateStr(tTable_wj1b, cBmc)
-            dllLihe_cj.DatumDea_s.ExeNonQuery(tConn_bf, cCommand)
+            cCommand = dllEvrerel_cj.DataBase.Wj1CreateStr(tTable_wj1b, cBmc)
+            dllEvrerel_cj.DatumDea_s.ExeNonQuery(tConn_bf, cCommand)
 
 
             'Wj1c 
-            cCommand = dllLihe_cj.DataBase.Wj1c_CreateStr(cBmc)
-            dllLihe_cj.DatumDea_s.ExeNonQuery(tConn_bf, cCommand)
+            cCommand = dllEvrerel_cj.DataBase.Wj1c_CreateStr(cBmc)
+            dllEvrerel_cj.DatumDea_s.ExeNonQuery(tConn_bf, cCommand)
 
         Catch ex As Exception
             ' Every early return closes the connection first, and Finally disposes it.
@@ -220,7 +220,7 @@ Partial Public Class claDatumBusi
         '获得目标信息库（仅指数据库内的表，不实涉及附件）的连接信息
         Dim cConnPara_jh As String = XxkConnPara_jh(oWj8RowV)
 
-        Dim oDatBusin As New dllLihe_cj.DatumBusin.DatumBusin(oXXklj.cUrlDatumFile)
+        Dim oDatBusin As New dllEvrerel_cj.DatumBusin.DatumBusin(oXXklj.cUrlDatumFile)
 
         '如果 arrRestLog(1) <> "" 则 无需创建主体数据库的数据表结构
         If arrRestLog(1) <> "" Then GoTo line_1
@@ -258,7 +258,7 @@ line_1:
         Dim iReturn As Integer
         Dim cLogInfo As String = ""
 
-        Dim tConn_bf As SqlCeConnection = dllLihe_cj.DatumDea_s.GetConnectObj(cConnPara_bf)
+        Dim tConn_bf As SqlCeConnection = dllEvrerel_cj.DatumDea_s.GetConnectObj(cConnPara_bf)
 
         Try
             Dim i As Integer
@@ -276,7 +276,7 @@ line_1:
             cTable = "wj2"
 
             '返回备份库的wj2表内容
-            tTable = dllLihe_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)
+            tTable = dllEvrerel_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)
 
             If tTable Is Nothing OrElse tTable.Rows.Count <= 0 Then
                 If tConn_bf.State <> ConnectionState.Closed Then
@@ -297,7 +297,7 @@ line_1:
 
             'wj1d
             cTable = "wj1d"
-            tTable = dllLihe_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
+            tTable = dllEvrerel_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
 
             ' wj1d, YhCode, YhzCode and YhzFwqx are optional. An empty table or a failed copy of
             ' them does not stop the restore. wj2, wj1b, wj6 and wj5 are required.
@@ -307,7 +307,7 @@ line_1:
 
             'wj1b
             cTable = "wj1b"
-            tTable = dllLihe_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
+            tTable = dllEvrerel_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
 
             If tTable Is Nothing OrElse tTable.Rows.Count <= 0 Then
                 If tConn_bf.State <> ConnectionState.Closed Then
@@ -328,7 +328,7 @@ line_1:
 
             'wj6
             cTable = "wj6"
-            tTable = dllLihe_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
+            tTable = dllEvrerel_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
 
             If tTable Is Nothing OrElse tTable.Rows.Count <= 0 Then
                 If tConn_bf.State <> ConnectionState.Closed Then
@@ -348,7 +348,7 @@ line_1:
 
             'YhCode
             cTable = "YhCode"
-            tTable = dllLihe_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
+            tTable = dllEvrerel_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
 
             If Not (tTable Is Nothing OrElse tTable.Rows.Count <= 0) Then
                 AddFromTabl_1(cTable, tTable, cMm, cConnPara_jh, oDatBusin, Nothing, 1)
@@ -358,7 +358,7 @@ line_1:
             'YhzCode
             cTable = "YhzCode"
             cMyCommand = ""
-            tTable = dllLihe_cj.DatumDea_s.GetTable(tConn_bf, cMyCommand, cTable)  '获取数据表所有记录，用table返回内容
+            tTable = dllEvrerel_cj.DatumDea_s.GetTable(tConn_bf, cMyCommand, cTable)  '获取数据表所有记录，用table返回内容
 
             If Not (tTable Is Nothing OrElse tTable.Rows.Count <= 0) Then
                 AddFromTabl_1(cTable, tTable, cMm, cConnPara_jh, oDatBusin, Nothing, 1)
@@ -367,7 +367,7 @@ line_1:
 
             'YhzFwqx
             cTable = "YhzFwqx"
-            tTable = dllLihe_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
+            tTable = dllEvrerel_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
 
             If Not (tTable Is Nothing OrElse tTable.Rows.Count <= 0) Then
                 AddFromTabl_1(cTable, tTable, cMm, cConnPara_jh, oDatBusin, Nothing, 0)
@@ -377,7 +377,7 @@ line_1:
             cTable = "wj5"
             tTable = Nothing
             Dim tTable_wj5 As DataTable
-            tTable_wj5 = dllLihe_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
+            tTable_wj5 = dllEvrerel_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
 
             ' wj5 drives both table creation and data copy. Without its rows nothing can be
             ' restored.
@@ -420,9 +420,9 @@ line_1:
 
 
                 '返回备份库的wj1b表内容
-                tTable_wj1b = dllLihe_cj.DatumDea_s.GetTable(tConn_bf, cMyCommand, cTable)
+                tTable_wj1b = dllEvrerel_cj.DatumDea_s.GetTable(tConn_bf, cMyCommand, cTable)
 
-                cMyCommand = dllLihe_cj.DataBase.Wj1CreateStr(tTable_wj1b, bmc)
+                cMyCommand = dllEvrerel_cj.DataBase.Wj1CreateStr(tTable_wj1b, bmc)
                 iReturn = oDatBusin.DatumDealOper(cMm, cConnPara_jh, cMyCommand, 101)
 
                 ' Only -1001 is treated as a failure. Any other return value continues with the
@@ -436,7 +436,7 @@ line_1:
                 End If
 
                 'Wj1c 
-                cMyCommand = dllLihe_cj.DataBase.Wj1c_CreateStr(bmc)
+                cMyCommand = dllEvrerel_cj.DataBase.Wj1c_CreateStr(bmc)
                 iReturn = oDatBusin.DatumDealOper(cMm, cConnPara_jh, cMyCommand, 101)
 
                 If iReturn = -1001 Then
@@ -469,7 +469,7 @@ line_2:
                 lReadyMove = True
                 '标记是从表的wj5的第一个wj1_号的bmc开始
                 cTable = "wj5"
-                tTable_wj5 = dllLihe_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
+                tTable_wj5 = dllEvrerel_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
 
                 If tTable_wj5 Is Nothing OrElse tTable_wj5.Rows.Count <= 0 Then
                     If tConn_bf.State <> ConnectionState.Closed Then
@@ -512,7 +512,7 @@ line_2:
                 Else
                     ' 恢复wj1_ 号的数据表
                     cTable = "wj1_" & bmc
-                    tTable = dllLihe_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
+                    tTable = dllEvrerel_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
 
                     ' arrRestLog is passed on so the copy step can work with the resume state. A
                     ' failure stops the restore and names the table.
@@ -530,7 +530,7 @@ line_2:
 
                 '恢复wj1_ 号c的数据表
                 cTable = "wj1_" & bmc & "c"
-                tTable = dllLihe_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
+                tTable = dllEvrerel_cj.DatumDea_s.GetTable(tConn_bf, "", cTable)  '获取数据表所有记录，用table返回内容
                 ' The index-table copy result is not checked, so an error here does not stop the
                 ' loop.
                 AddFromTabl_1(cTable, tTable, cMm, cConnPara_jh, oDatBusin, arrRestLog, 1)
@@ -1028,9 +1028,9 @@ lineFF:
         cMyCommand = "Delete From Wj2"
         Dim iReturn As Integer
 
-        iReturn = dllLihe_cj.DatumDea_s.ExeNonQuery(cConnPara_jh2, cMyCommand)
+        iReturn = dllEvrerel_cj.DatumDea_s.ExeNonQuery(cConnPara_jh2, cMyCommand)
 
-        iReturn = dllLihe_cj.DatumDea_s.AddFromTable(cConnPara_jh2, cTable, tTable)
+        iReturn = dllEvrerel_cj.DatumDea_s.AddFromTable(cConnPara_jh2, cTable, tTable)
 
         ' The delete result is not checked. Success depends only on AddFromTable adding at least
         ' one row.

@@ -2,17 +2,17 @@ Option Strict Off
 Option Explicit On
 
 Imports dllCommon_cj.DataConnect
-Imports dllLihe_cj.Enums
+Imports dllEvrerel_cj.Enums
 
 Imports System.Data.SqlServerCe
 Imports System.IO
-Imports dllLihe_cj.modGlobal
+Imports dllEvrerel_cj.modGlobal
 Imports System.Math
 Imports System.Runtime.InteropServices.Marshal
 Imports System.Runtime.InteropServices
-Imports dllLihe_cj
-Imports dllLihe_cj2
-Imports dllLihe_cj.DatumBusin
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj2
+Imports dllEvrerel_cj.DatumBusin
 
 Partial Public Class claDatumBusi
 
@@ -95,7 +95,7 @@ Partial Public Class claDatumBusi
                                             , ByVal oTable As DataTable _
                                             , ByVal cXxkMM As String _
                                             , ByVal cConnPara_jh As String _
-                                            , ByVal oDtBusiness As DatumBusin.DatumBusin _
+                                            , ByVal oDtBusiness As DatumBusin _
                                             , ByVal arrRestLog() As String _
                                             , ByVal nFlag As Integer _
                                             ) As String
@@ -465,7 +465,7 @@ Partial Public Class claDatumBusi
                 ' 150000, 80000, 50000: the total reaches 330000 at row 3, so 3 is returned and
                 ' row 4 is deleted. A first row that alone exceeds the limit returns 1, so every
                 ' batch still sends at least one row.
-                nFjzj_totl = nFjzj_totl + modLiheFunc.FilenamesToWjcc(cFileName1)
+                nFjzj_totl = nFjzj_totl + modEvrerelFunc.FilenamesToWjcc(cFileName1)
                 If nFjzj_totl > nSize_max Then
                     nSizeOK0 = nRecIndex
                 End If

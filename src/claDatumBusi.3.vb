@@ -3,17 +3,17 @@ Imports System
 
 Imports System.Data.SqlServerCe
 
-Imports dllLihe_cj
-Imports dllLihe_cj.Enums
-Imports dllLihe_cj.DatumBusin
-Imports dllLihe_cj.DatumDatabase
-Imports dllLihe_cj.DatumDea_
-Imports dllLihe_cj.modSortField
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj.Enums
+Imports dllEvrerel_cj.DatumBusin
+Imports dllEvrerel_cj.DatumDatabase
+Imports dllEvrerel_cj.DatumDea_
+Imports dllEvrerel_cj.modSortField
 Imports dllCommon_cj
 Imports dllCommon_cj.commonClass
 Imports dllCommon_cj.namArrays
-Imports dllLihe_cj.claDatumAccess
-Imports dllLihe_cj.modUserJurisdict
+Imports dllEvrerel_cj.claDatumAccess
+Imports dllEvrerel_cj.modUserJurisdict
 Imports System.Windows.Forms
 Imports System.ComponentModel
 

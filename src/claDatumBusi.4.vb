@@ -3,8 +3,8 @@ Option Explicit On
 Imports System.Data.SqlClient
 Imports System.Data.OleDb
 Imports dllCommon_cj
-Imports dllLihe_cj
-Imports dllLihe_cj.Enums
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj.Enums
 
 Partial Public Class claDatumBusi
 
@@ -224,7 +224,7 @@ Partial Public Class claDatumBusi
         ' occurred.
         If cErr = "" AndAlso cLjwjJ_In <> "" Then
             Dim cMess As String = "以下附件文件夹删除有误，可能有文件正被占用，需重新删除该记录：" & vbNewLine & cLjwjJ_In
-            Dim oMess As New dllLihe_cj2.forCommMess("提示", cMess, 1)
+            Dim oMess As New dllEvrerel_cj2.forCommMess("提示", cMess, 1)
         End If
 
         Return cErr

@@ -1,11 +1,11 @@
-Imports dllLihe_cj.DataBase
+Imports dllEvrerel_cj.DataBase
 Imports System.Data.Common
-Imports dllLihe_cj.Enums
+Imports dllEvrerel_cj.Enums
 Imports dllCommon_cj
-Imports dllLihe_cj.modUniqueId
-Imports dllLihe_cj.modSxAutoValue
-Imports dllLihe_cj2.modRepeatCheck
-Imports dllLihe_cj2
+Imports dllEvrerel_cj.modUniqueId
+Imports dllEvrerel_cj.modSxAutoValue
+Imports dllEvrerel_cj2.modRepeatCheck
+Imports dllEvrerel_cj2
 
 Partial Public Class claDatumBusi
     ''' <summary>
@@ -279,7 +279,7 @@ Partial Public Class claDatumBusi
                                                 ByVal cBmc As String, _
                                                 ByVal arrRqsj() As String, _
                                                 ByVal arrFiles() As String, _
-                                                ByVal oExtractTex As dllLihe_cj2.claExtractTex) As String
+                                                ByVal oExtractTex As dllEvrerel_cj2.claExtractTex) As String
         Wj1cAddFromFiles = ""
         If arrFiles Is Nothing OrElse arrFiles.Length <= 0 Then Return ""
         Dim cErr As String = Nothing
@@ -345,7 +345,7 @@ Partial Public Class claDatumBusi
                                                 ByVal cFjName As String, _
                                                 ByVal cFile As String, _
                                                 ByVal cUniqueKey As String, _
-                                                ByVal oExtractTex As dllLihe_cj2.claExtractTex) As Integer
+                                                ByVal oExtractTex As dllEvrerel_cj2.claExtractTex) As Integer
         Wj1cAddFromFile = 0
         If Not System.IO.File.Exists(cFile) Then Return Wj1cAddFromFile
         Dim cText As String = oExtractTex.ExtractTex(cFile)

@@ -2,11 +2,11 @@ Imports dllCommon_cj.namStrings
 Imports dllCommon_cj.namDates
 Imports dllCommon_cj.namFiles
 Imports System.Data.SqlServerCe
-Imports dllLihe_cj
-Imports dllLihe_cj.Enums
-Imports dllLihe_cj.modLiheJudge
-Imports dllLihe_cj.modFileSystem
-Imports dllLihe_cj2.modBmc_Xmml
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj.Enums
+Imports dllEvrerel_cj.modEvrerelJudge
+Imports dllEvrerel_cj.modFileSystem
+Imports dllEvrerel_cj2.modBmc_Xmml
 
 Partial Public Class claDatumBusi
 
@@ -30,7 +30,7 @@ Partial Public Class claDatumBusi
         Return cErr
     End Function
     Private Shared Function AddFileToLjwj(ByVal oWj8RowV As DataRowView, ByVal cBmc As String, ByVal cRqsj As String, ByVal cFileName As String, ByVal cSourceFile As String,
-                                          ByVal cUniqueKey As String, ByVal oExtractTex As dllLihe_cj2.claExtractTex) As String
+                                          ByVal cUniqueKey As String, ByVal oExtractTex As dllEvrerel_cj2.claExtractTex) As String
 
         Dim cErr = AddFileToLjwj(oWj8RowV, cBmc, cRqsj, cFileName, cSourceFile)
         ' The index record is built only after the file was stored. Its result does not change the
@@ -444,7 +444,7 @@ Partial Public Class claDatumBusi
         cNote = vbCrLf & "由网站打包要下载的附件 …"
         My.Forms.forThreadMdi.z_AddNote(cNote, True)
         cPackFile = oDatumBusin.DatumOpera2(cBmc_sou, cConnPara, arrRqsj_jh, DatumOperDetail.PackDownFj)
-        cErr = z_DownloadLihe(oWj8RowV_sou, oDatumBusin, cPackFile, cXmml_tar)
+        cErr = z_DownloadEvrerel(oWj8RowV_sou, oDatumBusin, cPackFile, cXmml_tar)
         Return cErr
     End Function
     Private Shared Function z_DownloadFj_rqsj(ByVal oWj8RowV_sou As DataRowView, ByVal cBmc_sou As String,
@@ -481,7 +481,7 @@ Partial Public Class claDatumBusi
         cNote = vbCrLf & "由网站打包要下载的附件 …"
         My.Forms.forThreadMdi.z_AddNote(cNote, True)
         cPackFile = oDatumBusin.DatumOpera3(cXxkMM, cConnPara, aXxkFj, aRelaXxkFj_tar, DatumOperDetail.PackDownFj)
-        cErr = z_DownloadLihe(oWj8RowV, oDatumBusin, cPackFile, cTargetPath)
+        cErr = z_DownloadEvrerel(oWj8RowV, oDatumBusin, cPackFile, cTargetPath)
         Return cErr
     End Function
 
@@ -498,7 +498,7 @@ Partial Public Class claDatumBusi
             Dim cBmc, cFileNames, cRelaFjPath, cRqsj As String
             cFileNames = oWj1Row("FileNames").Trim
             If cFileNames = "" Then Continue For
-            nSize += modLiheFunc.FilenamesToWjcc(cFileNames)
+            nSize += modEvrerelFunc.FilenamesToWjcc(cFileNames)
             ' Rows are batched so that the summed FilenamesToWjcc size stays near 300000. The row
             ' that pushes the running total past the limit first sends the rows queued so far,
             ' then starts the next batch. The nCount > 0 check stops an oversized first row from
@@ -556,7 +556,7 @@ Partial Public Class claDatumBusi
         cNote = vbCrLf & "由网站打包要下载的附件 …"
         My.Forms.forThreadMdi.z_AddNote(cNote, True)
         cPackFile = oDatumBusin.DatumOpera3(cXxkMM, cConnPara, aXxkFj, aRelaFjPath_tar, DatumOperDetail.PackDownLjwjJ)
-        cErr = z_DownloadLihe(oWj8RowV, oDatumBusin, cPackFile, cTargPath)
+        cErr = z_DownloadEvrerel(oWj8RowV, oDatumBusin, cPackFile, cTargPath)
         Return cErr
     End Function
 

@@ -2,10 +2,10 @@ Option Strict Off
 Option Explicit On
 Imports System.Data.SqlClient
 Imports System.Data.SqlServerCe
-Imports dllLihe_cj.DatumBusin
-Imports dllLihe_cj.Enums
-Imports dllLihe_cj2
-Imports dllLihe_cj.Cjdb_m
+Imports dllEvrerel_cj.DatumBusin
+Imports dllEvrerel_cj.Enums
+Imports dllEvrerel_cj2
+Imports dllEvrerel_cj.Cjdb_m
 Imports dllCommon_cj
 Partial Public Class claDatumBusi
     '复制附件到全部档案人员的帐页中
@@ -18,7 +18,7 @@ Partial Public Class claDatumBusi
         Dim stXxkLj As struXxkLj = SplitXxkLj(oWj8RowV)
         cConnPara = XxkConnPara_jh(oWj8RowV)
         cSql = cBmc
-        Dim oDatumBusin As New dllLihe_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
+        Dim oDatumBusin As New dllEvrerel_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
         cResult = CStr(oDatumBusin.DatumDealOper(cXxkMM, cConnPara, cSql, DatumOperDetail.InWj3mmToWj8))
         ' An empty result means the attachment copy succeeded. Only then are this database's
         ' Wj2 rows cleared and the ledger settings rebuilt.
@@ -52,7 +52,7 @@ Partial Public Class claDatumBusi
             cConnPara2 = XxkConnPara_jh(oWj8RowV2)
 
             ' Both databases are reached through the server address of the first row.
-            Dim oDatumBusin As New dllLihe_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
+            Dim oDatumBusin As New dllEvrerel_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
             XxkFOpera = oDatumBusin.DatumFjToFj(cXxkMM1, cConnPara1, cSourceF, cXxkMM2, cConnPara2, cTargetF, nDetail)
         End If
     End Function
@@ -61,10 +61,10 @@ Partial Public Class claDatumBusi
         Dim cResult As String = ""
         Dim cXxkLj As String = oWj8RowV_new.Item("xxklj").ToString.Trim
         ''创建信息库结构的架构
-        Dim cSource As String = dllLihe_cj2.modGloba2.Model_Path(oWj8RowV_new.Item("DaType_n")) & "\" & "_ModXxk"
+        Dim cSource As String = dllEvrerel_cj2.modGloba2.Model_Path(oWj8RowV_new.Item("DaType_n")) & "\" & "_ModXxk"
         Dim cTarget As String = cXxkLj
         ' Any non-empty string from the copy means failure, and nothing further is built.
-        cResult = dllLihe_cj.modFileSystem.FileSysOperation(cSource, cTarget, DatumOperDetail.CopyToXxk, True)
+        cResult = dllEvrerel_cj.modFileSystem.FileSysOperation(cSource, cTarget, DatumOperDetail.CopyToXxk, True)
         If cResult.Length > 0 Then
             MessageBox.Show(cResult, "claDatumBusi.CreateXxk --复制模板信息库有误！", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return cResult
@@ -90,7 +90,7 @@ Partial Public Class claDatumBusi
         cConnPara2 = XxkConnPara_jh(oWj8RowV_new)
         ' Most errors inside the table copy are caught there and returned as text. This Catch
         ' mainly reports a connection that would not open.
-        Using ConnObj As SqlConnection = dllLihe_cj.DatumDea_m.GetConnectObj(cConnPara2)
+        Using ConnObj As SqlConnection = dllEvrerel_cj.DatumDea_m.GetConnectObj(cConnPara2)
             Try
                 ConnObj.Open()
                 cSourceInfo = CopyXxkSetTb_m(oWj8RowV_yb, ConnObj, 0)
@@ -112,13 +112,13 @@ Partial Public Class claDatumBusi
         Dim cTbName As String
         Dim cXxkMM As String = z_GetXxkMM(oWj8RowV_yb)
         Dim nReturn As Integer
-        Dim oDatumBusin As dllLihe_cj.DatumBusin.DatumBusin
+        Dim oDatumBusin As dllEvrerel_cj.DatumBusin.DatumBusin
         Dim oDs As DataSet
         Dim oTable, oTable1 As DataTable
         Dim stXxkLj As struXxkLj = SplitXxkLj(oWj8RowV_yb)
         cConnPara = XxkConnPara_jh(oWj8RowV_yb)
 
-        oDatumBusin = New dllLihe_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
+        oDatumBusin = New dllEvrerel_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
         '复制表单的数据记录
         '先添加：授权，用户代码
         Try
@@ -128,11 +128,11 @@ Partial Public Class claDatumBusi
             If nFlag >= 1 Then
                 cTbName = "YhCode"
                 cSql = "Delete From " & cTbName
-                dllLihe_cj.DatumDea_m.ExeNonQuery(ConnObj2, cSql)
+                dllEvrerel_cj.DatumDea_m.ExeNonQuery(ConnObj2, cSql)
 
                 oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
                 If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-                nReturn = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
+                nReturn = dllEvrerel_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
                 If nReturn <= 0 Then
                     oTable = Nothing
                     CopyXxkSetTb_m = "claDatumBusi.CopyXxkSetTb_s --添加数据有误！"
@@ -143,21 +143,21 @@ Partial Public Class claDatumBusi
 
                 cTbName = "YhzCode"
                 cSql = "Delete From " & cTbName
-                dllLihe_cj.DatumDea_m.ExeNonQuery(ConnObj2, cSql)
+                dllEvrerel_cj.DatumDea_m.ExeNonQuery(ConnObj2, cSql)
                 oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
                 If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-                nReturn = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
+                nReturn = dllEvrerel_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
 
                 cTbName = "YhzFwqx"
                 oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
                 If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-                nReturn = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
+                nReturn = dllEvrerel_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
             End If
             '”讯息库(Wj1b)“
             cTbName = "wj1b"
             oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
             If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-            nReturn = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
+            nReturn = dllEvrerel_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
             ' Only the YhCode and wj1b copies stop the build on failure. The AddFromTable
             ' results for the other tables are not checked.
             If nReturn <= 0 Then
@@ -170,26 +170,26 @@ Partial Public Class claDatumBusi
             cTbName = "wj1d"
             oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
             If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-            nReturn = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
+            nReturn = dllEvrerel_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
 
             '录入文件（Wj2）
             cTbName = "wj2"
             oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
             If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-            nReturn = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
+            nReturn = dllEvrerel_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
 
             '指标(Wj6)
             cTbName = "wj6"
             oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
             If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-            nReturn = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
+            nReturn = dllEvrerel_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable)
 
             '通行证(Wj5)(Wj7)(Wj8)
             cTbName = "wj5"
             oTable = Nothing
             oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
             If oDs Is Nothing Then oTable1 = Nothing Else oTable1 = oDs.Tables(0)
-            nReturn = dllLihe_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable1)
+            nReturn = dllEvrerel_cj.DatumDea_m.AddFromTable(ConnObj2, cTbName, oTable1)
             '创建帐页表(Wj1_BmCode)
             Dim cBmCode As String
             Dim cSql_Wj1b As String
@@ -203,11 +203,11 @@ Partial Public Class claDatumBusi
                 cBmCode = oDaterowView.Item("bmc").ToString.Trim
                 If cBmCode = "998" Then Continue For
                 cSql_Wj1b = "Select * From " & cTbName & " Where bmc='" & cBmCode.Replace("'", "''") & "'"
-                oTable2 = dllLihe_cj.DatumDea_m.GetTable(ConnObj2, cSql_Wj1b, cTbName)
-                cSql = dllLihe_cj.DataBase.Wj1CreateStr(oTable2, cBmCode)
-                dllLihe_cj.DatumDea_m.ExeNonQuery(ConnObj2, cSql)
-                cSql = dllLihe_cj.DataBase.Wj1c_CreateStr(cBmCode)
-                dllLihe_cj.DatumDea_m.ExeNonQuery(ConnObj2, cSql)
+                oTable2 = dllEvrerel_cj.DatumDea_m.GetTable(ConnObj2, cSql_Wj1b, cTbName)
+                cSql = dllEvrerel_cj.DataBase.Wj1CreateStr(oTable2, cBmCode)
+                dllEvrerel_cj.DatumDea_m.ExeNonQuery(ConnObj2, cSql)
+                cSql = dllEvrerel_cj.DataBase.Wj1c_CreateStr(cBmCode)
+                dllEvrerel_cj.DatumDea_m.ExeNonQuery(ConnObj2, cSql)
             Next
         Catch ex As Exception
             cResult = ex.Message
@@ -223,7 +223,7 @@ T101:
         Dim cConnPara2 As String
         Dim cSourceInfo As String = ""
         cConnPara2 = XxkConnPara_jh(oWj8RowV_new)
-        Using ConnObj As SqlCeConnection = dllLihe_cj.DatumDea_s.GetConnectObj(cConnPara2)
+        Using ConnObj As SqlCeConnection = dllEvrerel_cj.DatumDea_s.GetConnectObj(cConnPara2)
             Try
                 ConnObj.Open()
                 cSourceInfo = CopyXxkSetTb_s(oWj8RowV_yb, ConnObj, 0)
@@ -245,13 +245,13 @@ T101:
         Dim cTbName As String
         Dim cXxkMM As String = z_GetXxkMM(oWj8RowV_yb)
         Dim nReturn As Integer
-        Dim oDatumBusin As dllLihe_cj.DatumBusin.DatumBusin
+        Dim oDatumBusin As dllEvrerel_cj.DatumBusin.DatumBusin
         Dim oDs As DataSet
         Dim oTable, oTable1 As DataTable
         Dim stXxkLj As struXxkLj = SplitXxkLj(oWj8RowV_yb)
         cConnPara = XxkConnPara_jh(oWj8RowV_yb)
 
-        oDatumBusin = New dllLihe_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
+        oDatumBusin = New dllEvrerel_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
         '复制表单的数据记录
         '先添加：授权，用户代码
         cNote = "" & vbCrLf & "复制数据库结构 …"
@@ -261,11 +261,11 @@ T101:
             If nFlag >= 1 Then
                 cTbName = "YhCode"
                 cSql = "Delete From " & cTbName
-                dllLihe_cj.DatumDea_s.ExeNonQuery(ConnObj2, cSql)
+                dllEvrerel_cj.DatumDea_s.ExeNonQuery(ConnObj2, cSql)
 
                 oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
                 If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-                nReturn = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
+                nReturn = dllEvrerel_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
                 If nReturn <= 0 Then
                     oTable = Nothing
                     CopyXxkSetTb_s = "claDatumBusi.CopyXxkSetTb_s --添加数据有误！"
@@ -274,21 +274,21 @@ T101:
 
                 cTbName = "YhzCode"
                 cSql = "Delete From " & cTbName
-                dllLihe_cj.DatumDea_s.ExeNonQuery(ConnObj2, cSql)
+                dllEvrerel_cj.DatumDea_s.ExeNonQuery(ConnObj2, cSql)
                 oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
                 If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-                nReturn = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
+                nReturn = dllEvrerel_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
 
                 cTbName = "YhzFwqx"
                 oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
                 If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-                nReturn = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
+                nReturn = dllEvrerel_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
             End If
             '”讯息库(Wj1b)“
             cTbName = "wj1b"
             oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
             If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-            nReturn = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
+            nReturn = dllEvrerel_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
             If nReturn <= 0 Then
                 oTable = Nothing
                 CopyXxkSetTb_s = "claDatumBusi.CopyXxkSetTb_s --添加数据有误！"
@@ -299,26 +299,26 @@ T101:
             cTbName = "wj1d"
             oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
             If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-            nReturn = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
+            nReturn = dllEvrerel_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
 
             '录入文件（Wj2）
             cTbName = "wj2"
             oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
             If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-            nReturn = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
+            nReturn = dllEvrerel_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
 
             '指标(Wj6)
             cTbName = "wj6"
             oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
             If oDs Is Nothing Then oTable = Nothing Else oTable = oDs.Tables(0)
-            nReturn = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
+            nReturn = dllEvrerel_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable)
 
             '通行证(Wj5)(Wj7)(Wj8)
             cTbName = "wj5"
             oTable = Nothing
             oDs = oDatumBusin.DatumDealAcce_ds(cXxkMM, cConnPara, "", cTbName)
             If oDs Is Nothing Then oTable1 = Nothing Else oTable1 = oDs.Tables(0)
-            nReturn = dllLihe_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable1)
+            nReturn = dllEvrerel_cj.DatumDea_s.AddFromTable(ConnObj2, cTbName, oTable1)
             '创建帐页表(Wj1_BmCode)
             Dim cBmCode As String
             Dim cSql_Wj1b As String
@@ -330,11 +330,11 @@ T101:
                 cBmCode = oDatarowView.Item("bmc").ToString.Trim
                 If cBmCode = "998" Then Continue For
                 cSql_Wj1b = "Select * From " & cTbName & " Where bmc='" & cBmCode.Replace("'", "''") & "'"
-                oTable2 = dllLihe_cj.DatumDea_s.GetTable(ConnObj2, cSql_Wj1b, cTbName)
-                cSql = dllLihe_cj.DataBase.Wj1CreateStr(oTable2, cBmCode)
-                dllLihe_cj.DatumDea_s.ExeNonQuery(ConnObj2, cSql)
-                cSql = dllLihe_cj.DataBase.Wj1c_CreateStr(cBmCode)
-                dllLihe_cj.DatumDea_s.ExeNonQuery(ConnObj2, cSql)
+                oTable2 = dllEvrerel_cj.DatumDea_s.GetTable(ConnObj2, cSql_Wj1b, cTbName)
+                cSql = dllEvrerel_cj.DataBase.Wj1CreateStr(oTable2, cBmCode)
+                dllEvrerel_cj.DatumDea_s.ExeNonQuery(ConnObj2, cSql)
+                cSql = dllEvrerel_cj.DataBase.Wj1c_CreateStr(cBmCode)
+                dllEvrerel_cj.DatumDea_s.ExeNonQuery(ConnObj2, cSql)
             Next
         Catch ex As Exception
             cResult = ex.Message
@@ -368,7 +368,7 @@ T101:
         Dim nResult As Integer
 
         Dim stXxkLj As struXxkLj
-        Dim oDatumBusin As dllLihe_cj.DatumBusin.DatumBusin
+        Dim oDatumBusin As dllEvrerel_cj.DatumBusin.DatumBusin
         cXxkMM = z_GetXxkMM(oWj8RowV)
         stXxkLj = SplitXxkLj(oWj8RowV)
         cConnPara = XxkConnPara_jh(oWj8RowV)
@@ -397,7 +397,7 @@ T101:
             Dim strArray(0) As String
             strArray(0) = nDay.ToString
             cSql = strArray
-            oDatumBusin = New dllLihe_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
+            oDatumBusin = New dllEvrerel_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
             nResult = oDatumBusin.ServerOper(cXxkMM, cConnPara, cSql, 0)
             Return nResult
         End If
@@ -408,9 +408,9 @@ T101:
     End Function
     Public Shared Function GetServPara(ByVal cXxklj As String, ByVal enServerPara As ServerPara, ByVal cPara1 As String) As Object
         Dim stXxkLj As struXxkLj
-        Dim oDatumBusin As dllLihe_cj.DatumBusin.DatumBusin
+        Dim oDatumBusin As dllEvrerel_cj.DatumBusin.DatumBusin
         stXxkLj = SplitXxkLj_a(cXxklj)
-        oDatumBusin = New dllLihe_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
+        oDatumBusin = New dllEvrerel_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
         If enServerPara = ServerPara.XkAddCon_Wj1b OrElse _
             enServerPara = ServerPara.Ls_XxkGdUrl OrElse _
             enServerPara = ServerPara.XxkSyncBack OrElse _
@@ -425,8 +425,8 @@ T101:
     End Function
     Public Shared Function GetServPara2(ByVal cUrlDatumFile As String, ByVal enServerPara As ServerPara, ByVal cPara1 As String) As Object
         ' Only web paths reach the server. Any other path gets Nothing.
-        If dllLihe_cj.modLiheJudge.IsWebPath(cUrlDatumFile) = False Then Return Nothing
-        Dim oDatumBusin As New dllLihe_cj.DatumBusin.DatumBusin(cUrlDatumFile)
+        If dllEvrerel_cj.modEvrerelJudge.IsWebPath(cUrlDatumFile) = False Then Return Nothing
+        Dim oDatumBusin As New dllEvrerel_cj.DatumBusin.DatumBusin(cUrlDatumFile)
         Return oDatumBusin.ServerPara(enServerPara, cPara1)
     End Function
     Private Shared Function GetServ_Sbm(ByVal cXxklj As String) As String
@@ -493,7 +493,7 @@ T101:
                                                 "wj1mtime='" & cTime_deng & "'"
                         ''复制’被轮询的时间“到“轮询日期"及“修改时间”。）
                         cSourceInfo = "Update wj1_002 Set " & cSet & " Where wj1_c01='" & Replace(cRjmm, "'", "''") & "'"
-                        Dim oDatumBusin As dllLihe_cj.DatumBusin.DatumBusin = New dllLihe_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
+                        Dim oDatumBusin As dllEvrerel_cj.DatumBusin.DatumBusin = New dllEvrerel_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
                         Dim nOperResult As Integer = oDatumBusin.DatumDealOper(cTime, cConnPara, cSourceInfo, DatumOperDetail.Updata)
                     End If
 
@@ -542,9 +542,9 @@ T101:
     End Function
 
     Private Shared Function z_XxkRelaPath(ByVal stXxkLj As struXxkLj) As String
-        Dim oDatumBusin As dllLihe_cj.DatumBusin.DatumBusin
+        Dim oDatumBusin As dllEvrerel_cj.DatumBusin.DatumBusin
         Dim cPara As String
-        oDatumBusin = New dllLihe_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
+        oDatumBusin = New dllEvrerel_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
         cPara = oDatumBusin.ServerPara(ServerPara.Xxk_RelaPath, "")
         ' A missing server value becomes "", so callers always get a string.
         If cPara Is Nothing Then cPara = ""
@@ -555,13 +555,13 @@ T101:
         Dim cConnPara As String
         Dim cSql As String
         Dim cXxkMM As String
-        Dim oDatumBusin As dllLihe_cj.DatumBusin.DatumBusin
+        Dim oDatumBusin As dllEvrerel_cj.DatumBusin.DatumBusin
         Dim stXxkLj As struXxkLj
 
         stXxkLj = SplitXxkLj(oWj8RowV)
         cXxkMM = z_GetXxkMM(oWj8RowV)
         cConnPara = XxkConnPara_jh(oWj8RowV)
-        oDatumBusin = New dllLihe_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
+        oDatumBusin = New dllEvrerel_cj.DatumBusin.DatumBusin(stXxkLj.cUrlDatumFile)
         cSql = ""
         RegiCheck = oDatumBusin.DatumDealOper(cXxkMM, cConnPara, cSql, DatumOperDetail.XxkRegiCheck)
         ' The test relies on the order of XxkIsFull: every state above Normal shows the

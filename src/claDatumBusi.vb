@@ -3,10 +3,10 @@ Imports System.Data.SqlServerCe
 Imports dllCommon_cj.namEnvironment
 Imports dllCommon_cj.namReportSheet
 Imports dllCommon_cj.namDates
-Imports dllLihe_cj
-Imports dllLihe_cj.modGlobal
-Imports dllLihe_cj2
-Imports dllLihe_cj2.modGloba2
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj.modGlobal
+Imports dllEvrerel_cj2
+Imports dllEvrerel_cj2.modGloba2
 Imports System.IO
 
 Partial Public Class claDatumBusi

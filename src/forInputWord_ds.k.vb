@@ -1,9 +1,9 @@
-Imports dllLihe_cj
-Imports dllLihe_cj2
-Imports dllLihe_cj.Enums
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj2
+Imports dllEvrerel_cj.Enums
 
 Partial Public Class forWordInput
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
 
     ''窗口关闭，同时关闭‘帮助’窗口。《学校教务2010》2014-3-12
     Private Sub forWordInput_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing

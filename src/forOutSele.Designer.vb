@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class forOutSele
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
 
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -20,16 +20,16 @@ Partial Class forOutSele
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer
-        Me.CjPanel2 = New dllLihe_cj.cjPanel
-        Me.CjLabel5 = New dllLihe_cj.cjLabel
-        Me.CjLabel3 = New dllLihe_cj.cjLabel
-        Me.CjLabel2 = New dllLihe_cj.cjLabel
-        Me.CjLabel4 = New dllLihe_cj.cjLabel
-        Me.labLine1 = New dllLihe_cj.cjLabel
-        Me.comSjfw = New dllLihe_cj.cjComboBox
-        Me.CjLabel1 = New dllLihe_cj.cjLabel
-        Me.cheAutoOpen = New dllLihe_cj.cjCheckBox
-        Me.panSxNum = New dllLihe_cj.cjPanel
+        Me.CjPanel2 = New dllEvrerel_cj.cjPanel
+        Me.CjLabel5 = New dllEvrerel_cj.cjLabel
+        Me.CjLabel3 = New dllEvrerel_cj.cjLabel
+        Me.CjLabel2 = New dllEvrerel_cj.cjLabel
+        Me.CjLabel4 = New dllEvrerel_cj.cjLabel
+        Me.labLine1 = New dllEvrerel_cj.cjLabel
+        Me.comSjfw = New dllEvrerel_cj.cjComboBox
+        Me.CjLabel1 = New dllEvrerel_cj.cjLabel
+        Me.cheAutoOpen = New dllEvrerel_cj.cjCheckBox
+        Me.panSxNum = New dllEvrerel_cj.cjPanel
         Me.CjXxkXmCombo1 = New SchoolAll.cjXxkXmCombo
         Me.CjSxNumFilt10 = New SchoolAll.cjSxNumFilt
         Me.CjSxNumFilt9 = New SchoolAll.cjSxNumFilt
@@ -336,14 +336,14 @@ Partial Class forOutSele
 
     End Sub
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
-    Friend WithEvents comSjfw As dllLihe_cj.cjComboBox
-    Friend WithEvents CjLabel1 As dllLihe_cj.cjLabel
-    Friend WithEvents labLine1 As dllLihe_cj.cjLabel
-    Friend WithEvents CjPanel2 As dllLihe_cj.cjPanel
-    Friend WithEvents CjLabel3 As dllLihe_cj.cjLabel
-    Friend WithEvents CjLabel2 As dllLihe_cj.cjLabel
-    Friend WithEvents CjLabel4 As dllLihe_cj.cjLabel
-    Friend WithEvents panSxNum As dllLihe_cj.cjPanel
+    Friend WithEvents comSjfw As dllEvrerel_cj.cjComboBox
+    Friend WithEvents CjLabel1 As dllEvrerel_cj.cjLabel
+    Friend WithEvents labLine1 As dllEvrerel_cj.cjLabel
+    Friend WithEvents CjPanel2 As dllEvrerel_cj.cjPanel
+    Friend WithEvents CjLabel3 As dllEvrerel_cj.cjLabel
+    Friend WithEvents CjLabel2 As dllEvrerel_cj.cjLabel
+    Friend WithEvents CjLabel4 As dllEvrerel_cj.cjLabel
+    Friend WithEvents panSxNum As dllEvrerel_cj.cjPanel
     Friend WithEvents CjSxNumFilt8 As SchoolAll.cjSxNumFilt
     Friend WithEvents CjSxNumFilt7 As SchoolAll.cjSxNumFilt
     Friend WithEvents CjSxNumFilt6 As SchoolAll.cjSxNumFilt
@@ -354,7 +354,7 @@ Partial Class forOutSele
     Friend WithEvents CjSxNumFilt1 As SchoolAll.cjSxNumFilt
     Friend WithEvents CjSxNumFilt10 As SchoolAll.cjSxNumFilt
     Friend WithEvents CjSxNumFilt9 As SchoolAll.cjSxNumFilt
-    Friend WithEvents cheAutoOpen As dllLihe_cj.cjCheckBox
-    Friend WithEvents CjLabel5 As dllLihe_cj.cjLabel
+    Friend WithEvents cheAutoOpen As dllEvrerel_cj.cjCheckBox
+    Friend WithEvents CjLabel5 As dllEvrerel_cj.cjLabel
     Friend WithEvents CjXxkXmCombo1 As SchoolAll.cjXxkXmCombo
 End Class

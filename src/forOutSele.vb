@@ -1,5 +1,5 @@
 Public Class forOutSele
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
 
     Public za_Txmc() As String = Nothing
     Public zn_xxkbh As Integer
@@ -20,7 +20,7 @@ Public Class forOutSele
 
         ' -1 asks for the default subject for this purpose.
         If nXxkbh = -1 Then
-            zn_xxkbh = GetXxkbh(dllLihe_cj.Enums.XxkPurpose.专用参数_试题类别_外键)    '为no_10使用的。
+            zn_xxkbh = GetXxkbh(dllEvrerel_cj.Enums.XxkPurpose.专用参数_试题类别_外键)    '为no_10使用的。
         Else
             zn_xxkbh = nXxkbh
         End If
@@ -28,7 +28,7 @@ Public Class forOutSele
         CjXxkXmCombo1.z_Load2(nXxkbh, zc_Bmc, 1, "998,999,")   '第1个1表示只提取“学考/竞赛”包括子学科下的所有。 
         ' The subject actually in use can differ from nXxkbh, so zn_xxkbh is replaced before
         ' loading.
-        zn_xxkbh = CjXxkXmCombo1.z_DisEnableSet({dllLihe_cj.Enums.XxkPurpose.专用参数_试题类别_外键})   '返回使用的学考编号
+        zn_xxkbh = CjXxkXmCombo1.z_DisEnableSet({dllEvrerel_cj.Enums.XxkPurpose.专用参数_试题类别_外键})   '返回使用的学考编号
         z_Load(zn_xxkbh)
 
         ' z_Load must run first, so the combos have items before saved values are put back.
@@ -44,15 +44,15 @@ Public Class forOutSele
     End Sub
 
     Private Sub z_Load(ByVal nXxkbh As Integer)
-        Dim nXxPurpose As dllLihe_cj.Enums.XxkPurpose
+        Dim nXxPurpose As dllEvrerel_cj.Enums.XxkPurpose
         Dim RowV_wj8 As DataRowView
         Dim cBmc As String = ""
 
         nXxPurpose = GetXxPurpose(nXxkbh)
         ' Any other subject gives no question types, which disables the rows and the confirm
         ' button.
-        If nXxkbh >= 0 AndAlso nXxPurpose = dllLihe_cj.Enums.XxkPurpose.专用参数_试题类别_外键 Then       '不能放在“tableLayoutPanel1.Enabled = nXxkbh > 0 ”之后，考虑到初始情况。
-            RowV_wj8 = claDatumBusi.GetWj8RowV(dllLihe_cj2.modGloba2.shaWJ8_v, nXxkbh)
+        If nXxkbh >= 0 AndAlso nXxPurpose = dllEvrerel_cj.Enums.XxkPurpose.专用参数_试题类别_外键 Then       '不能放在“tableLayoutPanel1.Enabled = nXxkbh > 0 ”之后，考虑到初始情况。
+            RowV_wj8 = claDatumBusi.GetWj8RowV(dllEvrerel_cj2.modGloba2.shaWJ8_v, nXxkbh)
             za_Txmc = claDatumBus_tk.z_TxmcArr(RowV_wj8)
 
             cBmc = FindBmc(1, "", nXxkbh)
@@ -265,11 +265,11 @@ Public Class forOutSele
 
     Private Sub z_CtrlsBuju_bc()
         '重新居中。也可以等比例.
-        If dllLihe_cj.modGlobal.shaSysSizeLarge < 110 Then Exit Sub
+        If dllEvrerel_cj.modGlobal.shaSysSizeLarge < 110 Then Exit Sub
 
         ' At 125 the splitter goes from 130 to 162, because the Integer assignment rounds 162.5 to
         ' even.
-        SplitContainer1.SplitterDistance = SplitContainer1.SplitterDistance * dllLihe_cj.modGlobal.shaSysSizeLarge / 100
+        SplitContainer1.SplitterDistance = SplitContainer1.SplitterDistance * dllEvrerel_cj.modGlobal.shaSysSizeLarge / 100
 
     End Sub
 
@@ -279,7 +279,7 @@ Public Class forOutSele
             MessageBox.Show("没有选择‘数量’！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return
         End If
-        z_close(dllLihe_cj.Enums.CloseReturn.成功)
+        z_close(dllEvrerel_cj.Enums.CloseReturn.成功)
     End Sub
 
     Private Sub CjSxNumFilt1_z_NumValueChanged(ByVal sender As Object) Handles CjSxNumFilt9.z_NumValueChanged, CjSxNumFilt8.z_NumValueChanged, CjSxNumFilt7.z_NumValueChanged, CjSxNumFilt6.z_NumValueChanged, CjSxNumFilt5.z_NumValueChanged, CjSxNumFilt4.z_NumValueChanged, CjSxNumFilt3.z_NumValueChanged, CjSxNumFilt2.z_NumValueChanged, CjSxNumFilt1.z_NumValueChanged

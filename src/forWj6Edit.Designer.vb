@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class forWj6Edit
-    Inherits dllLihe_cj2.for_Model1
+    Inherits dllEvrerel_cj2.for_Model1
 
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -19,24 +19,24 @@ Partial Class forWj6Edit
     '不要使用代码编辑器修改它。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.texXxkmc = New dllLihe_cj.cjTextBox
-        Me.labXxkmc = New dllLihe_cj.cjLabel
-        Me.texXmmc = New dllLihe_cj.cjTextBox
-        Me.labXmmc = New dllLihe_cj.cjLabel
-        Me.texWjfl = New dllLihe_cj.cjTextBox
-        Me.labWjfl = New dllLihe_cj.cjLabel
+        Me.texXxkmc = New dllEvrerel_cj.cjTextBox
+        Me.labXxkmc = New dllEvrerel_cj.cjLabel
+        Me.texXmmc = New dllEvrerel_cj.cjTextBox
+        Me.labXmmc = New dllEvrerel_cj.cjLabel
+        Me.texWjfl = New dllEvrerel_cj.cjTextBox
+        Me.labWjfl = New dllEvrerel_cj.cjLabel
         Me.Label1 = New System.Windows.Forms.Label
-        Me.labXxklj = New dllLihe_cj.cjLabel
-        Me.texXxklj = New dllLihe_cj.cjTextBox
-        Me.butXxkMmSet = New dllLihe_cj.cjButton
-        Me.CjLabel4 = New dllLihe_cj.cjLabel
-        Me.texXxkMm = New dllLihe_cj.cjTextBox
+        Me.labXxklj = New dllEvrerel_cj.cjLabel
+        Me.texXxklj = New dllEvrerel_cj.cjTextBox
+        Me.butXxkMmSet = New dllEvrerel_cj.cjButton
+        Me.CjLabel4 = New dllEvrerel_cj.cjLabel
+        Me.texXxkMm = New dllEvrerel_cj.cjTextBox
         Me.Label3 = New System.Windows.Forms.Label
-        Me.texXxkPurpose = New dllLihe_cj.cjTextBox
-        Me.CjLabel1 = New dllLihe_cj.cjLabel
-        Me.CjLabel2 = New dllLihe_cj.cjLabel
-        Me.texYhName = New dllLihe_cj.cjTextBox
-        Me.panYhName = New dllLihe_cj.cjPanel
+        Me.texXxkPurpose = New dllEvrerel_cj.cjTextBox
+        Me.CjLabel1 = New dllEvrerel_cj.cjLabel
+        Me.CjLabel2 = New dllEvrerel_cj.cjLabel
+        Me.texYhName = New dllEvrerel_cj.cjTextBox
+        Me.panYhName = New dllEvrerel_cj.cjPanel
         Me.panYhName.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -268,22 +268,22 @@ Partial Class forWj6Edit
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents texXxkmc As dllLihe_cj.cjTextBox
-    Friend WithEvents labXxkmc As dllLihe_cj.cjLabel
-    Friend WithEvents labXmmc As dllLihe_cj.cjLabel
-    Friend WithEvents texWjfl As dllLihe_cj.cjTextBox
-    Friend WithEvents labWjfl As dllLihe_cj.cjLabel
-    Friend WithEvents texXmmc As dllLihe_cj.cjTextBox
+    Friend WithEvents texXxkmc As dllEvrerel_cj.cjTextBox
+    Friend WithEvents labXxkmc As dllEvrerel_cj.cjLabel
+    Friend WithEvents labXmmc As dllEvrerel_cj.cjLabel
+    Friend WithEvents texWjfl As dllEvrerel_cj.cjTextBox
+    Friend WithEvents labWjfl As dllEvrerel_cj.cjLabel
+    Friend WithEvents texXmmc As dllEvrerel_cj.cjTextBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents labXxklj As dllLihe_cj.cjLabel
-    Friend WithEvents texXxklj As dllLihe_cj.cjTextBox
-    Friend WithEvents butXxkMmSet As dllLihe_cj.cjButton
-    Friend WithEvents CjLabel4 As dllLihe_cj.cjLabel
-    Friend WithEvents texXxkMm As dllLihe_cj.cjTextBox
+    Friend WithEvents labXxklj As dllEvrerel_cj.cjLabel
+    Friend WithEvents texXxklj As dllEvrerel_cj.cjTextBox
+    Friend WithEvents butXxkMmSet As dllEvrerel_cj.cjButton
+    Friend WithEvents CjLabel4 As dllEvrerel_cj.cjLabel
+    Friend WithEvents texXxkMm As dllEvrerel_cj.cjTextBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents texXxkPurpose As dllLihe_cj.cjTextBox
-    Friend WithEvents CjLabel1 As dllLihe_cj.cjLabel
-    Friend WithEvents CjLabel2 As dllLihe_cj.cjLabel
-    Friend WithEvents texYhName As dllLihe_cj.cjTextBox
-    Friend WithEvents panYhName As dllLihe_cj.cjPanel
+    Friend WithEvents texXxkPurpose As dllEvrerel_cj.cjTextBox
+    Friend WithEvents CjLabel1 As dllEvrerel_cj.cjLabel
+    Friend WithEvents CjLabel2 As dllEvrerel_cj.cjLabel
+    Friend WithEvents texYhName As dllEvrerel_cj.cjTextBox
+    Friend WithEvents panYhName As dllEvrerel_cj.cjPanel
 End Class

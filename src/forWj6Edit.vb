@@ -1,9 +1,9 @@
-Imports dllLihe_cj2.claPubuni2
+Imports dllEvrerel_cj2.claPubuni2
 
 
-Imports dllLihe_cj
-Imports dllLihe_cj.Modlihe
-Imports dllLihe_cj.modSql
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj.ModEvrerel
+Imports dllEvrerel_cj.modSql
 Imports dllCommon_cj
 
 Public Class forWj6Edit
@@ -130,10 +130,10 @@ Public Class forWj6Edit
             End If
 
             ' A new library's path must be local and must not already hold a SQL CE library.
-            If dllLihe_cj.modLiheJudge.IsWebPath(cXxklj) Then
+            If dllEvrerel_cj.modEvrerelJudge.IsWebPath(cXxklj) Then
                 Call MessageBox.Show("新建信息库时，‘信息库路径’必须是本的路径！。", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
-            ElseIf dllLihe_cj.modLiheJudge.IsLocalXxk(cXxklj, Enums.SjkTYpe.niSQLCE) Then
+            ElseIf dllEvrerel_cj.modEvrerelJudge.IsLocalXxk(cXxklj, Enums.SjkTYpe.niSQLCE) Then
                 Call MessageBox.Show("当前‘信息库路径’中发现已有信息库了，需重新输入新的信息库路径！。", "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
@@ -192,7 +192,7 @@ Public Class forWj6Edit
         Else
             nFlag = FunOption.niNoListBar
         End If
-        Dim o1 = New dllLihe_cj2.forPassWord(Me.texXxkMm.Text.Trim(),
+        Dim o1 = New dllEvrerel_cj2.forPassWord(Me.texXxkMm.Text.Trim(),
                                              Me.texYhName.Text.Trim(), nFlag)
         oResult = o1.ShowDialog()
 

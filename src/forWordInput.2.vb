@@ -1,15 +1,15 @@
-Imports dllLihe_cj.modRichText
-Imports dllLihe_cj.modWordDocument
-Imports dllLihe_cj.Enums
+Imports dllEvrerel_cj.modRichText
+Imports dllEvrerel_cj.modWordDocument
+Imports dllEvrerel_cj.Enums
 Imports dllCommon_cj.namFiles
 Imports dllCommon_cj.namStrings
-Imports dllLihe_cj.modFileSystem
+Imports dllEvrerel_cj.modFileSystem
 Imports System.IO
-Imports dllLihe_cj2
-Imports dllLihe_cj2.modRepeatCheck
+Imports dllEvrerel_cj2
+Imports dllEvrerel_cj2.modRepeatCheck
 
 Partial Public Class forWordInput
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
 
     Private Function z_ChecTiFgf(ByRef oDocument_test As Object, cTxFgf1 As String, cTiFgf1 As String, ByRef aTiAndTx1(,) As String, aDaColor1() As Integer, aDaKeys1() As String, aDaLast1() As String, cNoteId As String, cFile_test As String, ByRef nIgnoreAll As Integer) As String
         Dim cClewMess As String = ""

@@ -2,29 +2,29 @@ Option Strict Off
 Option Explicit On
 
 Imports System.IO
-Imports dllLihe_cj.modLiheFunc
+Imports dllEvrerel_cj.modEvrerelFunc
 
 Imports dllCommon_cj.namStrings
 Imports dllCommon_cj.namDates
 Imports dllCommon_cj.namEnvironment
-Imports dllLihe_cj.Enums
-Imports dllLihe_cj2.modOpenFile
+Imports dllEvrerel_cj.Enums
+Imports dllEvrerel_cj2.modOpenFile
 
-Imports dllLihe_cj.DataBase
-Imports dllLihe_cj.DatumDea_
+Imports dllEvrerel_cj.DataBase
+Imports dllEvrerel_cj.DatumDea_
 Imports SchoolAll.claDatumBusi
-Imports dllLihe_cj2.modBmc_Xmml
+Imports dllEvrerel_cj2.modBmc_Xmml
 
-Imports dllLihe_cj.modSxAutoValue
-Imports dllLihe_cj.modNoWaitMess
-Imports dllLihe_cj.modUniqueId
-Imports dllLihe_cj2.modRepeatCheck
+Imports dllEvrerel_cj.modSxAutoValue
+Imports dllEvrerel_cj.modNoWaitMess
+Imports dllEvrerel_cj.modUniqueId
+Imports dllEvrerel_cj2.modRepeatCheck
 
 
 Imports System.Windows.Forms
 
 Partial Public Class forWordInput
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
 
 
     Private Function z_InputFiles( _

@@ -1,5 +1,5 @@
 Partial Public Class forWordTest
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
     '窗体控制项定义
 #Region " 窗体控制项定义 "
   

@@ -1,11 +1,11 @@
 Imports dllBase0
 Imports dllBase1
 Imports dllCommon_cj
-Imports dllLihe_cj
-Imports dllLihe_cj2
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj2
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class forWordTest
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
 
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _

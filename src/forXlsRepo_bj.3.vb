@@ -1,9 +1,9 @@
 Imports System.Data
 Imports System.IO
-Imports dllLihe_cj
+Imports dllEvrerel_cj
 
 Partial Public Class forXlsRepo_bj
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
 
 #Region "窗体级变量定义"
 

@@ -2,27 +2,20 @@ Option Strict Off
 Imports System.Data.SqlServerCe
 Imports System.IO
 Imports dllCommon_cj
-Imports dllLihe_cj2
+Imports dllEvrerel_cj2
 
 Partial Public Class forXlsRepo_bj
-    Inherits dllLihe_cj2.for_Mod1
-
-    Dim zc_YbTmpPath0$
+    Inherits dllEvrerel_cj2.for_Mod1
 
     'To指定树目录...
-    Dim zc_Bmc_bj$
-    ''' <summary>
-    ''' za_Bjkey and za_Bjmc are parallel, and so are za_Km_BXm and za_Km_Bmc. An index into one is
-    ''' used as an index into the other.
-    ''' </summary>
-    Dim za_Bmc_bj$(), za_Km_BXm$(), za_Km_Bmc$(), za_Bjkey$(), za_Bjmc$()
+    Dim za_Bmc_bj$()
     'To指定样板文件目录...
-    Dim za_SxZdmc1$(,), za_BjSeleKeys1$(), za_KmBXm1$(), za_KmBmc1$()
+    Dim za_SxZdmc1$(,)
     'To指定成绩表目录...
-    Dim za_SxZdmc2$(,), za_HzkmBmc2$(), za_BjSeleKeys2$(), za_KmBXm2$(), za_KmBmc2$()
+    Dim za_SxZdmc2$(,)
     'To指定学生报告...
     Dim za_SxZdmc_tmp3$(,)
-    Dim za_Ksbh3$(), za_HzkmBmc3$(), za_BjSeleKeys3$()
+    Dim za_Ksbh3$()
 
     '科目改变时修改相应输出项目...
     Private Sub z_YbmcChange(oWj1dView As DataView, oCombYbmc As ComboBox, oComKskm As ComboBox, _

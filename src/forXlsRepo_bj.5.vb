@@ -1,5 +1,5 @@
-Imports dllLihe_cj
-Imports dllLihe_cj2
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj2
 Imports dllCommon_cj
 Imports SchoolAll.modFilesOu2
 

@@ -1,17 +1,17 @@
 Imports System.Data.SqlClient
 
-Imports dllLihe_cj.modPubTip
-Imports dllLihe_cj.modOperateFile
-Imports dllLihe_cj.cjStatForm
-Imports dllLihe_cj.modClass
+Imports dllEvrerel_cj.modPubTip
+Imports dllEvrerel_cj.modOperateFile
+Imports dllEvrerel_cj.cjStatForm
+Imports dllEvrerel_cj.modClass
 
-Imports dllLihe_cj2.cjDatum2
-Imports dllLihe_cj2.cjIniFile
-Imports dllLihe_cj2.cjTable
-Imports dllLihe_cj2.cjExcel
-Imports dllLihe_cj2.cjData
-Imports dllLihe_cj2.cjOffice
-Imports dllLihe_cj2.modOffice
+Imports dllEvrerel_cj2.cjDatum2
+Imports dllEvrerel_cj2.cjIniFile
+Imports dllEvrerel_cj2.cjTable
+Imports dllEvrerel_cj2.cjExcel
+Imports dllEvrerel_cj2.cjData
+Imports dllEvrerel_cj2.cjOffice
+Imports dllEvrerel_cj2.modOffice
 
 Imports dllCommon_cj.cjConstStr
 Imports dllCommon_cj.cjDatum
@@ -24,7 +24,7 @@ Imports SchoolAll.claCommBusi
 Imports System.Runtime.InteropServices.Marshal
 
 Partial Public Class forXlsRepo_bj
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
 
     '初始化设置Wj8表的相关信息
 
@@ -259,12 +259,12 @@ Partial Public Class forXlsRepo_bj
 
         ' The wait message covers only the statistics step and is hidden before the Excel
         ' export starts.
-        dllLihe_cj.modNoWaitMess.ShowMess("正在进行数据统计 ... ", zo_WaitMess)
+        dllEvrerel_cj.modNoWaitMess.ShowMess("正在进行数据统计 ... ", zo_WaitMess)
 
         Dim lo_Wj1View As DataView
         lo_Wj1View = z_GetWj1View2(oSxZdmc)
 
-        dllLihe_cj.modNoWaitMess.NoShow(zo_WaitMess)
+        dllEvrerel_cj.modNoWaitMess.NoShow(zo_WaitMess)
 
         Dim cTitle As String
         Dim nTitleRowNum As Integer = 0
@@ -584,12 +584,12 @@ Partial Public Class forXlsRepo_bj
         Dim oSxZdmc(,) As String
         oSxZdmc = z_GetSxZdmc3(za_Ksbh3)
 
-        dllLihe_cj.modNoWaitMess.ShowMess("正在进行数据统计 ... ", zo_WaitMess)
+        dllEvrerel_cj.modNoWaitMess.ShowMess("正在进行数据统计 ... ", zo_WaitMess)
 
         Dim lo_Wj1View As DataView
         lo_Wj1View = z_GetWj1View3(oSxZdmc)
 
-        dllLihe_cj.modNoWaitMess.NoShow(zo_WaitMess)
+        dllEvrerel_cj.modNoWaitMess.NoShow(zo_WaitMess)
 
         Dim cTitle As String
         Dim nTitleRowNum As Integer = 0

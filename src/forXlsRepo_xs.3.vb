@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports System.Data
 Partial Public Class forXlsRepo_xs
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
 
     Private Sub forXlsRepo_xs_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         System.Windows.Forms.Help.ShowHelp(Me, "SlwlHelp.chm", System.Windows.Forms.HelpNavigator.TopicId, "74")
@@ -131,7 +131,7 @@ Partial Public Class forXlsRepo_xs
 
     Private Sub z_GetIntPara()
         Dim aTempVal As String() = Nothing
-        aTempVal = CType(dllLihe_cj2.claPriPara.z_Get_XlsReport, String())
+        aTempVal = CType(dllEvrerel_cj2.claPriPara.z_Get_XlsReport, String())
         ' An array with fewer than three elements is ignored. A non-numeric first element gives 0.
         If aTempVal IsNot Nothing AndAlso aTempVal.Length >= 3 Then
             Me.zn_IntXxkbh = Val(aTempVal(0))
@@ -158,7 +158,7 @@ Partial Public Class forXlsRepo_xs
         Me.z_EnableSet(True)
         Me.labFlName.Text = oXmFlCMStrip.zc_wjfl
 
-        Me.zo_Wj8RowV = claDatumBusi.GetWj8RowV(dllLihe_cj2.modGloba2.shaWJ8_v, nXxkbh)
+        Me.zo_Wj8RowV = claDatumBusi.GetWj8RowV(dllEvrerel_cj2.modGloba2.shaWJ8_v, nXxkbh)
         Dim cBmc As String
         cBmc = modXxkCMStripAcce.FindBmc(1, "001,998,403,", nXxkbh)
         If cBmc Is Nothing OrElse cBmc = "" Then
@@ -191,7 +191,7 @@ Partial Public Class forXlsRepo_xs
         ' loads it in mode 2 instead of 1.
         If Me.za_NoFlFw(1) <> "" Then
             Dim aNoFlFw As String() = dllCommon_cj.namArrays.StriToArra(Me.za_NoFlFw(1), ",")
-            oFlCMStrip = modXxkCMStripCrea.CopyFlCMStrip(oFlCMStrip, Me.CjCombCMStrip1.Width, dllLihe_cj.claPubunit.cjFontSize, aNoFlFw)
+            oFlCMStrip = modXxkCMStripCrea.CopyFlCMStrip(oFlCMStrip, Me.CjCombCMStrip1.Width, dllEvrerel_cj.claPubunit.cjFontSize, aNoFlFw)
             nTemp = 2
         End If
 
@@ -347,10 +347,10 @@ Partial Public Class forXlsRepo_xs
 
         For Each oRowV As DataRowView In oWj1bView
             Dim cSxzd As String = oRowV.Item("sx_zd").Trim
-            Dim enuValueSx As dllLihe_cj.modSxAutoValue.enuAutoValueSx = dllLihe_cj.modSxAutoValue.GetEnuValue(cSxzd)
+            Dim enuValueSx As dllEvrerel_cj.modSxAutoValue.enuAutoValueSx = dllEvrerel_cj.modSxAutoValue.GetEnuValue(cSxzd)
             ' Only fields that are not auto-valued are kept: WJ1_C fields numbered up to 82, and
             ' every WJ1_I field.
-            If enuValueSx = dllLihe_cj.modSxAutoValue.enuAutoValueSx.No Then
+            If enuValueSx = dllEvrerel_cj.modSxAutoValue.enuAutoValueSx.No Then
                 Dim lCn As Boolean = False
                 If cSxzd.StartsWith("WJ1_C", StringComparison.CurrentCultureIgnoreCase) Then
                     ' For example, "WJ1_C12" gives 12 and is kept, while "WJ1_C83" is skipped. Val

@@ -4,7 +4,7 @@ Option Explicit On
 Imports System.Windows.Forms
 
 Partial Public Class forXlsRepo_xs
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
 
 #Region "键./字段"
 
@@ -198,7 +198,7 @@ Partial Public Class forXlsRepo_xs
 				Exit For
 			End If
 			oNewRow = oTable.NewRow()
-			dllLihe_cj.DataBase.RowDataCopy(oNewRow, oRowV_cur.Row, "")
+			dllEvrerel_cj.DataBase.RowDataCopy(oNewRow, oRowV_cur.Row, "")
 			oTable.Rows.Add(oNewRow)
 			If bCFlmc Then
 				oNewRow(conZdmc_Bjmc) = GetWjflName(zo_FlCMStrip, oRowV_cur("wjfl").Trim())
@@ -221,7 +221,7 @@ Partial Public Class forXlsRepo_xs
 							End If
 
 					End Select
-					dllLihe_cj.DataBase.RowDataCopy(oNewRow, oDataRow, cNoRepl)
+					dllEvrerel_cj.DataBase.RowDataCopy(oNewRow, oDataRow, cNoRepl)
 					If bYbm Then
 						' The change column is worked out again after the ranking copy, as first
 						' exam minus last (flag 1).
@@ -391,7 +391,7 @@ Partial Public Class forXlsRepo_xs
 		End If
 		' The "a." prefix qualifies the base filter for the first table, which is also the alias
 		' used in the count queries.
-		cSqlComm = dllLihe_cj.DatumDea_.GetWj1SqlComm_2(cWjfl1, cRegCode, "a.")
+		cSqlComm = dllEvrerel_cj.DatumDea_.GetWj1SqlComm_2(cWjfl1, cRegCode, "a.")
 
         cKsbh = ""
         For i = 0 To za_Ksbh3.Length - 1
@@ -508,7 +508,7 @@ Partial Public Class forXlsRepo_xs
             cRegCode = dllCommon_cj.namArrays.ArrToStr(aStr, False)
         End If
 
-        cSqlComm = dllLihe_cj.DatumDea_.GetWj1SqlComm_2(cWjfl1, cRegCode)
+        cSqlComm = dllEvrerel_cj.DatumDea_.GetWj1SqlComm_2(cWjfl1, cRegCode)
 
 		cKsbh = ""
 		For i = 0 To za_Ksbh3.Length - 1
@@ -554,13 +554,13 @@ Partial Public Class forXlsRepo_xs
         aSxZdmc = Me.z_GetSxZdmc3(zo_Wj1bView1, aColumnsNo, za_Ksbh3)
 		Dim cWjfl, cSheet As String
 		'显示等待信息窗口
-        dllLihe_cj.modNoWaitMess.ShowMess("正在进行数据统计 ... ", zo_WaitMess)
+        dllEvrerel_cj.modNoWaitMess.ShowMess("正在进行数据统计 ... ", zo_WaitMess)
         cWjfl = zc_Wjfl
 
         '统计表视图
 		Dim oView As System.Data.DataView
         oView = Me.z_GetWj1View3(cWjfl, aSxZdmc)
-        dllLihe_cj.modNoWaitMess.NoShow(zo_WaitMess)
+        dllEvrerel_cj.modNoWaitMess.NoShow(zo_WaitMess)
 
 		' The sheet name follows the same precedence as the ranking: grade, then class, then plain
 		' exam ranking.

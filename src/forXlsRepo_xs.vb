@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class forXlsRepo_xs
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
 
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -17,62 +17,62 @@ Partial Public Class forXlsRepo_xs
     'Windows 窗体设计器所必需的
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents CombYbmc2 As dllLihe_cj.cjComboBox
-    Friend WithEvents CjLabel18 As dllLihe_cj.cjLabel
-    Friend WithEvents CjPanel3 As dllLihe_cj.cjPanel
-    Friend WithEvents radBtRowMul2 As dllLihe_cj.cjRadioButton
-    Friend WithEvents radBtRowOne2 As dllLihe_cj.cjRadioButton
-    Friend WithEvents CjLabel3 As dllLihe_cj.cjLabel
-    Friend WithEvents CjPanel15 As dllLihe_cj.cjPanel
-    Friend WithEvents radBtRowMul3 As dllLihe_cj.cjRadioButton
-    Friend WithEvents radBtRowOne3 As dllLihe_cj.cjRadioButton
-    Friend WithEvents CjLabel19 As dllLihe_cj.cjLabel
+    Friend WithEvents CombYbmc2 As dllEvrerel_cj.cjComboBox
+    Friend WithEvents CjLabel18 As dllEvrerel_cj.cjLabel
+    Friend WithEvents CjPanel3 As dllEvrerel_cj.cjPanel
+    Friend WithEvents radBtRowMul2 As dllEvrerel_cj.cjRadioButton
+    Friend WithEvents radBtRowOne2 As dllEvrerel_cj.cjRadioButton
+    Friend WithEvents CjLabel3 As dllEvrerel_cj.cjLabel
+    Friend WithEvents CjPanel15 As dllEvrerel_cj.cjPanel
+    Friend WithEvents radBtRowMul3 As dllEvrerel_cj.cjRadioButton
+    Friend WithEvents radBtRowOne3 As dllEvrerel_cj.cjRadioButton
+    Friend WithEvents CjLabel19 As dllEvrerel_cj.cjLabel
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents CjPanel4 As dllLihe_cj.cjPanel
-    Friend WithEvents butYbEdit3 As dllLihe_cj.cjButton
-    Friend WithEvents CombYbmc3 As dllLihe_cj.cjComboBox
-    Friend WithEvents CjLabel4 As dllLihe_cj.cjLabel
-    Friend WithEvents CjPanel5 As dllLihe_cj.cjPanel
-    Friend WithEvents butTjSele2 As dllLihe_cj.cjButton
-    Friend WithEvents texTjSele2 As dllLihe_cj.cjTextBox
-    Friend WithEvents CjLabel9 As dllLihe_cj.cjLabel
-    Friend WithEvents CjPanel16 As dllLihe_cj.cjPanel
-    Friend WithEvents butTjSele3 As dllLihe_cj.cjButton
-    Friend WithEvents texTjSele3 As dllLihe_cj.cjTextBox
-    Friend WithEvents CjLabel20 As dllLihe_cj.cjLabel
-    Friend WithEvents CjLabel21 As dllLihe_cj.cjLabel
-    Friend WithEvents comXssl As dllLihe_cj.cjComboBox
-    Friend WithEvents panXssl As dllLihe_cj.cjPanel
-    Friend WithEvents comXspx As dllLihe_cj.cjComboBox
-    Friend WithEvents CjLabel22 As dllLihe_cj.cjLabel
+    Friend WithEvents CjPanel4 As dllEvrerel_cj.cjPanel
+    Friend WithEvents butYbEdit3 As dllEvrerel_cj.cjButton
+    Friend WithEvents CombYbmc3 As dllEvrerel_cj.cjComboBox
+    Friend WithEvents CjLabel4 As dllEvrerel_cj.cjLabel
+    Friend WithEvents CjPanel5 As dllEvrerel_cj.cjPanel
+    Friend WithEvents butTjSele2 As dllEvrerel_cj.cjButton
+    Friend WithEvents texTjSele2 As dllEvrerel_cj.cjTextBox
+    Friend WithEvents CjLabel9 As dllEvrerel_cj.cjLabel
+    Friend WithEvents CjPanel16 As dllEvrerel_cj.cjPanel
+    Friend WithEvents butTjSele3 As dllEvrerel_cj.cjButton
+    Friend WithEvents texTjSele3 As dllEvrerel_cj.cjTextBox
+    Friend WithEvents CjLabel20 As dllEvrerel_cj.cjLabel
+    Friend WithEvents CjLabel21 As dllEvrerel_cj.cjLabel
+    Friend WithEvents comXssl As dllEvrerel_cj.cjComboBox
+    Friend WithEvents panXssl As dllEvrerel_cj.cjPanel
+    Friend WithEvents comXspx As dllEvrerel_cj.cjComboBox
+    Friend WithEvents CjLabel22 As dllEvrerel_cj.cjLabel
     Friend WithEvents numXssl As System.Windows.Forms.NumericUpDown
-    Friend WithEvents CjLabel23 As dllLihe_cj.cjLabel
-    Friend WithEvents CjPanel17 As dllLihe_cj.cjPanel
-    Friend WithEvents butKmSele2 As dllLihe_cj.cjButton
-    Friend WithEvents texKmSele2 As dllLihe_cj.cjTextBox
-    Friend WithEvents comHzSele1 As dllLihe_cj.cjComboBox
-    Friend WithEvents CjLabel13 As dllLihe_cj.cjLabel
-    Friend WithEvents butBjfw As dllLihe_cj.cjButton
+    Friend WithEvents CjLabel23 As dllEvrerel_cj.cjLabel
+    Friend WithEvents CjPanel17 As dllEvrerel_cj.cjPanel
+    Friend WithEvents butKmSele2 As dllEvrerel_cj.cjButton
+    Friend WithEvents texKmSele2 As dllEvrerel_cj.cjTextBox
+    Friend WithEvents comHzSele1 As dllEvrerel_cj.cjComboBox
+    Friend WithEvents CjLabel13 As dllEvrerel_cj.cjLabel
+    Friend WithEvents butBjfw As dllEvrerel_cj.cjButton
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents panN1_1 As System.Windows.Forms.Panel
-    Friend WithEvents numN1_1 As dllLihe_cj.cjNumeric
-    Friend WithEvents CjLabel16 As dllLihe_cj.cjLabel
+    Friend WithEvents numN1_1 As dllEvrerel_cj.cjNumeric
+    Friend WithEvents CjLabel16 As dllEvrerel_cj.cjLabel
     Friend WithEvents panN2_1 As System.Windows.Forms.Panel
-    Friend WithEvents numN2_1 As dllLihe_cj.cjNumeric
-    Friend WithEvents CjLabel24 As dllLihe_cj.cjLabel
+    Friend WithEvents numN2_1 As dllEvrerel_cj.cjNumeric
+    Friend WithEvents CjLabel24 As dllEvrerel_cj.cjLabel
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents panN2_2 As System.Windows.Forms.Panel
-    Friend WithEvents numN2_2 As dllLihe_cj.cjNumeric
-    Friend WithEvents CjLabel25 As dllLihe_cj.cjLabel
+    Friend WithEvents numN2_2 As dllEvrerel_cj.cjNumeric
+    Friend WithEvents CjLabel25 As dllEvrerel_cj.cjLabel
     Friend WithEvents panN1_2 As System.Windows.Forms.Panel
-    Friend WithEvents numN1_2 As dllLihe_cj.cjNumeric
-    Friend WithEvents CjLabel26 As dllLihe_cj.cjLabel
+    Friend WithEvents numN1_2 As dllEvrerel_cj.cjNumeric
+    Friend WithEvents CjLabel26 As dllEvrerel_cj.cjLabel
     Friend WithEvents panN3_2 As System.Windows.Forms.Panel
-    Friend WithEvents numN3_2 As dllLihe_cj.cjNumeric
-    Friend WithEvents CjLabel27 As dllLihe_cj.cjLabel
+    Friend WithEvents numN3_2 As dllEvrerel_cj.cjNumeric
+    Friend WithEvents CjLabel27 As dllEvrerel_cj.cjLabel
     Friend WithEvents panN3_1 As System.Windows.Forms.Panel
-    Friend WithEvents numN3_1 As dllLihe_cj.cjNumeric
-    Friend WithEvents CjLabel28 As dllLihe_cj.cjLabel
+    Friend WithEvents numN3_1 As dllEvrerel_cj.cjNumeric
+    Friend WithEvents CjLabel28 As dllEvrerel_cj.cjLabel
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
     Friend WithEvents Panel3 As System.Windows.Forms.Panel
@@ -82,7 +82,7 @@ Partial Public Class forXlsRepo_xs
     ''' Read once per form instance when the form is constructed. A later change to shaDataConllPath
     ''' does not reach this path.
     ''' </summary>
-    Private zc_YbTmpPath0 As String = dllLihe_cj.modGlobal.shaDataConllPath & "\Temp\ExcelMod"
+    Private zc_YbTmpPath0 As String = dllEvrerel_cj.modGlobal.shaDataConllPath & "\Temp\ExcelMod"
 
     Private zo_Wj8RowV As DataRowView
     Private zn_IntXxkbh As Integer = 0

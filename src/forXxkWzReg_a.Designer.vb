@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class forXxkWzReg_a
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
 
     'Form 重写 Dispose，以清理组件列表。
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -21,46 +21,46 @@ Partial Class forXxkWzReg_a
     Private Sub InitializeComponent()
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer
         Me.labTkmc = New System.Windows.Forms.Label
-        Me.CjTabCtrl1 = New dllLihe_cj.cjTabCtrl
+        Me.CjTabCtrl1 = New dllEvrerel_cj.cjTabCtrl
         Me.TabPage1 = New System.Windows.Forms.TabPage
         Me.Label6 = New System.Windows.Forms.Label
         Me.Label5 = New System.Windows.Forms.Label
-        Me.panMmRepe = New dllLihe_cj.cjPanel
+        Me.panMmRepe = New dllEvrerel_cj.cjPanel
         Me.Label4 = New System.Windows.Forms.Label
-        Me.texMmRepe = New dllLihe_cj.cjTextBox
-        Me.CjLabel7 = New dllLihe_cj.cjLabel
-        Me.panState = New dllLihe_cj.cjPanel
-        Me.texCity = New dllLihe_cj.cjTextBox
-        Me.CjLabel2 = New dllLihe_cj.cjLabel
-        Me.panProf = New dllLihe_cj.cjPanel
-        Me.comKm = New dllLihe_cj.cjComboBox
-        Me.labKm = New dllLihe_cj.cjLabel
-        Me.comNj = New dllLihe_cj.cjComboBox
-        Me.CjLabel3 = New dllLihe_cj.cjLabel
-        Me.comProf = New dllLihe_cj.cjComboBox
-        Me.CjLabel12 = New dllLihe_cj.cjLabel
+        Me.texMmRepe = New dllEvrerel_cj.cjTextBox
+        Me.CjLabel7 = New dllEvrerel_cj.cjLabel
+        Me.panState = New dllEvrerel_cj.cjPanel
+        Me.texCity = New dllEvrerel_cj.cjTextBox
+        Me.CjLabel2 = New dllEvrerel_cj.cjLabel
+        Me.panProf = New dllEvrerel_cj.cjPanel
+        Me.comKm = New dllEvrerel_cj.cjComboBox
+        Me.labKm = New dllEvrerel_cj.cjLabel
+        Me.comNj = New dllEvrerel_cj.cjComboBox
+        Me.CjLabel3 = New dllEvrerel_cj.cjLabel
+        Me.comProf = New dllEvrerel_cj.cjComboBox
+        Me.CjLabel12 = New dllEvrerel_cj.cjLabel
         Me.Label3 = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
-        Me.texEmail = New dllLihe_cj.cjTextBox
-        Me.CjLabel6 = New dllLihe_cj.cjLabel
-        Me.texPhone = New dllLihe_cj.cjTextBox
-        Me.CjLabel5 = New dllLihe_cj.cjLabel
-        Me.texMyName = New dllLihe_cj.cjTextBox
-        Me.CjLabel4 = New dllLihe_cj.cjLabel
-        Me.comState = New dllLihe_cj.cjComboBox
-        Me.CjLabel1 = New dllLihe_cj.cjLabel
+        Me.texEmail = New dllEvrerel_cj.cjTextBox
+        Me.CjLabel6 = New dllEvrerel_cj.cjLabel
+        Me.texPhone = New dllEvrerel_cj.cjTextBox
+        Me.CjLabel5 = New dllEvrerel_cj.cjLabel
+        Me.texMyName = New dllEvrerel_cj.cjTextBox
+        Me.CjLabel4 = New dllEvrerel_cj.cjLabel
+        Me.comState = New dllEvrerel_cj.cjComboBox
+        Me.CjLabel1 = New dllEvrerel_cj.cjLabel
         Me.Label8 = New System.Windows.Forms.Label
-        Me.texMima = New dllLihe_cj.cjTextBox
-        Me.CjLabel10 = New dllLihe_cj.cjLabel
+        Me.texMima = New dllEvrerel_cj.cjTextBox
+        Me.CjLabel10 = New dllEvrerel_cj.cjLabel
         Me.Label7 = New System.Windows.Forms.Label
-        Me.texRegiMc = New dllLihe_cj.cjTextBox
-        Me.CjLabel9 = New dllLihe_cj.cjLabel
+        Me.texRegiMc = New dllEvrerel_cj.cjTextBox
+        Me.CjLabel9 = New dllEvrerel_cj.cjLabel
         Me.TabPage2 = New System.Windows.Forms.TabPage
         Me.SplitContainer2 = New System.Windows.Forms.SplitContainer
-        Me.comXxkFl = New dllLihe_cj.cjComboBox
-        Me.CjLabel11 = New dllLihe_cj.cjLabel
-        Me.CjLabel8 = New dllLihe_cj.cjLabel
+        Me.comXxkFl = New dllEvrerel_cj.cjComboBox
+        Me.CjLabel11 = New dllEvrerel_cj.cjLabel
+        Me.CjLabel8 = New dllEvrerel_cj.cjLabel
         Me.DataGridView1 = New System.Windows.Forms.DataGridView
         Me.Tmp_Check = New System.Windows.Forms.DataGridViewCheckBoxColumn
         Me.Xxkmc = New System.Windows.Forms.DataGridViewTextBoxColumn
@@ -654,49 +654,49 @@ Partial Class forXxkWzReg_a
     End Sub
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
     Friend WithEvents labTkmc As System.Windows.Forms.Label
-    Friend WithEvents CjTabCtrl1 As dllLihe_cj.cjTabCtrl
+    Friend WithEvents CjTabCtrl1 As dllEvrerel_cj.cjTabCtrl
     Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
     Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents panMmRepe As dllLihe_cj.cjPanel
+    Friend WithEvents panMmRepe As dllEvrerel_cj.cjPanel
     Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents texMmRepe As dllLihe_cj.cjTextBox
-    Friend WithEvents CjLabel7 As dllLihe_cj.cjLabel
-    Friend WithEvents panState As dllLihe_cj.cjPanel
-    Friend WithEvents texCity As dllLihe_cj.cjTextBox
-    Friend WithEvents CjLabel2 As dllLihe_cj.cjLabel
-    Friend WithEvents panProf As dllLihe_cj.cjPanel
-    Friend WithEvents comKm As dllLihe_cj.cjComboBox
-    Friend WithEvents labKm As dllLihe_cj.cjLabel
-    Friend WithEvents comNj As dllLihe_cj.cjComboBox
-    Friend WithEvents CjLabel3 As dllLihe_cj.cjLabel
-    Friend WithEvents comProf As dllLihe_cj.cjComboBox
-    Friend WithEvents CjLabel12 As dllLihe_cj.cjLabel
+    Friend WithEvents texMmRepe As dllEvrerel_cj.cjTextBox
+    Friend WithEvents CjLabel7 As dllEvrerel_cj.cjLabel
+    Friend WithEvents panState As dllEvrerel_cj.cjPanel
+    Friend WithEvents texCity As dllEvrerel_cj.cjTextBox
+    Friend WithEvents CjLabel2 As dllEvrerel_cj.cjLabel
+    Friend WithEvents panProf As dllEvrerel_cj.cjPanel
+    Friend WithEvents comKm As dllEvrerel_cj.cjComboBox
+    Friend WithEvents labKm As dllEvrerel_cj.cjLabel
+    Friend WithEvents comNj As dllEvrerel_cj.cjComboBox
+    Friend WithEvents CjLabel3 As dllEvrerel_cj.cjLabel
+    Friend WithEvents comProf As dllEvrerel_cj.cjComboBox
+    Friend WithEvents CjLabel12 As dllEvrerel_cj.cjLabel
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents texEmail As dllLihe_cj.cjTextBox
-    Friend WithEvents CjLabel6 As dllLihe_cj.cjLabel
-    Friend WithEvents texPhone As dllLihe_cj.cjTextBox
-    Friend WithEvents CjLabel5 As dllLihe_cj.cjLabel
-    Friend WithEvents texMyName As dllLihe_cj.cjTextBox
-    Friend WithEvents CjLabel4 As dllLihe_cj.cjLabel
-    Friend WithEvents comState As dllLihe_cj.cjComboBox
-    Friend WithEvents CjLabel1 As dllLihe_cj.cjLabel
+    Friend WithEvents texEmail As dllEvrerel_cj.cjTextBox
+    Friend WithEvents CjLabel6 As dllEvrerel_cj.cjLabel
+    Friend WithEvents texPhone As dllEvrerel_cj.cjTextBox
+    Friend WithEvents CjLabel5 As dllEvrerel_cj.cjLabel
+    Friend WithEvents texMyName As dllEvrerel_cj.cjTextBox
+    Friend WithEvents CjLabel4 As dllEvrerel_cj.cjLabel
+    Friend WithEvents comState As dllEvrerel_cj.cjComboBox
+    Friend WithEvents CjLabel1 As dllEvrerel_cj.cjLabel
     Friend WithEvents Label8 As System.Windows.Forms.Label
-    Friend WithEvents texMima As dllLihe_cj.cjTextBox
-    Friend WithEvents CjLabel10 As dllLihe_cj.cjLabel
+    Friend WithEvents texMima As dllEvrerel_cj.cjTextBox
+    Friend WithEvents CjLabel10 As dllEvrerel_cj.cjLabel
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents texRegiMc As dllLihe_cj.cjTextBox
-    Friend WithEvents CjLabel9 As dllLihe_cj.cjLabel
+    Friend WithEvents texRegiMc As dllEvrerel_cj.cjTextBox
+    Friend WithEvents CjLabel9 As dllEvrerel_cj.cjLabel
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
     Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
-    Friend WithEvents CjLabel8 As dllLihe_cj.cjLabel
+    Friend WithEvents CjLabel8 As dllEvrerel_cj.cjLabel
     Friend WithEvents Tmp_Check As System.Windows.Forms.DataGridViewCheckBoxColumn
     Friend WithEvents Xxkmc As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents Xxklj As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents ConnState_n As System.Windows.Forms.DataGridViewComboBoxColumn
-    Friend WithEvents comXxkFl As dllLihe_cj.cjComboBox
-    Friend WithEvents CjLabel11 As dllLihe_cj.cjLabel
+    Friend WithEvents comXxkFl As dllEvrerel_cj.cjComboBox
+    Friend WithEvents CjLabel11 As dllEvrerel_cj.cjLabel
     Friend WithEvents Label6 As System.Windows.Forms.Label
 End Class

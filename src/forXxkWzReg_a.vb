@@ -2,12 +2,12 @@ Imports System.Text.RegularExpressions
 Imports System.Xml
 
 Imports dllCommon_cj
-Imports dllLihe_cj
-Imports dllLihe_cj2
-Imports dllLihe_cj.Enums
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj2
+Imports dllEvrerel_cj.Enums
 
 Public Class forXxkWzReg_a
-    Inherits dllLihe_cj2.for_Mod1
+    Inherits dllEvrerel_cj2.for_Mod1
 
     Private Const conNextStep As String = "下一步"
     Private Const conXxkXmlFile As String = "XxkLists.txt"
@@ -493,7 +493,7 @@ Public Class forXxkWzReg_a
         oNewRow("AccessMm") = texMima.Text.Trim
         oNewRow("ConnState_n") = 1
         oNewRow("PageRecNu_n") = 100
-        Dim enSjkType As SjkTYpe = modLiheJudge.GetSjkType(cXxklj)
+        Dim enSjkType As SjkTYpe = modEvrerelJudge.GetSjkType(cXxklj)
         If oNewRow("DaType_n") <> enSjkType Then
             oNewRow("DaType_n") = enSjkType
         End If

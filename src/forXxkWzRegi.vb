@@ -3,7 +3,7 @@ Imports dllEvrerel_cj.modGlobal
 Imports dllEvrerel_cj.claPubunit
 Imports dllEvrerel_cj2.claPriPara
 Imports dllEvrerel_cj.Enums
-Imports modXxkWzRegi
+Imports SchoolAll.modXxkWzRegi
 Imports dllEvrerel_cj.modNoWaitMess
 
 Public Class forXxkWzRegi

@@ -1,6 +1,6 @@
 Imports System.Data
 Imports System.Windows.Forms
-Imports dllLihe_cj
+Imports dllEvrerel_cj
 Imports dllCommon_cj
 
 
@@ -296,7 +296,7 @@ Public Class modRepeatCheck_ti
         nSum = 0
 
         For Each oRow In oWj1cTable1.Rows
-            cSql = dllLihe_cj2.modRepeatCheck.z_GetRepeaTiSQL_sy(cBmc, oRow("rqsj_1c").ToString.Trim, CStr(oRow("wbnr_sy")))
+            cSql = dllEvrerel_cj2.modRepeatCheck.z_GetRepeaTiSQL_sy(cBmc, oRow("rqsj_1c").ToString.Trim, CStr(oRow("wbnr_sy")))
             If cSql IsNot Nothing Then
                 ' A Nothing or "" statement means no check for this row, and the row is left out.
                 ' aSqlComm1 and aSqlRqsj1 stay the same length and line up by index, which

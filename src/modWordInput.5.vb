@@ -2,14 +2,14 @@ Option Strict Off
 Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
-Imports dllLihe_cj
+Imports dllEvrerel_cj
 Imports System.Runtime.InteropServices
-Imports dllLihe_cj2.claExtractTex
+Imports dllEvrerel_cj2.claExtractTex
 Imports dllCommon_cj
-Imports dllLihe_cj.modBase
+Imports dllEvrerel_cj.modBase
 
-Partial Public Module modWordInput
-    Private Function z_FindIdInde_zdy(ByVal cLine As String, ByVal cIdFgf As String, ByVal nFlag As Integer) As Integer
+Partial Public Class modWordInput
+    Private Shared Function z_FindIdInde_zdy(ByVal cLine As String, ByVal cIdFgf As String, ByVal nFlag As Integer) As Integer
         Dim i_id_p As Integer, iRe As Integer
         iRe = -1
         If cIdFgf = "" Then
@@ -41,7 +41,7 @@ Partial Public Module modWordInput
         End If
         Return iRe
     End Function
-    Private Function z_FindXhIndex_any(ByVal cLine As String, ByRef cXhNum As String, ByVal nFlag As Integer) As Integer
+    Private Shared Function z_FindXhIndex_any(ByVal cLine As String, ByRef cXhNum As String, ByVal nFlag As Integer) As Integer
         Dim l, r As Integer
         Dim i_id, iIndTra, iRe As Integer
         Dim cTra, cLeftChar As String
@@ -86,7 +86,7 @@ Partial Public Module modWordInput
         Return iRe
 
     End Function
-    Private Function z_IsNum(ByVal cStri As String, ByVal nStart As Integer) As Boolean
+    Private Shared Function z_IsNum(ByVal cStri As String, ByVal nStart As Integer) As Boolean
         Dim cOneChar As Char, iInd As Integer
         Dim cOtherNumChar As String
         Dim lRe As Boolean
@@ -120,7 +120,7 @@ Partial Public Module modWordInput
         Return lRe
 
     End Function
-    Private Function z_GetDaParaNum(ByVal oDocument_test As Object, ByVal nDaParaStart As Integer, ByVal nDocParaCount As Integer, ByVal cDaXh As String, ByRef cDaZy As String) As Integer
+    Private Shared Function z_GetDaParaNum(ByVal oDocument_test As Object, ByVal nDaParaStart As Integer, ByVal nDocParaCount As Integer, ByVal cDaXh As String, ByRef cDaZy As String) As Integer
         Dim i, iReInde, iRe As Integer
         Dim cLine, cIdField As String
         Dim lIsJpgLine As Boolean
@@ -163,7 +163,7 @@ Partial Public Module modWordInput
 
     End Function
 
-    Private Function z_FindDaOk(ByVal cDaText_all As Object, ByVal aDaId1 As Object) As Boolean
+    Private Shared Function z_FindDaOk(ByVal cDaText_all As Object, ByVal aDaId1 As Object) As Boolean
         Dim cReader As IO.StringReader
         Dim cLine As String
         Dim j As Integer
@@ -197,7 +197,7 @@ Partial Public Module modWordInput
     End Function
 
 
-    Private Function z_GetDaTex_All(ByVal oDocument_test As Object, ByVal cDaFgf As String) As String
+    Private Shared Function z_GetDaTex_All(ByVal oDocument_test As Object, ByVal cDaFgf As String) As String
         Dim cClipText As Object, cReader As IO.StringReader, cLine As String
         Dim lIsRead As Boolean
 
@@ -231,7 +231,7 @@ Partial Public Module modWordInput
         cReader.Close()
     End Function
 
-    Private Function z_GetXh(ByVal cStr_ltrim As String, ByRef nIndex_end As Integer) As String
+    Private Shared Function z_GetXh(ByVal cStr_ltrim As String, ByRef nIndex_end As Integer) As String
         Dim cOneChar As Char, cRe As String
         Dim i, iInd As Integer
         Dim l As Integer
@@ -341,7 +341,7 @@ Partial Public Module modWordInput
 
     End Function
 
-    Private Sub z_ModiTi(ByVal oDocument_ti As Object, ByVal nDelStart As Integer, ByRef nFs As Integer)
+    Private Shared Sub z_ModiTi(ByVal oDocument_ti As Object, ByVal nDelStart As Integer, ByRef nFs As Integer)
         oDocument_ti.Activate()
 
         oDocument_ti.Application.Selection.Start = 0
@@ -361,7 +361,7 @@ Partial Public Module modWordInput
         End If
 
     End Sub
-    Private Sub z_SetDocFormat(ByVal oDocument As Object, ByVal nFlag As Integer)
+    Private Shared Sub z_SetDocFormat(ByVal oDocument As Object, ByVal nFlag As Integer)
 
         Dim temp As Object
 
@@ -435,7 +435,7 @@ Partial Public Module modWordInput
         oDocument.Application.Selection.End = 0
 
     End Sub
-    Private Function z_SavTiOrDa(ByVal oDocument1 As Object, ByVal cDocFile As String) As String
+    Private Shared Function z_SavTiOrDa(ByVal oDocument1 As Object, ByVal cDocFile As String) As String
         Dim c_all_text As String
 
         z_SavTiOrDa = ""
@@ -470,4 +470,4 @@ Partial Public Module modWordInput
 
     End Function
 
-End Module
+End Class

@@ -1,0 +1,3 @@
+'数组工具
+Public Module namArrays
+End Module

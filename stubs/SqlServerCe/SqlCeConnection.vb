@@ -1,0 +1,4 @@
+Namespace System.Data.SqlServerCe
+    Public Class SqlCeConnection
+    End Class
+End Namespace
