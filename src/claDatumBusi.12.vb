@@ -741,8 +741,8 @@ Partial Public Class claDatumBusi
         Dim xxklj As struXxkLj = SplitXxkLj(oWj8RowV)
         Dim cAccessMm1 As String = z_GetXxkMM(oWj8RowV)
         Dim cConnPara_jh As String = XxkConnPara_jh(oWj8RowV)
-        Dim oDtBusiness As DatumBusin.DatumBusin
-        oDtBusiness = New DatumBusin.DatumBusin(xxklj.cUrlDatumFile)
+        Dim oDtBusiness As dllEvrerel_cj.DatumBusin.DatumBusin
+        oDtBusiness = New dllEvrerel_cj.DatumBusin.DatumBusin(xxklj.cUrlDatumFile)
 
         enQxlb03 = oDtBusiness.DatumDealOper(cAccessMm1, cConnPara_jh, cBmc _
                                         , DatumOperDetail.CheckQx)
@@ -762,8 +762,8 @@ Partial Public Class claDatumBusi
         Dim xxklj As struXxkLj = SplitXxkLj(oWj8RowV)
         Dim cAccessMm1 As String = z_GetXxkMM(oWj8RowV)
         Dim cConnPara_jh As String = XxkConnPara_jh(oWj8RowV)
-        Dim oDtBusiness As DatumBusin.DatumBusin
-        oDtBusiness = New DatumBusin.DatumBusin(xxklj.cUrlDatumFile)
+        Dim oDtBusiness As dllEvrerel_cj.DatumBusin.DatumBusin
+        oDtBusiness = New dllEvrerel_cj.DatumBusin.DatumBusin(xxklj.cUrlDatumFile)
 
         enQxlb03 = oDtBusiness.DatumDealOper(cAccessMm1, cConnPara_jh, "" _
                                         , DatumOperDetail.Allow_xxkAccess)
@@ -783,8 +783,8 @@ Partial Public Class claDatumBusi
         Dim xxklj As struXxkLj = SplitXxkLj(oWj8RowV)
         Dim cAccessMm1 As String = z_GetXxkMM(oWj8RowV)
         Dim cConnPara_jh As String = XxkConnPara_jh(oWj8RowV)
-        Dim oDtBusiness As DatumBusin.DatumBusin
-        oDtBusiness = New DatumBusin.DatumBusin(xxklj.cUrlDatumFile)
+        Dim oDtBusiness As dllEvrerel_cj.DatumBusin.DatumBusin
+        oDtBusiness = New dllEvrerel_cj.DatumBusin.DatumBusin(xxklj.cUrlDatumFile)
 
         cGroupId = oDtBusiness.DatumDealOper(cAccessMm1, cConnPara_jh, "" _
                                         , DatumOperDetail.Get_wj7_GroupId)
@@ -808,8 +808,8 @@ Partial Public Class claDatumBusi
         Dim cAccessMm1 As String = z_GetXxkMM(oWj8RowV)
         Dim xxklj As struXxkLj = SplitXxkLj(oWj8RowV)
         Dim cConnPara_jh As String = XxkConnPara_jh(oWj8RowV)
-        Dim oDtBusiness As DatumBusin.DatumBusin
-        oDtBusiness = New DatumBusin.DatumBusin(xxklj.cUrlDatumFile)
+        Dim oDtBusiness As dllEvrerel_cj.DatumBusin.DatumBusin
+        oDtBusiness = New dllEvrerel_cj.DatumBusin.DatumBusin(xxklj.cUrlDatumFile)
 
         Dim cBmc_Sbm As String
         ' The table code and field list travel together as one argument, joined by "~,~".

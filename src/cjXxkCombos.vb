@@ -1,0 +1,164 @@
+'本程序的组合控件：信息库、数据表(项目)、文件类别的选择
+Imports SchoolAll.modXxkCMStripCrea
+
+''' <summary>cjXxkFlCombo 选择改变时的委托</summary>
+Public Delegate Sub cjXmFlCombo_Deleg(ByVal nXxkbh As Integer, ByVal cBmc As String, ByVal cWjfl As String, ByVal nFlag As Integer)
+''' <summary>cjXxkCombo 选择改变时的委托</summary>
+Public Delegate Sub cjXxkCombo_Deleg(ByVal nXxkbh As Integer)
+''' <summary>cjXxkXmCombo 选择改变时的委托</summary>
+Public Delegate Sub cjXxkXmCombo_Deleg(ByVal nXxkbh As Integer, ByVal cBmc As String)
+''' <summary>cjCombCMStrip 选中菜单项时的委托</summary>
+Public Delegate Sub cjCombCMStrip_Deleg(ByVal cText As String, ByVal cName As String)
+
+''' <summary>信息库＋数据表＋文件类别 三级选择</summary>
+Public Class cjXxkFlCombo
+    Inherits UserControl
+    Public WithEvents CjComboBox1 As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Dock = DockStyle.Left, .Width = 300}
+    Public WithEvents CjComboBox2 As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Dock = DockStyle.Fill}
+    Public DelegDeliver As cjXmFlCombo_Deleg
+    Private zn_Xxkbh As Integer = -1, zc_Bmc As String = "", zc_Wjfl As String = ""
+
+    Public Sub New()
+        Me.Controls.Add(CjComboBox2)
+        Me.Controls.Add(CjComboBox1)
+    End Sub
+
+    Public Property Xxk_Fl_CMStrip As claXxkCMStrip
+    Public Property XmFl_CMStrip As claXmFlCMStrip
+    Public Property WjFl_CMStrip As claFlCMStrip
+
+    Public ReadOnly Property Xxkbh As Integer
+        Get
+            Return zn_Xxkbh
+        End Get
+    End Property
+    Public Property Bmc As String
+        Get
+            Return zc_Bmc
+        End Get
+        Set(ByVal value As String)
+            zc_Bmc = value
+        End Set
+    End Property
+    Public Property Wjfl As String
+        Get
+            Return zc_Wjfl
+        End Get
+        Set(ByVal value As String)
+            zc_Wjfl = value
+        End Set
+    End Property
+
+    ''' <summary>类别在 CjComboBox2 中显示的文字</summary>
+    Public Function z_Combo2Text(ByVal cFlmc As String, ByVal cWjfl As String) As String
+        Return cFlmc.Trim & "(" & cWjfl.Trim & ")"
+    End Function
+
+    ''' <summary>载入：信息库、数据表、类别；nFlag 为选择方式</summary>
+    Public Sub z_Load2(ByRef nXxkbh As Integer, ByRef cBmc As String, ByRef cWjfl As String, ByVal nFlag As Integer)
+        Throw New NotImplementedException()
+    End Sub
+
+    ''' <summary>使用途在 aPurpose 之外的信息库不可选</summary>
+    Public Sub z_DisEnableSet(ByVal aPurpose As Integer())
+        Throw New NotImplementedException()
+    End Sub
+End Class
+
+''' <summary>信息库选择</summary>
+Public Class cjXxkCombo
+    Inherits UserControl
+    Public WithEvents CjComboBox1 As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Dock = DockStyle.Fill}
+    Public DelegDeliver As cjXxkCombo_Deleg
+    Private za_Xxkbh As New List(Of Integer)
+    Private zl_Loading As Boolean
+
+    Public Sub New()
+        Me.Controls.Add(CjComboBox1)
+    End Sub
+
+    ''' <summary>列出全部信息库，选中 nXxkbh</summary>
+    Public Sub z_Load(ByVal nXxkbh As Integer)
+        zl_Loading = True
+        CjComboBox1.Items.Clear()
+        za_Xxkbh.Clear()
+        For Each oRowV As DataRowView In shaWJ8_v
+            za_Xxkbh.Add(CInt(oRowV("xxkbh")))
+            CjComboBox1.Items.Add(oRowV("xxkmc").ToString.Trim)
+        Next
+        CjComboBox1.SelectedIndex = za_Xxkbh.IndexOf(nXxkbh)
+        zl_Loading = False
+    End Sub
+
+    ''' <summary>去掉用途不在 aPurpose 中的信息库；返回选中的信息库编号，无可用时返回 -1</summary>
+    Public Function z_DisEnableSet(ByVal aPurpose As Integer()) As Integer
+        Dim nSele As Integer = -1
+        If CjComboBox1.SelectedIndex >= 0 Then nSele = za_Xxkbh(CjComboBox1.SelectedIndex)
+        zl_Loading = True
+        For i As Integer = za_Xxkbh.Count - 1 To 0 Step -1
+            If Array.IndexOf(aPurpose, CInt(modXxkCMStripAcce.GetXxPurpose(za_Xxkbh(i)))) < 0 Then
+                za_Xxkbh.RemoveAt(i)
+                CjComboBox1.Items.RemoveAt(i)
+            End If
+        Next
+        CjComboBox1.SelectedIndex = za_Xxkbh.IndexOf(nSele)
+        zl_Loading = False
+        If CjComboBox1.SelectedIndex < 0 Then
+            If za_Xxkbh.Count = 0 Then Return -1
+            CjComboBox1.SelectedIndex = 0      '原选中的不可用时，改选第一个，并通知
+        End If
+        Return za_Xxkbh(CjComboBox1.SelectedIndex)
+    End Function
+
+    Private Sub CjComboBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CjComboBox1.SelectedIndexChanged
+        If zl_Loading OrElse CjComboBox1.SelectedIndex < 0 Then Exit Sub
+        If DelegDeliver IsNot Nothing Then DelegDeliver(za_Xxkbh(CjComboBox1.SelectedIndex))
+    End Sub
+End Class
+
+''' <summary>信息库＋数据表选择</summary>
+Public Class cjXxkXmCombo
+    Inherits UserControl
+    Public WithEvents CjComboBox1 As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Dock = DockStyle.Fill}
+    Public DelegDeliver As cjXxkXmCombo_Deleg
+    Public Property XmFl_CMStrip As claXmFlCMStrip
+
+    Public Sub New()
+        Me.Controls.Add(CjComboBox1)
+    End Sub
+
+    ''' <summary>载入信息库 nXxkbh 的数据表，选中 cBmc；nFlag 为提取方式，cNoBmc 为不列出的表编码（逗号结尾）</summary>
+    Public Sub z_Load2(ByVal nXxkbh As Integer, ByVal cBmc As String, ByVal nFlag As Integer, ByVal cNoBmc As String)
+        Throw New NotImplementedException()
+    End Sub
+
+    ''' <summary>使用途在 aPurpose 之外的信息库不可选；返回选中的信息库编号，无可用时返回 -1</summary>
+    Public Function z_DisEnableSet(ByVal aPurpose As dllEvrerel_cj.Enums.XxkPurpose()) As Integer
+        Throw New NotImplementedException()
+    End Function
+End Class
+
+''' <summary>下拉菜单式的选择框（字段或类别）</summary>
+Public Class cjCombCMStrip
+    Inherits UserControl
+    Public WithEvents CjComboBox1 As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Dock = DockStyle.Fill}
+    Public zo_DelegDeliver As cjCombCMStrip_Deleg
+
+    Public Sub New()
+        Me.Controls.Add(CjComboBox1)
+    End Sub
+
+    ''' <summary>字段菜单：由 wj1b 生成，lWjdj 时另加‘文件等级’等字段</summary>
+    Public Sub z_Load(ByVal cCaption As String, ByVal oWj1bView As DataView, ByVal lWjdj As Boolean)
+        Throw New NotImplementedException()
+    End Sub
+    ''' <summary>类别菜单</summary>
+    Public Sub z_Load(ByVal cCaption As String, ByVal oFlCMStrip As claFlCMStrip, ByVal nFlag As Integer)
+        Throw New NotImplementedException()
+    End Sub
+
+    ''' <summary>使名为 aNames 的菜单项可用/不可用</summary>
+    Public Sub z_EnableSet1(ByVal aNames As String(), ByVal lEnable As Boolean)
+        Throw New NotImplementedException()
+    End Sub
+End Class
