@@ -711,7 +711,7 @@ Partial Public Class forWordInput
 
                 ShowMess("添加记录 ... " & (nRecordOkBack + 1).ToString & "～" & nTestRecord.ToString & "  ", zo_WaitMess)
                 Application.DoEvents()
-                cMess = ChangeTable(oWj8RowV, cInsertSql, DatumOperDetail.NoShowMess)
+                cMess = claDatumBusi.ChangeTable(oWj8RowV, cInsertSql, DatumOperDetail.NoShowMess)
                 ' A failed write leaves the rest of the batch unwritten. The non-empty cMess also
                 ' skips the final write and the summary, but Word is still quit and the log is
                 ' saved.
@@ -723,7 +723,7 @@ Partial Public Class forWordInput
                 ' value for each "?" in cUpdataSqlArr at the same index, so both arrays must grow
                 ' and reset together.
                 If Not cUpdataSqlArr Is Nothing AndAlso cUpdataSqlArr.Length > 0 Then
-                    cMess = ChangeTable(oWj8RowV, cUpdataSqlArr, cUpdataValArr, DatumOperDetail.NoShowMess)
+                    cMess = claDatumBusi.ChangeTable(oWj8RowV, cUpdataSqlArr, cUpdataValArr, DatumOperDetail.NoShowMess)
                     If Not cMess = "" Then
 
                         Exit For
@@ -757,12 +757,12 @@ Partial Public Class forWordInput
 
                 ShowMess("添加记录 ... " & (nRecordOkBack + 1).ToString & "～" & nTestRecord.ToString & "  ", zo_WaitMess)
                 Application.DoEvents()
-                cMess = ChangeTable(oWj8RowV, cInsertSql, DatumOperDetail.NoShowMess)
+                cMess = claDatumBusi.ChangeTable(oWj8RowV, cInsertSql, DatumOperDetail.NoShowMess)
             End If
 
             If cMess = "" Then
                 If Not cUpdataSqlArr Is Nothing AndAlso cUpdataSqlArr.Length > 0 Then
-                    cMess = ChangeTable(oWj8RowV, cUpdataSqlArr, cUpdataValArr, DatumOperDetail.NoShowMess)
+                    cMess = claDatumBusi.ChangeTable(oWj8RowV, cUpdataSqlArr, cUpdataValArr, DatumOperDetail.NoShowMess)
                 End If
             End If
 

@@ -9,4 +9,18 @@ Public Module modCMStripCrea
         Next
         Return oStrip
     End Function
+
+    ''' <summary>
+    ''' 新建信息库的样板菜单项（modCMStripCre_a）所对应的样板信息库文件夹：
+    ''' Name 为 "1_学生档案库" 时为 Model_Path(1)\学生档案库，为 "GZ-Shuxue_zy" 时为 Model_Path(Xxk)\GZ-Shuxue_zy
+    ''' </summary>
+    Public Function ModXxkPath(ByVal oTSMItem As ToolStripMenuItem) As String
+        Dim cName As String = oTSMItem.Name
+        Dim enType As dllEvrerel_cj.Enums.SjkTYpe = dllEvrerel_cj.Enums.SjkTYpe.Xxk
+        If cName.Length > 2 AndAlso Char.IsDigit(cName(0)) AndAlso cName(1) = "_"c Then
+            enType = CType(CInt(Val(cName.Substring(0, 1))), dllEvrerel_cj.Enums.SjkTYpe)
+            cName = cName.Substring(2)
+        End If
+        Return dllEvrerel_cj2.modGloba2.Model_Path(enType) & "\" & cName
+    End Function
 End Module

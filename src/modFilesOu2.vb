@@ -52,4 +52,8 @@ Public Module modFilesOu2
         oRowV.EndEdit()
         Return oRowV
     End Function
+    '样板文件上传后: 提取其内容并更新有关表 (wj1, wj1c, wj2i)
+    Public Sub ReportOper(ByVal oWj8RowV As DataRowView, ByVal cLocalFile As String, ByVal cRelaLjwjPath As String)
+        Throw New NotImplementedException()
+    End Sub
 End Module

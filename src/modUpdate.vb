@@ -6,4 +6,9 @@ Public Module modUpdate
         Return "Select COLUMN_NAME From INFORMATION_SCHEMA.COLUMNS Where TABLE_NAME='" & Replace(cTable, "'", "''") &
                "' AND COLUMN_NAME='" & Replace(cZdmc, "'", "''") & "'"
     End Function
+
+    ''' <summary>启动后的后台线程：检查软件更新，有新版本时提示</summary>
+    Public Sub z_AutoUpdate()
+        Throw New NotImplementedException()
+    End Sub
 End Module

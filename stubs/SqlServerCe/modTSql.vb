@@ -3,7 +3,7 @@
 '   N'..' -> '..';  ? -> @__pN;  SELECT [DISTINCT] TOP (n)/TOP n ... -> ... LIMIT n;  ISNULL( -> IFNULL(;
 '   OFFSET n ROWS FETCH NEXT m ROWS ONLY -> LIMIT m OFFSET n;  A JOIN B JOIN C ON c1 ON c2 -> ... ON (c1) AND (c2);  AVG(整数表达式) -> CAST(AVG(..) AS INTEGER);
 '   GETDATE() -> datetime('now','localtime');  字符串的 + -> ||;  DELETE tb WHERE -> DELETE FROM tb WHERE;
-'   SET IDENTITY_INSERT 略去;  CREATE TABLE / ALTER TABLE ADD 的类型: int IDENTITY -> INTEGER PRIMARY KEY AUTOINCREMENT,
+'   CREATE TABLE / ALTER TABLE ADD 的类型: int IDENTITY -> INTEGER PRIMARY KEY AUTOINCREMENT,
 '   文本列加 COLLATE NOCASE (SQL CE 默认不分大小写), CLUSTERED/NONCLUSTERED/ROWGUIDCOL 去掉.
 '   与日期列比较/赋值的日期常量 -> 'yyyy-MM-dd HH:mm:ss';  INFORMATION_SCHEMA.COLUMNS -> sqlite_master/pragma_table_info 子查询;
 '   LEN, SUBSTRING, STUFF 由 modSqliteFunc 注册为 SQLite 函数.
@@ -78,8 +78,6 @@ Namespace System.Data.SqlServerCe
             Dim nSecond As Integer = NextTok(aTok, nFirst)
             If IsWord(aTok(nFirst), "DELETE") AndAlso nSecond >= 0 AndAlso Not IsWord(aTok(nSecond), "FROM") Then
                 aTok(nFirst).Text &= " FROM"
-            ElseIf IsWord(aTok(nFirst), "SET") AndAlso nSecond >= 0 AndAlso IsWord(aTok(nSecond), "IDENTITY_INSERT") Then
-                Return "SELECT 0"   ' SQLite 本可给自增列写值
             ElseIf IsWord(aTok(nFirst), "CREATE") OrElse IsWord(aTok(nFirst), "ALTER") Then
                 TranslateDdl(aTok)
             End If
