@@ -743,7 +743,7 @@ Public Class MainMdiForm
             oXxkItem1.Font = New Font(oXxkItem1.Font.Name, nFonSize, FontStyle.Regular)
         End If
 
-        If nFlag = 1 Then oXxkItem1.DropDown = oXmflCMStrip1
+        If nFlag = 1 Then oXxkItem1.DropDown = If(oXmflCMStrip1, New ToolStripDropDownMenu)
 
     End Sub
 
@@ -955,7 +955,7 @@ Public Class MainMdiForm
 
         ' The menu item is cleared and disabled first, so a skipped library is left with no
         ' drop-down.
-        xxkItem.DropDown = Nothing : xxkItem.Enabled = False
+        xxkItem.DropDown = New ToolStripDropDownMenu : xxkItem.Enabled = False
         If forFileMana_.zo_FileMana_cur IsNot Nothing Then
             sMessage = "连接信息库‘" & oWj8_wv("xxkmc").Trim & "’..."
             ShowMess(sMessage, forFileMana_.zo_FileMana_cur.zo_WaitMess)

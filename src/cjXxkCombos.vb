@@ -54,16 +54,112 @@ Public Class cjXxkFlCombo
         Return cFlmc.Trim & "(" & cWjfl.Trim & ")"
     End Function
 
-    ''' <summary>载入：信息库、数据表、类别；nFlag 为选择方式</summary>
+    Private za_XxkBmc As New List(Of Object())     'CjComboBox1 各项的 {xxkbh, bmc}
+    Private za_Wjfl As New List(Of String)         'CjComboBox2 各项的类别代码（"" 为全部）
+    Private zn_Flag As Integer
+    Private zl_Loading As Boolean
+
+    ''' <summary>
+    ''' 载入：CjComboBox1 列出已连接信息库中可查询的数据表（“信息库／数据表”），选中 nXxkbh 的 cBmc（不可用时选其第一个数据表）；
+    ''' CjComboBox2 列出该数据表的类别，选中 cWjfl（"" 为全部）。nFlag 为选择方式，随 DelegDeliver 交回。
+    ''' 实际选中的信息库、数据表、类别由参数交回。
+    ''' </summary>
     Public Sub z_Load2(ByRef nXxkbh As Integer, ByRef cBmc As String, ByRef cWjfl As String, ByVal nFlag As Integer)
-        Throw New NotImplementedException()
+        zn_Flag = nFlag
+        modFileManager.z_ChecAutoConn(nXxkbh)
+        Xxk_Fl_CMStrip = shaXxkFlCMStrip
+        zl_Loading = True
+        CjComboBox1.Items.Clear() : za_XxkBmc.Clear()
+        Dim nSele As Integer = -1, nFirst As Integer = -1
+        If dllEvrerel_cj2.modGloba2.shaWJ8_v IsNot Nothing Then
+            For Each oWj8RowV As DataRowView In dllEvrerel_cj2.modGloba2.shaWJ8_v
+                Dim nBh As Integer = CInt(oWj8RowV("xxkbh"))
+                Dim oStrip As claXmFlCMStrip = modXxkCMStripAcce.GetXmFlCMStrip(nBh)
+                If oStrip Is Nothing OrElse oStrip.zo_Wj5View Is Nothing Then Continue For
+                For Each oWj5RowV As DataRowView In oStrip.zo_Wj5View
+                    If CInt(oWj5RowV("XmQx_i")) < dllEvrerel_cj.Enums.XmAccessQx.QueryRt Then Continue For
+                    Dim cB As String = oWj5RowV("bmc").ToString.Trim
+                    za_XxkBmc.Add(New Object() {nBh, cB})
+                    CjComboBox1.Items.Add(oWj8RowV("xxkmc").ToString.Trim & "／" & oWj5RowV("bxm").ToString.Trim)
+                    If nBh = nXxkbh AndAlso nFirst < 0 Then nFirst = za_XxkBmc.Count - 1
+                    If nBh = nXxkbh AndAlso cB = If(cBmc, "").Trim Then nSele = za_XxkBmc.Count - 1
+                Next
+            Next
+        End If
+        If nSele < 0 Then nSele = nFirst
+        If nSele < 0 AndAlso za_XxkBmc.Count > 0 Then nSele = 0
+        CjComboBox1.SelectedIndex = nSele
+        z_SetXm(nSele, cWjfl)
+        zl_Loading = False
+        nXxkbh = zn_Xxkbh : cBmc = zc_Bmc : cWjfl = zc_Wjfl
     End Sub
 
-    ''' <summary>使用途在 aPurpose 之外的信息库不可选</summary>
+    '选中 CjComboBox1 的第 nIndex 项：设置信息库、数据表，列出其类别并选中 cWjfl
+    Private Sub z_SetXm(ByVal nIndex As Integer, ByVal cWjfl As String)
+        Dim lOld As Boolean = zl_Loading
+        zl_Loading = True
+        CjComboBox2.Items.Clear() : za_Wjfl.Clear()
+        If nIndex < 0 Then
+            zn_Xxkbh = -1 : zc_Bmc = "" : zc_Wjfl = ""
+            XmFl_CMStrip = Nothing : WjFl_CMStrip = Nothing
+            zl_Loading = lOld : Exit Sub
+        End If
+        zn_Xxkbh = CInt(za_XxkBmc(nIndex)(0)) : zc_Bmc = CStr(za_XxkBmc(nIndex)(1))
+        XmFl_CMStrip = modXxkCMStripAcce.GetXmFlCMStrip(zn_Xxkbh)
+        WjFl_CMStrip = modXxkCMStripAcce.GetFlCMStrip(XmFl_CMStrip, zc_Bmc)
+        za_Wjfl.Add("") : CjComboBox2.Items.Add("（全部类别）")
+        Dim oWj2View As DataView = modXxkCMStripAcce.GetWj2View(XmFl_CMStrip, zc_Bmc)
+        If oWj2View IsNot Nothing Then
+            For Each oWj2RowV As DataRowView In oWj2View
+                Dim cFl As String = oWj2RowV("wjfl").ToString.Trim
+                If cFl = "" OrElse za_Wjfl.Contains(cFl) Then Continue For
+                za_Wjfl.Add(cFl)
+                CjComboBox2.Items.Add(z_Combo2Text(oWj2RowV("flsm").ToString, cFl))
+            Next
+        End If
+        Dim nFl As Integer = za_Wjfl.IndexOf(If(cWjfl, "").Trim)
+        If nFl < 0 Then nFl = 0
+        CjComboBox2.SelectedIndex = nFl
+        zc_Wjfl = za_Wjfl(nFl)
+        zl_Loading = lOld
+    End Sub
+
+    ''' <summary>使用途在 aPurpose 之外的信息库不可选（从列表中去掉）；原选中的被去掉时改选第一项，并通知</summary>
     Public Sub z_DisEnableSet(ByVal aPurpose As Integer())
-        Throw New NotImplementedException()
+        Dim nOld As Integer = CjComboBox1.SelectedIndex
+        Dim oOld() As Object = If(nOld >= 0, za_XxkBmc(nOld), Nothing)
+        zl_Loading = True
+        For i As Integer = za_XxkBmc.Count - 1 To 0 Step -1
+            If Array.IndexOf(aPurpose, CInt(modXxkCMStripAcce.GetXxPurpose(CInt(za_XxkBmc(i)(0))))) < 0 Then
+                za_XxkBmc.RemoveAt(i) : CjComboBox1.Items.RemoveAt(i)
+            End If
+        Next
+        Dim nNew As Integer = If(oOld Is Nothing, -1, za_XxkBmc.IndexOf(oOld))
+        If nNew >= 0 Then
+            CjComboBox1.SelectedIndex = nNew
+            zl_Loading = False
+            Exit Sub
+        End If
+        nNew = If(za_XxkBmc.Count > 0, 0, -1)
+        CjComboBox1.SelectedIndex = nNew
+        z_SetXm(nNew, "")
+        zl_Loading = False
+        If nNew >= 0 AndAlso DelegDeliver IsNot Nothing Then DelegDeliver(zn_Xxkbh, zc_Bmc, zc_Wjfl, zn_Flag)
+    End Sub
+
+    Private Sub CjComboBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CjComboBox1.SelectedIndexChanged
+        If zl_Loading OrElse CjComboBox1.SelectedIndex < 0 Then Exit Sub
+        z_SetXm(CjComboBox1.SelectedIndex, "")
+        If DelegDeliver IsNot Nothing Then DelegDeliver(zn_Xxkbh, zc_Bmc, zc_Wjfl, zn_Flag)
+    End Sub
+
+    Private Sub CjComboBox2_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CjComboBox2.SelectedIndexChanged
+        If zl_Loading OrElse CjComboBox2.SelectedIndex < 0 Then Exit Sub
+        zc_Wjfl = za_Wjfl(CjComboBox2.SelectedIndex)
+        If DelegDeliver IsNot Nothing Then DelegDeliver(zn_Xxkbh, zc_Bmc, zc_Wjfl, zn_Flag)
     End Sub
 End Class
+
 
 ''' <summary>信息库选择</summary>
 Public Class cjXxkCombo

@@ -498,7 +498,7 @@ Partial Public Class claDatumBusi
         Else
             Dim cLjwjPath1 As String
             cLjwjPath1 = BmcToLjwjPath(CStr(oWj8RowV("xxklj")), cBmc)
-
+            If Not System.IO.Directory.Exists(cLjwjPath1) Then Return cLine
             cLine = FileSysOperation(cLjwjPath1, cLjwjPath2, DatumOperDetail.CopyAllFilesInPath, True)
             If cLine <> "" Then
                 If arrBackLog IsNot Nothing Then
@@ -895,7 +895,7 @@ Partial Public Class claDatumBusi
 
         If cBackLog2 = "" Then
             '差异日志已经处理完毕，将因权限问题遗留的被删附件备份到目标文件夹
-            cLine = z_FjDiffBackup(oWj8RowV, cBfklj, dtBfrq, arrName, arrTime, arrDiff)
+            cLine = cLine & z_FjDiffBackup(oWj8RowV, cBfklj, dtBfrq, arrName, arrTime, arrDiff)
 
         End If
 

@@ -49,7 +49,7 @@ Partial Public Class claDatumBusi
             If cFileName Is Nothing OrElse cFileName = "" Then Continue For
 
             '附件所在的目录
-            cFolder = cXxkPath & "\Zalvofen_fj\Ljwj_" & aBmc1(i) & "\" & aRqsj1(i)
+            cFolder = cXxkPath & "\Slwl_fj\Ljwj_" & aBmc1(i) & "\" & aRqsj1(i)
 
             ' Each folder is listed once even when several files share a bmc and rqsj. Two files
             ' under bmc "006" with the same rqsj add one folder.
@@ -72,7 +72,7 @@ Partial Public Class claDatumBusi
 
             ' If no files come back, nothing is copied and "" is returned.
             If Not arrFiles Is Nothing AndAlso arrFiles.Length > 0 Then
-                cMess = LjwjJtoLocal(oWj8RowV, cBfklj & "\Zalvofen_fj", tBfrq, cXxkPath & "\Zalvofen_fj", arrFiles)
+                cMess = LjwjJtoLocal(oWj8RowV, cBfklj & "\Slwl_fj", tBfrq, cXxkPath & "\Slwl_fj", arrFiles)
             End If
         End If
 

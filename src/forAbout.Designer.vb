@@ -19,7 +19,7 @@ Partial Class forAbout
     Private Sub InitializeComponent()
         Me.labProduct = New dllEvrerel_cj.cjLabel
         Me.labVersion = New dllEvrerel_cj.cjLabel
-        Me.labCopyright = New dllEvrerel_cj.cjLabel
+        Me.labZchm = New dllEvrerel_cj.cjLabel
         Me.SpliForm.Panel1.SuspendLayout()
         Me.SpliForm.SuspendLayout()
         Me.SuspendLayout()
@@ -28,7 +28,7 @@ Partial Class forAbout
         '
         Me.SpliForm.Panel1.Controls.Add(Me.labProduct)
         Me.SpliForm.Panel1.Controls.Add(Me.labVersion)
-        Me.SpliForm.Panel1.Controls.Add(Me.labCopyright)
+        Me.SpliForm.Panel1.Controls.Add(Me.labZchm)
         Me.SpliForm.Size = New System.Drawing.Size(380, 200)
         Me.SpliForm.SplitterDistance = 150
         '
@@ -48,13 +48,13 @@ Partial Class forAbout
         Me.labVersion.TabIndex = 1
         Me.labVersion.AutoSize = True
         '
-        'labCopyright
+        'labZchm
         '
-        Me.labCopyright.Location = New System.Drawing.Point(20, 80)
-        Me.labCopyright.Name = "labCopyright"
-        Me.labCopyright.Size = New System.Drawing.Size(340, 14)
-        Me.labCopyright.TabIndex = 2
-        Me.labCopyright.AutoSize = True
+        Me.labZchm.Location = New System.Drawing.Point(20, 80)
+        Me.labZchm.Name = "labZchm"
+        Me.labZchm.Size = New System.Drawing.Size(340, 14)
+        Me.labZchm.TabIndex = 2
+        Me.labZchm.AutoSize = True
         '
         'forAbout
         '
@@ -71,6 +71,6 @@ Partial Class forAbout
     End Sub
     Friend WithEvents labProduct As dllEvrerel_cj.cjLabel
     Friend WithEvents labVersion As dllEvrerel_cj.cjLabel
-    Friend WithEvents labCopyright As dllEvrerel_cj.cjLabel
+    Friend WithEvents labZchm As dllEvrerel_cj.cjLabel
 
 End Class

@@ -5,8 +5,8 @@ Public Class forAbout
     Private Sub forAbout_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         butCancel.Visible = False
         labProduct.Text = dllEvrerel_cj2.claPubuni2.MainCaption
-        labVersion.Text = "版本：" & Application.ProductVersion
-        labCopyright.Text = My.Application.Info.Copyright
+        labVersion.Text = "版本：" & My.Application.Info.Version.ToString
+        labZchm.Text = "本机识别码：" & dllEvrerel_cj.claZchm.GetZCHM1()
     End Sub
 
     Private Sub butConfirm_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butConfirm.Click

@@ -39,8 +39,9 @@ Public Class forFileMana_
         If Not lNoAccept Then wj1View.Table.AcceptChanges()
     End Sub
 
+    '持有信息库时成为当前的数据管理器
     Private Sub forFileMana__Activated(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Activated
-        zo_FileMana_cur = Me
+        If Wj8RowV IsNot Nothing Then zo_FileMana_cur = Me
     End Sub
 
     Private Sub forFileMana__FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed

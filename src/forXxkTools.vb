@@ -7,7 +7,9 @@ Public Class forXxkTools
     ''' <summary>修复 SQL Server Compact 数据库文件 cSdfFile；返回错误信息，成功时为 ""</summary>
     Public Shared Function z_RepareSjk_sdf(ByVal cSdfFile As String) As String
         Try
-            Using oEngine As New SqlCeEngine(claDatumBusi.LocaConnPara_jh(cSdfFile))
+            '修复时数据库不能打开着（JL.sdf 的共用连接以后自动重新打开）
+            If dllEvrerel_cj.modGlobal.zo_JLConnObj IsNot Nothing Then dllEvrerel_cj.modGlobal.zo_JLConnObj.Close()
+            Using oEngine As New SqlCeEngine("Data Source=" & claDatumBusi.LocaConnPara_jh(cSdfFile))
                 oEngine.Repair(Nothing, RepairOption.RecoverCorruptedRows)
             End Using
             Return ""

@@ -58,12 +58,23 @@ Public Module modXxkCMStripCrea
             sRemit = ex.Message : Return Nothing
         End Try
 
+        Dim enXxkQx As XxkAccessQx = claDatumBusi.GetXxkQx(oWj8RowV)
+        '菜单须在界面线程中建立（本函数也在主界面连接信息库的后台线程中调用）
+        Dim oUiForm As Form = If(Application.OpenForms.Count > 0, Application.OpenForms(0), Nothing)
+        If oUiForm IsNot Nothing AndAlso oUiForm.InvokeRequired Then
+            Return CType(oUiForm.Invoke(New Func(Of claXmFlCMStrip)(Function() z_NewXmFlCMStrip(oWj8RowV, oWj6RowV, oWj5View, enXxkQx, sFontSize))), claXmFlCMStrip)
+        End If
+        Return z_NewXmFlCMStrip(oWj8RowV, oWj6RowV, oWj5View, enXxkQx, sFontSize)
+    End Function
+
+    Private Function z_NewXmFlCMStrip(ByVal oWj8RowV As DataRowView, ByVal oWj6RowV As DataRowView, ByVal oWj5View As DataView, _
+                                      ByVal enXxkQx As XxkAccessQx, ByVal sFontSize As Single) As claXmFlCMStrip
         Dim oStrip As New claXmFlCMStrip(0, sFontSize)
         oStrip.zn_xxkbh = CInt(oWj8RowV("xxkbh"))
         oStrip.zc_wjfl = oWj6RowV("wjfl").ToString.Trim
         oStrip.zc_xmmc = oWj6RowV("xmmc").ToString.Trim
         oStrip.zen_Purpose = CType(Val(oWj6RowV("purpose").ToString), XxkPurpose)
-        oStrip.zen_XxkQx = claDatumBusi.GetXxkQx(oWj8RowV)
+        oStrip.zen_XxkQx = enXxkQx
         oStrip.zo_Wj5View = oWj5View
         z_AddXmItems(oStrip)
         Return oStrip
@@ -79,6 +90,7 @@ Public Module modXxkCMStripCrea
             Dim oFlStrip As New claFlCMStrip(0, oStrip.Font.Size)
             oFlStrip.zn_xxkbh = oStrip.zn_xxkbh
             oFlStrip.zc_bmc = oItem.Name
+            oFlStrip.Items.Add(New ToolStripMenuItem("…") With {.Enabled = False})   '类别读取前的占位项
             AddHandler oFlStrip.Opening, AddressOf z_FlStripOpening
             oItem.DropDown = oFlStrip
             AddHandler oItem.Click, AddressOf z_XmItemClick

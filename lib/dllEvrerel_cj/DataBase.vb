@@ -3,7 +3,7 @@ Public Module DataBase
     ''' <summary>wj1_bmc 表的基本栏目 (其余栏目由 wj1b 的 sx_zd 定义)</summary>
     Private ReadOnly za_Wj1Base(,) As String = {{"rqsj", "nvarchar(50) NOT NULL PRIMARY KEY"}, {"bmc", "nvarchar(10)"} _
         , {"wjfl", "nvarchar(100)"}, {"wjdj", "int"}, {"yhname", "nvarchar(50)"}, {"wj1mtime", "datetime"} _
-        , {"rqsj_p", "nvarchar(50)"}, {"bmc_p", "nvarchar(10)"}, {"filenames", "ntext"}, {"wjzy", "ntext"}}
+        , {"rqsj_p", "nvarchar(50)"}, {"bmc_p", "nvarchar(10)"}, {"filenames", "ntext"}, {"wjzy", "ntext"}, {"rowfcolor", "int"}}
 
 #Region "SQL 表达式"
     ''' <summary>栏目是否在排除列表 (逗号分隔, 两端逗号可有可无, 不分大小写) 中</summary>
@@ -223,14 +223,18 @@ Public Module DataBase
     ''' <summary>CREATE TABLE wj1_bmc c (附件文本索引)</summary>
     Public Function Wj1c_CreateStr(ByVal cBmc As String) As String
         Return "CREATE TABLE wj1_" & cBmc & "c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50)" _
-            & ", wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext, wbnr_sy ntext)"
+            & ", wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext, wbnr_sy nvarchar(255))"
     End Function
 #End Region
 
 #Region "检索条件"
-    ''' <summary>比较关系的名称 (显示用); 最后一个 (介于) 用两个值</summary>
+    ''' <summary>
+    ''' 比较关系的名称 (显示用), 序号同 JsgxArr2; “介于”用两个值。nFlag = 1: 数值字段的关系;
+    ''' 其他: 另加文字字段的“包含”“不包含” (序号在 JsgxArr2 之后)
+    ''' </summary>
     Public Function JsgxArr1(ByVal nFlag As Integer) As String()
-        Return New String() {"等于", "大于", "大于等于", "小于", "小于等于", "不等于", "介于"}
+        If nFlag = 1 Then Return New String() {"等于", "大于", "大于等于", "小于", "小于等于", "不等于", "介于"}
+        Return New String() {"等于", "大于", "大于等于", "小于", "小于等于", "不等于", "介于", "包含", "不包含"}
     End Function
 
     ''' <summary>与 JsgxArr1 同序的 SQL 比较符</summary>
@@ -238,16 +242,70 @@ Public Module DataBase
         Return New String() {"=", ">", ">=", "<", "<=", "<>", "BETWEEN"}
     End Function
 
-    ''' <summary>由检索条件 (SCondi) 构造记录表的 Where 条件</summary>
+    ''' <summary>
+    ''' 由检索条件构造记录表 wj1_cBmc 的 Where 条件: 类别 cWjfl 内 (含下级类别; cWjfl 为 "" 时不含废纸篓 zzzzzz),
+    ''' 不在用户组不可访问的类别 cFlfw_m (以回车换行分隔) 中, 且满足 oSCondiView 的条件 (SCondi 行, 按 bh 的顺序,
+    ''' 到第一个 jstj &lt;= 0 的行为止; jstj 1 为“并且”, 2 为“或者”; jsgx 为 JsgxArr1(2) 的序号)。
+    ''' 结果作为 SQL 字串交给 GetWj1View 等, 故值写为 SQL 文字 (单引号加倍, LIKE 通配符转义); 字段名只接受字母、数字和下划线。
+    ''' </summary>
     Public Function GetWhere_sql(ByVal oWj1bView As DataView, ByVal cBmc As String, ByVal cWjfl As String _
                                  , ByVal cFlfw_m As String, ByVal oSCondiView As DataView) As String
-        Throw New NotImplementedException()
+        Dim cWhere As String = DatumDea_.GetWj1SqlComm_2(cWjfl, cFlfw_m)
+        If cWjfl Is Nothing OrElse cWjfl.Trim = "" Then cWhere &= " AND (wjfl IS NULL OR wjfl<>'zzzzzz')"
+        Dim cCondi As String = z_CondiWhere(oSCondiView, cBmc)
+        If cCondi <> "" Then cWhere &= " AND " & cCondi
+        Return cWhere
     End Function
 
-    ''' <summary>组合检索信息库 (子项目 cBmc_c) 的检索条件</summary>
+    ''' <summary>
+    ''' 组合检索: 子项目 cBmc_c (其记录以 bmc_p、rqsj_p 指向项目 cBmc 的记录) 的检索条件 oSCondiView_c,
+    ''' 作为项目 cBmc 的记录的条件 "rqsj IN (Select rqsj_p From wj1_cBmc_c Where …)"; 无条件时为 ""。
+    ''' </summary>
     Public Function GetWhere_sql_c(ByVal oWj8RowV As DataRowView, ByVal cBmc_c As String _
                                    , ByVal oSCondiView_c As DataView, ByVal cBmc As String) As String
-        Throw New NotImplementedException()
+        If cBmc_c Is Nothing OrElse Not z_IsName(cBmc_c.Trim) Then Return ""
+        Dim cCondi As String = z_CondiWhere(oSCondiView_c, cBmc_c.Trim)
+        If cCondi = "" Then Return ""
+        Return "rqsj IN (Select rqsj_p From wj1_" & cBmc_c.Trim & " Where bmc_p='" & If(cBmc, "").Trim.Replace("'", "''") _
+            & "' AND (wjfl IS NULL OR wjfl<>'zzzzzz') AND " & cCondi & ")"
+    End Function
+
+    '字段名 (表名) 只含字母、数字和下划线
+    Private Function z_IsName(ByVal cName As String) As Boolean
+        Return cName <> "" AndAlso System.Text.RegularExpressions.Regex.IsMatch(cName, "^[A-Za-z0-9_]+$")
+    End Function
+
+    '各检索条件连成一个条件: 按顺序左结合, 如 ((c1 AND c2) OR c3)
+    Private Function z_CondiWhere(ByVal oSCondiView As DataView, ByVal cBmc As String) As String
+        If oSCondiView Is Nothing Then Return ""
+        Dim cWhere As String = ""
+        For Each oRowV As DataRowView In oSCondiView
+            Dim nJstj As Integer = CInt(Val(oRowV("jstj").ToString))
+            If nJstj <= 0 Then Exit For
+            Dim cOne As String = z_CondiOne(oRowV("jszd").ToString.Trim, CInt(Val(oRowV("jsgx").ToString)) _
+                                            , oRowV("jsnr1").ToString.Trim, oRowV("jsnr2").ToString.Trim, cBmc)
+            If cOne = "" Then Continue For
+            If cWhere = "" Then
+                cWhere = cOne
+            Else
+                cWhere = "(" & cWhere & If(nJstj = 2, " OR ", " AND ") & cOne & ")"
+            End If
+        Next
+        If cWhere = "" Then Return ""
+        Return "(" & cWhere & ")"
+    End Function
+
+    '一个条件: “包含”“不包含”为 LIKE, 其他由 DatumDea_.GetWj1SqlComm_1 构造
+    Private Function z_CondiOne(ByVal cField As String, ByVal nGx As Integer, ByVal cVal1 As String _
+                                , ByVal cVal2 As String, ByVal cBmc As String) As String
+        If Not z_IsName(cField) Then Return ""
+        Dim nLike As Integer = JsgxArr2().Length
+        If nGx = nLike OrElse nGx = nLike + 1 Then
+            Dim cLike As String = cField & " LIKE '%" & dllCommon_cj.commonClass.z_ChecLikeStri(cVal1, "$"c).Replace("'", "''") & "%' ESCAPE '$'"
+            If nGx = nLike Then Return cLike
+            Return "(" & cField & " IS NULL OR NOT " & cLike & ")"
+        End If
+        Return DatumDea_.GetWj1SqlComm_1(Nothing, cBmc, cField, nGx, cVal1, cVal2)
     End Function
 #End Region
 End Module

@@ -67,16 +67,78 @@ Namespace DatumBusin
         ''' </summary>
         Public Function GetXmDataSet(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal cNoBmc As String, ByVal nFlag As Integer) As DataSet
             If IsWeb Then Throw New NotImplementedException()
-            Dim cSql As String, cTbName As String
-            If nFlag = 2 Then
-                cTbName = "Wj6"
-                cSql = "Select * From Wj6"
+            If nFlag = 2 Then Return DatumDealAcce_ds(cXxkMM, cConnPara, "Select * From Wj6", "Wj6")
+            '3/4: Wj5 各行加上当前用户的用户组对该数据表的权限 (YhzFwqx; 没有时按用户组取缺省权限)
+            Dim cSql As String = "Select a.*, b.XmQx_i, b.WjdjAllow_i, b.UniqueKey, b.Zdfw_i, b.Zdfw_m, b.Fjgl_i, b.Flfw_i, b.Flfw_m" _
+                & " From Wj5 a Left Outer Join YhzFwqx b On a.bmc=b.bmc AND b.GroupId=?"
+            If cNoBmc IsNot Nothing AndAlso cNoBmc.Trim <> "" Then cSql &= " Where a.bmc NOT IN (" & cNoBmc & ")"
+            Using oConn As DbConnection = z_Conn(cConnPara)
+                Dim cGroupId As String = z_GroupId(oConn, cXxkMM)
+                If cGroupId = "" Then Return Nothing
+                Dim oTable As DataTable = DatumDea_.z_GetTable(oConn, cSql, "Wj5", New Object() {cGroupId})
+                If oTable Is Nothing Then Return Nothing
+                For Each oRow As DataRow In oTable.Rows
+                    z_Wj5RowQx(oRow, cGroupId)
+                Next
+                oTable.AcceptChanges()
+                Dim oDs As New DataSet
+                oDs.Tables.Add(oTable)
+                Return oDs
+            End Using
+        End Function
+
+        ''' <summary>信息库密码串中的用户 (YhCode 中未禁用的) 的用户组; 没有时为 ""</summary>
+        Private Shared Function z_GroupId(ByVal oConn As DbConnection, ByVal cXxkMM As String) As String
+            Dim cUser As String = "", cPwd As String = ""
+            DatumDea_.z_SplitXxkMm(cXxkMM, cUser, cPwd)
+            Dim oTable As DataTable = DatumDea_.z_GetTable(oConn, "Select GroupId From YhCode Where Yhname=? AND AccessMm=? AND IsForbid_i=0" _
+                                                           , "YhCode", New Object() {cUser, cPwd})
+            If oTable Is Nothing OrElse oTable.Rows.Count = 0 Then Return ""
+            Return oTable.Rows(0)("GroupId").ToString.Trim
+        End Function
+
+        ''' <summary>一个 Wj5 行的权限栏目: 没有 YhzFwqx 行时按用户组取缺省值 (998 书签可管理, 997 及必做项至少可分类)</summary>
+        Private Shared Sub z_Wj5RowQx(ByVal oRow As DataRow, ByVal cGroupId As String)
+            If oRow("UniqueKey") Is DBNull.Value OrElse CInt(oRow("XmQx_i")) = XmAccessQx.allCanManage Then
+                If oRow("UniqueKey") Is DBNull.Value Then
+                    Dim enQx As XmAccessQx = DatumDea_.z_GroupIdToXmQx(cGroupId)
+                    Dim cBmc As String = oRow("bmc").ToString.Trim
+                    If cBmc = "998" Then
+                        enQx = XmAccessQx.allCanManage
+                    ElseIf (cBmc = "997" OrElse Val(oRow("bzx").ToString) = 1) AndAlso enQx <> XmAccessQx.allCanManage Then
+                        enQx = XmAccessQx.allCanFl
+                    ElseIf enQx = XmAccessQx.cannotAccess Then
+                        enQx = XmAccessQx.canRead
+                    End If
+                    oRow("XmQx_i") = enQx
+                End If
+                oRow("WjdjAllow_i") = Wjdj.NiMingCx
+                oRow("Zdfw_i") = 0 : oRow("Zdfw_m") = "" : oRow("Fjgl_i") = 0
+                oRow("Flfw_i") = 0 : oRow("Flfw_m") = ""
             Else
-                cTbName = "Wj5"
-                cSql = "Select * From Wj5"
-                If cNoBmc IsNot Nothing AndAlso cNoBmc.Trim <> "" Then cSql &= " Where bmc NOT IN (" & cNoBmc & ")"
+                If Val(oRow("bylms").ToString) = 0 Then oRow("WjdjAllow_i") = Wjdj.NiMingCx
+                If Val(oRow("Zdfw_i").ToString) = 0 Then oRow("Zdfw_m") = ""
+                If Val(oRow("Flfw_i").ToString) = 0 Then oRow("Flfw_m") = ""
             End If
-            Return DatumDealAcce_ds(cXxkMM, cConnPara, cSql, cTbName)
+        End Sub
+
+        ''' <summary>未注册软件对本地信息库的限定容量 (记录数); 接近 (九成) 时提示, 达到时不能再添加, 超过时不能调用</summary>
+        Public Const zn_RegiRecLimit As Integer = 1000
+
+        ''' <summary>信息库各数据表的记录总数与限定容量比较</summary>
+        Private Shared Function z_XxkRegiCheck(ByVal oConn As DbConnection) As XxkIsFull
+            Dim oWj5 As DataTable = DatumDea_.z_GetTable(oConn, "Select bmc From Wj5", "Wj5")
+            Dim nCount As Integer = 0
+            If oWj5 IsNot Nothing Then
+                For Each oRow As DataRow In oWj5.Rows
+                    Dim oVal As Object = DatumDea_.z_ExeScalar(oConn, "Select Count(*) From wj1_" & oRow("bmc").ToString.Trim)
+                    If oVal IsNot Nothing Then nCount += CInt(oVal)
+                Next
+            End If
+            If nCount > zn_RegiRecLimit Then Return XxkIsFull.BloomLocking
+            If nCount = zn_RegiRecLimit Then Return XxkIsFull.Manner_1000
+            If nCount >= zn_RegiRecLimit * 9 \ 10 Then Return XxkIsFull.Full
+            Return XxkIsFull.Normal
         End Function
 
         ''' <summary>
@@ -135,6 +197,20 @@ Namespace DatumBusin
                     Using oConn As DbConnection = z_Conn(cConnPara)
                         Return DatumDea_.z_ExeNonQuery(oConn, cPara, Nothing)
                     End Using
+                Case DatumOperDetail.Get_wj7_GroupId, DatumOperDetail.Allow_xxkAccess, DatumOperDetail.CheckQx, DatumOperDetail.XxkRegiCheck
+                    Using oConn As DbConnection = z_Conn(cConnPara)
+                        If nDetail = DatumOperDetail.XxkRegiCheck Then Return z_XxkRegiCheck(oConn)
+                        Dim cGroupId As String = z_GroupId(oConn, cXxkMM)
+                        If nDetail = DatumOperDetail.Get_wj7_GroupId Then Return cGroupId
+                        If nDetail = DatumOperDetail.Allow_xxkAccess Then Return DatumDea_.z_GroupIdToXxkQx(cGroupId)
+                        If cGroupId = "" Then Return XmAccessQx.cannotAccess
+                        Dim oTable As DataTable = DatumDea_.z_GetTable(oConn, "Select a.*, b.XmQx_i, b.WjdjAllow_i, b.UniqueKey, b.Zdfw_i, b.Zdfw_m" _
+                            & ", b.Fjgl_i, b.Flfw_i, b.Flfw_m From Wj5 a Left Outer Join YhzFwqx b On a.bmc=b.bmc AND b.GroupId=? Where a.bmc=?" _
+                            , "Wj5", New Object() {cGroupId, cPara})
+                        If oTable Is Nothing OrElse oTable.Rows.Count = 0 Then Return XmAccessQx.cannotAccess
+                        z_Wj5RowQx(oTable.Rows(0), cGroupId)
+                        Return CType(CInt(oTable.Rows(0)("XmQx_i")), XmAccessQx)
+                    End Using
                 Case DatumOperDetail.Delete_File_21, DatumOperDetail.Delete_FileFolder_22 _
                      , DatumOperDetail.RenameFile, DatumOperDetail.ChangeItemKey
                     Return z_FileOper(cPara, nDetail)
@@ -182,12 +258,32 @@ Namespace DatumBusin
         Public Function DatumOpera2(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal arrSql() As String, ByVal nDetail As DatumOperDetail) As String
             If IsWeb Then Throw New NotImplementedException()
             Select Case nDetail
-                Case DatumOperDetail.PackDownFj, DatumOperDetail.PackDownLjwjJ, DatumOperDetail.Maintain_AllFjFileTime_42
+                Case DatumOperDetail.PackDownFj, DatumOperDetail.PackDownLjwjJ
                     Throw New NotImplementedException()
+                Case DatumOperDetail.Maintain_AllFjFileTime_42
+                    Return z_FjFileTime(arrSql)
             End Select
             Using oConn As DbConnection = z_Conn(cConnPara)
                 Return DatumDea_.z_Exec_Tran(oConn, arrSql, Nothing)
             End Using
+        End Function
+
+        ''' <summary>
+        ''' 各文件夹中 (含子文件夹) 全部文件的 "名称~,~修改时间" (回车换行分隔);
+        ''' 名称相对于附件根 (路径中 "\Ljwj_" 之前的文件夹)
+        ''' </summary>
+        Private Function z_FjFileTime(ByVal arrFolder() As String) As String
+            Dim aLine As New List(Of String)
+            For Each cFolder As String In arrFolder
+                If cFolder Is Nothing OrElse Not Directory.Exists(cFolder) Then Continue For
+                Dim cRoot As String = cFolder.TrimEnd("\"c)
+                Dim nPo As Integer = cRoot.IndexOf("\Ljwj_", StringComparison.OrdinalIgnoreCase)
+                If nPo >= 0 Then cRoot = cRoot.Substring(0, nPo)
+                For Each cFile As String In Directory.GetFiles(cFolder, "*", SearchOption.AllDirectories)
+                    aLine.Add(cFile.Substring(cRoot.Length + 1) & "~,~" & dllCommon_cj.namDates.DateToStr_s(File.GetLastWriteTime(cFile)))
+                Next
+            Next
+            Return String.Join(vbCrLf, aLine.ToArray)
         End Function
 
         ''' <summary>
@@ -229,15 +325,39 @@ Namespace DatumBusin
             Throw New NotImplementedException()
         End Function
 
-        ''' <summary>服务器参数; 本地库的服务器时间为本机时间</summary>
+        ''' <summary>服务器参数; 本地库的服务器时间为本机时间, 识别码为本机识别码 (未注册); Web 库连接不上时返回 Nothing</summary>
         Public Function ServerPara(ByVal enServerPara As Enums.ServerPara, ByVal cPara1 As String) As Object
-            If IsWeb Then Throw New NotImplementedException()
+            If IsWeb Then Return z_WebCall("ServerPara", "enServerPara=" & CInt(enServerPara).ToString & "&cPara1=" & Uri.EscapeDataString(If(cPara1, "")))
             Select Case enServerPara
                 Case Enums.ServerPara.NetTime, Enums.ServerPara.Regi_Time
                     Return Now.ToString("yyyy-MM-dd HH:mm:ss")
+                Case Enums.ServerPara.Regi_Sbm
+                    Return claZchm.GetZCHM1() & "~,~False"
                 Case Else
                     Throw New NotImplementedException()
             End Select
+        End Function
+
+        ''' <summary>调用 WebDatumDeal.asmx 的方法 cMethod (HTTP POST, 表单参数 cForm); 结果为返回的 XML 的文字, 连接不上或出错时为 Nothing</summary>
+        Private Function z_WebCall(ByVal cMethod As String, ByVal cForm As String) As String
+            Try
+                Dim oRequest As Net.HttpWebRequest = CType(Net.WebRequest.Create(zc_UrlDatumFile & "/" & cMethod), Net.HttpWebRequest)
+                oRequest.Method = "POST"
+                oRequest.ContentType = "application/x-www-form-urlencoded"
+                oRequest.Timeout = 120000    '默认 120 秒
+                Dim aBody() As Byte = System.Text.Encoding.UTF8.GetBytes(cForm)
+                Using oStream As Stream = oRequest.GetRequestStream()
+                    oStream.Write(aBody, 0, aBody.Length)
+                End Using
+                Dim oXml As New Xml.XmlDocument
+                Using oResponse As Net.WebResponse = oRequest.GetResponse()
+                    oXml.Load(oResponse.GetResponseStream())
+                End Using
+                If oXml.DocumentElement.GetAttribute("nil", "http://www.w3.org/2001/XMLSchema-instance") = "true" Then Return Nothing
+                Return oXml.DocumentElement.InnerText
+            Catch ex As Exception
+                Return Nothing
+            End Try
         End Function
 #End Region
     End Class

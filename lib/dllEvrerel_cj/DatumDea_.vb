@@ -319,9 +319,24 @@ Public Module DatumDea_
         End Select
     End Function
 
-    ''' <summary>按日志中的附件命令 ("源~,~目标" 或路径) 做本地文件操作</summary>
+    ''' <summary>
+    ''' 按修改日志 (XxkModiLog) 中的附件命令做本地文件操作: "路径" 删除该文件 (夹);
+    ''' "目标~,~源" 把源复制到目标 (源已不在时不做). nDetail 为 BackupFilesJ_* 时是文件夹. "" 为成功
+    ''' </summary>
     Public Function z_FjOperat1(ByVal nQx As XmAccessQx, ByVal cCommand As String, ByVal nDetail As DatumOperDetail) As String
-        Throw New NotImplementedException()
+        If nQx < XmAccessQx.FjWriteFile Then Return "没有修改附件的权限！"
+        If cCommand Is Nothing OrElse cCommand.Trim = "" Then Return ""
+        Dim aStr() As String = Split(cCommand, "~,~")
+        Dim lFolder As Boolean = (nDetail = DatumOperDetail.BackupFilesJ_wj1 OrElse nDetail = DatumOperDetail.BackupFilesJ_wj2)
+        If aStr.Length = 1 Then
+            Return modFileSystem.FileSysOperation(aStr(0), "", If(lFolder, DatumOperDetail.Delete_FileFolder_22, DatumOperDetail.Delete_File_21), False)
+        End If
+        If lFolder Then
+            If Not IO.Directory.Exists(aStr(1)) Then Return ""
+            Return modFileSystem.FileSysOperation(aStr(1), aStr(0), DatumOperDetail.Copy_FileFolder_24, False)
+        End If
+        If Not IO.File.Exists(aStr(1)) Then Return ""
+        Return modFileSystem.FileSysOperation(aStr(1), aStr(0), DatumOperDetail.Copy_File_23, False)
     End Function
 #End Region
 End Module

@@ -130,10 +130,10 @@ Namespace Enums
 
     ''' <summary>信息库用途 (wj8.purpose)</summary>
     Public Enum XxkPurpose
-        资源库 = 0
-        GdkSx = 1                         '试题库
-        BzXxk = 1
-        专用参数_试题类别_外键 = 1
+        资源库 = 12                       '学生考试成绩库
+        GdkSx = 20                        '试题库
+        BzXxk = 20
+        专用参数_试题类别_外键 = 20
         TestXxk = 2                       '试卷库
     End Enum
 

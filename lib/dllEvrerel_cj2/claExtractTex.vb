@@ -23,8 +23,29 @@ Public Class claExtractTex
     End Function
 
     '文件的文本内容; 不能提取时返回 Nothing
+    'Word 文件经 Word 程序读出; 网页去掉标记; .txt 直接读; 其他类型没有文本 ("")
     Public Function ExtractTex(ByVal cFile As String) As String
-        Throw New NotImplementedException()
+        If cFile Is Nothing OrElse Not IO.File.Exists(cFile) Then Return Nothing
+        Dim cExt As String = IO.Path.GetExtension(cFile)
+        Try
+            Select Case dllEvrerel_cj.modEvrerelJudge.GetFileType(cExt)
+                Case FileType.FlagWord
+                    Dim oApp As Object = z_GetWordApp()
+                    If oApp Is Nothing Then Return Nothing
+                    Dim oDoc As Object = oApp.Documents.Open(cFile, , True)
+                    Dim cText As String = CStr(oDoc.Range.Text)
+                    z_ChecPrevFile(oDoc, cFile, oApp, False)
+                    Return cText
+                Case FileType.Html
+                    Dim cHtml As String = IO.File.ReadAllText(cFile, System.Text.Encoding.Default)
+                    Return System.Text.RegularExpressions.Regex.Replace(cHtml, "<[^>]*>", " ")
+                Case Else
+                    If cExt.ToLower = ".txt" Then Return IO.File.ReadAllText(cFile, System.Text.Encoding.Default)
+                    Return ""
+            End Select
+        Catch ex As Exception
+            Return Nothing
+        End Try
     End Function
 
     '关闭已打开的文档 oDoc (lSave 为 True 时先保存), 使文件 cFile 不再被占用
