@@ -21,6 +21,8 @@ Public Module modNoWaitMess
     ''' <summary>以新的文字重新显示提示标签</summary>
     Public Function ShowMess(ByVal cMess As String, ByVal oLabel As Label) As Label
         If oLabel Is Nothing Then Return Nothing
+        '别的线程（如主界面连接信息库的线程）中调用时交给标签的界面线程：Mono 的窗口不能由两个线程同时重画
+        If oLabel.InvokeRequired Then Return CType(oLabel.Invoke(New Func(Of String, Label, Label)(AddressOf ShowMess), cMess, oLabel), Label)
         oLabel.Text = cMess
         z_Center(oLabel)
         oLabel.Visible = True
@@ -33,6 +35,7 @@ Public Module modNoWaitMess
     ''' <summary>隐藏提示标签</summary>
     Public Sub NoShow(ByVal oLabel As Label)
         If oLabel Is Nothing Then Exit Sub
+        If oLabel.InvokeRequired Then oLabel.Invoke(New Action(Of Label)(AddressOf NoShow), oLabel) : Exit Sub
         oLabel.Visible = False
         If oLabel.Parent IsNot Nothing Then oLabel.Parent.Update()
     End Sub
