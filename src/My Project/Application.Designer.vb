@@ -18,6 +18,8 @@ Namespace My
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.SchoolAll.MainMdiForm
+            '主窗体关闭即结束程序 (AfterMainFormCloses)：Mono 在 Load/Shown 中关闭主窗体时不结束消息循环
+            AddHandler Me.MainForm.FormClosed, Sub(sender As Object, e As Global.System.Windows.Forms.FormClosedEventArgs) Global.System.Windows.Forms.Application.ExitThread()
         End Sub
     End Class
 End Namespace
