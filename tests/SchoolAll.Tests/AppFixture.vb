@@ -21,6 +21,8 @@ Public Class AppFixture
     Private ReadOnly zo_Thread As Thread
 
     Public Sub New()
+        '程序从当前文件夹读 LiheUpdatePath.ini（更新服务器指向本机），同 README 的启动
+        Directory.SetCurrentDirectory(modGlobal.shaDefaultPath)
         File.WriteAllText(cSetFile, cDataPath & vbCrLf)
         Dim oReady As New ManualResetEvent(False), exStart As Exception = Nothing
         zo_Thread = New Thread(
