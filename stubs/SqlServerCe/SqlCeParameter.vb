@@ -44,10 +44,6 @@ Namespace System.Data.SqlServerCe
 
         Private ReadOnly zo_List As New List(Of SqlCeParameter)
 
-        Public Function AddWithValue(ByVal cName As String, ByVal oValue As Object) As SqlCeParameter
-            Return Add(New SqlCeParameter(cName, oValue))
-        End Function
-
         Public Overloads Function Add(ByVal oPara As SqlCeParameter) As SqlCeParameter
             zo_List.Add(oPara)
             Return oPara
