@@ -250,7 +250,7 @@ line_1:
         Dim tTable_wj1b As DataTable '记录wj1b表的内容
         Dim cConnPara_bf As String '备份库存储wj8，wj2，wj1b表 的检索表内容的连接控制
 
-        Dim cBfJkWjlj As String = cBfklj & "\Zalvofen_wj.sdf"
+        Dim cBfJkWjlj As String = cBfklj & "\Slwl_wj.sdf"
         cConnPara_bf = LocaConnPara_jh(cBfJkWjlj)
 
         Dim cTable As String

@@ -161,7 +161,10 @@ Partial Public Class claDatumBusi
         If oView Is Nothing OrElse oView.Count = 0 Then Return oRetRowv
 
         oRowv = GetRowView(oView, "", "")
-        Return oRowv
+        '当前用户对信息库的权限 Tmp_nXxkQx、Tmp_nYhcan（forWj6Edit 据此确定可否修改）
+        If Not otable.Columns.Contains("Tmp_nXxkQx") Then otable.Columns.Add("Tmp_nXxkQx", GetType(Integer))
+        If Not otable.Columns.Contains("Tmp_nYhcan") Then otable.Columns.Add("Tmp_nYhcan", GetType(Integer))
+        Return GetWjmmWj6RowV(z_GetXxkMM(oWj8RowV), XxkConnPara_jh(oWj8RowV), SplitXxkLj(oWj8RowV).cUrlDatumFile, oRowv)
     End Function
 
     ''' <summary>

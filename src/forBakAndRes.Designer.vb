@@ -23,6 +23,7 @@ Partial Class forBakAndRes
         Me.radiRestore = New dllEvrerel_cj.cjRadioButton
         Me.labFolder = New dllEvrerel_cj.cjLabel
         Me.CjFolderBrowser1 = New dllEvrerel_cj2.cjFolderBrowser
+        Me.lisXxk = New System.Windows.Forms.ListBox
         Me.SpliForm.Panel1.SuspendLayout()
         Me.SpliForm.SuspendLayout()
         Me.SuspendLayout()
@@ -35,6 +36,7 @@ Partial Class forBakAndRes
         Me.SpliForm.Panel1.Controls.Add(Me.radiRestore)
         Me.SpliForm.Panel1.Controls.Add(Me.labFolder)
         Me.SpliForm.Panel1.Controls.Add(Me.CjFolderBrowser1)
+        Me.SpliForm.Panel1.Controls.Add(Me.lisXxk)
         Me.SpliForm.Size = New System.Drawing.Size(480, 260)
         Me.SpliForm.SplitterDistance = 210
         '
@@ -91,6 +93,13 @@ Partial Class forBakAndRes
         Me.CjFolderBrowser1.Size = New System.Drawing.Size(456, 26)
         Me.CjFolderBrowser1.TabIndex = 5
         '
+        'lisXxk
+        '
+        Me.lisXxk.Location = New System.Drawing.Point(240, 16)
+        Me.lisXxk.Name = "lisXxk"
+        Me.lisXxk.Size = New System.Drawing.Size(228, 100)
+        Me.lisXxk.TabIndex = 6
+        '
         'forBakAndRes
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
@@ -110,5 +119,6 @@ Partial Class forBakAndRes
     Friend WithEvents radiRestore As dllEvrerel_cj.cjRadioButton
     Friend WithEvents labFolder As dllEvrerel_cj.cjLabel
     Friend WithEvents CjFolderBrowser1 As dllEvrerel_cj2.cjFolderBrowser
+    Friend WithEvents lisXxk As System.Windows.Forms.ListBox
 
 End Class

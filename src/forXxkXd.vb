@@ -42,12 +42,77 @@ Public Class forXxkXd
         zo_ModStrip.Show(butNewXxk, New Point(0, butNewXxk.Height))
     End Sub
 
+    '样板菜单及其学科子菜单（初中题库等）中的样板项
     Private Sub zo_ModStrip_ItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles zo_ModStrip.ItemClicked
-        z_NewXxk(CType(e.ClickedItem, ToolStripMenuItem))
+        Dim oItem As ToolStripMenuItem = TryCast(e.ClickedItem, ToolStripMenuItem)
+        If oItem Is Nothing Then Exit Sub
+        If oItem.HasDropDownItems Then
+            RemoveHandler oItem.DropDown.ItemClicked, AddressOf zo_ModStrip_ItemClicked
+            AddHandler oItem.DropDown.ItemClicked, AddressOf zo_ModStrip_ItemClicked
+            Exit Sub
+        End If
+        zo_ModStrip.Close()
+        z_NewXxk(oItem)
     End Sub
 
     ''' <summary>以样板菜单项 oItem 对应的样板（或当前行信息库）新建信息库，登记到 wj8</summary>
     Private Sub z_NewXxk(ByVal oItem As ToolStripMenuItem)
-        Throw New NotImplementedException()
+        Dim oWj8RowV_yb As DataRowView
+        If oItem.Name = "__以当前行信息库为模板" Then
+            If lisXxk.SelectedIndex < 0 Then MessageBox.Show("请选择信息库！", "提示") : Exit Sub
+            oWj8RowV_yb = dllEvrerel_cj2.modGloba2.shaWJ8_v(lisXxk.SelectedIndex)
+        Else
+            Dim cModPath As String = ModXxkPath(oItem)
+            If Not dllEvrerel_cj.modEvrerelJudge.IsLocalXxk(cModPath, dllEvrerel_cj.Enums.SjkTYpe.niSQLCE) Then
+                MessageBox.Show("没有样板信息库：" & cModPath, "提示") : Exit Sub
+            End If
+            oWj8RowV_yb = ModWj8RowV(oItem.Text.Trim, cModPath)
+        End If
+        Dim oWj6RowV As DataRowView = claDatumBusi.GetWj6RowV(oWj8RowV_yb)
+        If oWj6RowV Is Nothing Then MessageBox.Show("调用样板信息库有误！", "提示") : Exit Sub
+
+        '新信息库的缺省路径：数据集文件夹下，以样板名称命名（已有时加序号）
+        Dim cName As String = oWj6RowV("zm").ToString.Trim, cXxklj As String
+        Dim n As Integer = 1
+        cXxklj = dllEvrerel_cj.modGlobal.shaDataConllPath & "\" & cName
+        While IO.Directory.Exists(cXxklj)
+            n += 1 : cXxklj = dllEvrerel_cj.modGlobal.shaDataConllPath & "\" & cName & n.ToString
+        End While
+        Dim ofWj6Edit As New forWj6Edit(oWj6RowV, dllEvrerel_cj.Enums.FunNewOrEdit.niNew_Xxk, cXxklj, "", "")
+        If ofWj6Edit.ShowDialog() <> DialogResult.OK Then Exit Sub
+
+        Dim nXxkbh As Integer = CreaXxk(oWj8RowV_yb, ofWj6Edit.texXxklj.Text.Trim, ofWj6Edit.texXxkmc.Text.Trim, ofWj6Edit.zc_Wj6Change)
+        If nXxkbh <= 0 Then Exit Sub
+        My.Forms.MainMdiForm.z_ShowXxkNew()
+        Me.Close()
     End Sub
+
+    ''' <summary>信息库 cXxklj（名称 cMc）的 wj8 行（不登记），以内部用户连接</summary>
+    Public Shared Function ModWj8RowV(ByVal cMc As String, ByVal cXxklj As String) As DataRowView
+        Dim oWj8RowV As DataRowView = dllEvrerel_cj.DataBase.NewRowView(modXxkEdit.NewWj8Row(-1, cMc, cXxklj))
+        oWj8RowV("YhName") = "u--k" : oWj8RowV("AccessMm") = "<ACCESS_PASSWORD>"
+        Return oWj8RowV
+    End Function
+
+    ''' <summary>
+    ''' 以样板 oWj8RowV_yb 在 cXxklj 建立信息库 cXxkmc，其属性（wj6）按 cWj6Change（forWj6Edit.zc_Wj6Change）设置，
+    ''' 并登记到 wj8（JL.sdf 及 shaWJ8_v）。返回新信息库的 xxkbh，不成时为 0
+    ''' </summary>
+    Public Shared Function CreaXxk(ByVal oWj8RowV_yb As DataRowView, ByVal cXxklj As String, ByVal cXxkmc As String, ByVal cWj6Change As String) As Integer
+        Dim nXxkbh As Integer = modXxkEdit.z_GetNewXxkbh()
+        Dim oNewRow As DataRow = modXxkEdit.NewWj8Row(nXxkbh, cXxkmc, cXxklj)
+        Dim oWj8RowV_new As DataRowView = ModWj8RowV(cXxkmc, cXxklj)
+        oWj8RowV_new("xxkbh") = nXxkbh
+        If claDatumBusi.CreateXxk(oWj8RowV_new, oWj8RowV_yb) <> "" Then Return 0
+        If cWj6Change <> "" Then claDatumBusi.ChangeTable(oWj8RowV_new, "Update wj6 Set" & cWj6Change)
+
+        oNewRow("xxklj") = claDatumBusi.GetXxkljInit(cXxklj)
+        claDatumBusi.ChangeJlTable("Insert Into Wj8 " _
+            & dllEvrerel_cj.DataBase.InsertFdValExpe(oNewRow, ",Tmp_nConn,Tmp_cXxkRelaPath,Tmp_nXxkFull,Tmp_nAcceKeepDays,"))
+        oNewRow("xxklj") = cXxklj
+        oNewRow("YhName") = "u--k" : oNewRow("AccessMm") = "<ACCESS_PASSWORD>"
+        dllEvrerel_cj2.modGloba2.shaWJ8_v.Table.Rows.Add(oNewRow)
+        oNewRow.AcceptChanges()
+        Return nXxkbh
+    End Function
 End Class

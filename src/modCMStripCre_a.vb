@@ -133,7 +133,7 @@ Public Class modCMStripCre_a
         Dim nInd As Integer, oTSMIt2 As System.Windows.Forms.ToolStripMenuItem
         ' A disabled item gets no submenu.
         If oTSMItem1.Enabled = False Then
-            oTSMItem1.DropDown = Nothing
+            oTSMItem1.DropDown = New System.Windows.Forms.ToolStripDropDownMenu   'Mono: Nothing 会出错，以空的下拉菜单代替
             Return
         End If
         ' Names ending in "tk" (any case) are question banks with no name suffix; others, such as

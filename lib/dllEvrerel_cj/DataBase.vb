@@ -163,7 +163,7 @@ Public Module DataBase
     ''' <summary>行的独立副本 (在复制结构的新表中)</summary>
     Public Function NewRow(ByVal oRow As DataRow) As DataRow
         Dim oTable As DataTable = oRow.Table.Clone
-        oTable.ImportRow(oRow)
+        If oRow.RowState = DataRowState.Detached Then oTable.Rows.Add(oRow.ItemArray) Else oTable.ImportRow(oRow)
         Return oTable.Rows(0)
     End Function
 
@@ -178,7 +178,7 @@ Public Module DataBase
 
 #Region "建表命令"
     ''' <summary>栏目名对应的 SQL 类型: WJ1_C 文字 (长度 nLen), WJ1_I 整数, WJ1_T 日期, WJ1_N 数值, WJ1_M 长文字</summary>
-    Private Function z_SqlType(ByVal cZd As String, ByVal nLen As Integer) As String
+    Public Function z_SqlType(ByVal cZd As String, ByVal nLen As Integer) As String
         Dim cKind As String = If(cZd.Length > 4 AndAlso cZd.StartsWith("WJ1_", StringComparison.OrdinalIgnoreCase), cZd.Substring(4, 1).ToUpper, "C")
         Select Case cKind
             Case "I" : Return "int"

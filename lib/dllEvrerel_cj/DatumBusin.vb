@@ -214,9 +214,50 @@ Namespace DatumBusin
                 Case DatumOperDetail.Delete_File_21, DatumOperDetail.Delete_FileFolder_22 _
                      , DatumOperDetail.RenameFile, DatumOperDetail.ChangeItemKey
                     Return z_FileOper(cPara, nDetail)
+                Case DatumOperDetail.添加
+                    Return z_CopyXmTb(cConnPara, Split(cPara, "~,~"))
+                Case DatumOperDetail.ClearXxkStru
+                    Return z_ClearXxkStru(cXxkMM, cConnPara)
                 Case Else
                     Throw New NotImplementedException()
             End Select
+        End Function
+
+        ''' <summary>以数据表 aBmc(0) 为样板新建数据表 aBmc(1): 复制其分类、报表样板、字段 (wj2, wj1d, wj1b) 并建表; "" 为成功</summary>
+        Private Function z_CopyXmTb(ByVal cConnPara As String, ByVal aBmc() As String) As String
+            Using oConn As DbConnection = z_Conn(cConnPara)
+                Dim oWj1b As DataTable = Nothing
+                For Each cTb As String In New String() {"wj2", "wj1d", "wj1b"}
+                    oWj1b = DatumDea_.z_GetTable(oConn, "Select * From " & cTb & " Where bmc=?", cTb, New Object() {aBmc(0)})
+                    If oWj1b Is Nothing Then Return "DatumBusin --调用样板数据表的 " & cTb & " 有误！"
+                    DatumDea_.z_ExeNonQuery(oConn, "Delete From " & cTb & " Where bmc=?", New Object() {aBmc(1)})
+                    DatumDea_.ModiTableKey(cTb, oWj1b, aBmc(1), 0)
+                    For Each oRow As DataRow In oWj1b.Rows
+                        If DatumDea_.z_ExeNonQuery(oConn, "Insert Into " & cTb & " " & DataBase.InsertFdValExpe(oRow, ""), Nothing) < 0 Then Return "DatumBusin --添加 " & cTb & " 有误！"
+                    Next
+                Next
+                If DatumDea_.z_ExeNonQuery(oConn, DataBase.Wj1CreateStr(oWj1b, aBmc(1)), Nothing) = -1001 _
+                    OrElse DatumDea_.z_ExeNonQuery(oConn, DataBase.Wj1c_CreateStr(aBmc(1)), Nothing) = -1001 Then Return "DatumBusin --创建新表 wj1 有误！"
+            End Using
+            Return ""
+        End Function
+
+        ''' <summary>
+        ''' 清理信息库的结构 (从备份恢复之前): 删去设置表的行及各数据表 (wj1_*), 用户 (YhCode、YhzCode) 保留;
+        ''' 没有完全权限时返回 Nothing, 出错时返回错误信息, 成功时为 ""
+        ''' </summary>
+        Private Function z_ClearXxkStru(ByVal cXxkMM As String, ByVal cConnPara As String) As String
+            Using oConn As DbConnection = z_Conn(cConnPara)
+                If DatumDea_.z_GroupIdToXxkQx(z_GroupId(oConn, cXxkMM)) <> XxkAccessQx.FullQx Then Return Nothing
+                Dim oWj5 As DataTable = DatumDea_.z_GetTable(oConn, "Select bmc From wj5", "wj5")
+                If oWj5 Is Nothing Then Return "DatumBusin --调用 wj5 有误！"
+                For Each oRow As DataRow In oWj5.Rows
+                    DatumDea_.z_ExeNonQuery(oConn, "Drop Table wj1_" & oRow("bmc").ToString.Trim, Nothing)
+                    DatumDea_.z_ExeNonQuery(oConn, "Drop Table wj1_" & oRow("bmc").ToString.Trim & "c", Nothing)
+                Next
+                Return DatumDea_.z_Exec_Tran(oConn, New String() {"Delete From wj2", "Delete From wj1d", "Delete From wj1b", _
+                                                                 "Delete From wj6", "Delete From wj5", "Delete From YhzFwqx"}, Nothing)
+            End Using
         End Function
 
         ''' <summary>本地附件操作: 删除文件 (21)、删除文件夹 (22)、改名 (27/28, cPara = "源~,~新名"); "" 为成功</summary>

@@ -254,7 +254,7 @@ Public Module DatumDea_
         Return "'" & cVal.Replace("'", "''") & "'"
     End Function
 
-    ''' <summary>把表中各行的 bmc 换成 cBmcNew, 有 uniquekey 栏目时换新键值; nResu 返回改动的行数</summary>
+    ''' <summary>把表中各行的 bmc 换成 cBmcNew, 有 uniquekey (或 bkey) 栏目时换新键值; nResu 返回改动的行数</summary>
     Public Sub ModiTableKey(ByVal cTableName As String, ByVal oTable As DataTable, ByVal cBmcNew As String, ByRef nResu As Integer)
         nResu = 0
         If oTable Is Nothing Then Return
@@ -265,6 +265,7 @@ Public Module DatumDea_
             If lKey Then
                 oRow("uniquekey") = Guid.NewGuid.ToString("N")
             End If
+            If oTable.Columns.Contains("bkey") Then oRow("bkey") = Guid.NewGuid.ToString("N")
             nResu += 1
         Next
     End Sub

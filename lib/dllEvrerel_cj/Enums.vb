@@ -69,6 +69,7 @@ Namespace Enums
         UpWJinfor = 43
         PackDownFj = 44
         PackDownLjwjJ = 45
+        ClearXxkStru = 52                 '清理信息库的结构 (从备份恢复之前)
         XxkToXxk = 60                     'XxkToXxk..XxkFDel 为一个范围
         XxkFDel = 61
         '信息库修改日志 (XxkModiLog.Detail_i) 的种类

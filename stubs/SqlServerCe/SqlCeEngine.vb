@@ -32,6 +32,11 @@ Namespace System.Data.SqlServerCe
             End Try
         End Sub
 
+        ' 压缩: 同修复, 把库重写一遍 (VACUUM)
+        Public Sub Compact(ByVal cConnStr As String)
+            Repair(cConnStr, RepairOption.RecoverCorruptedRows)
+        End Sub
+
         ' 修复: SQLite 无法修复坏页; 把库重写一遍 (VACUUM), 读不了的库报错
         Public Sub Repair(ByVal cConnStr As String, ByVal nOption As RepairOption)
             Using oConn As New SqlCeConnection(LocalConnectionString)

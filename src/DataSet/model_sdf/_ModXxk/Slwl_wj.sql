@@ -4,7 +4,7 @@
 -- 语句以行末的 ";" 结束 (可跨行); 以 "--" 开头的行为注释。
 
 -- 用户 (访问密码): 组 Unlimited 为完全权限
-CREATE TABLE YhCode (Yhname nvarchar(50), AccessMm nvarchar(50), GroupId nvarchar(50), Yhcan_i int, IsForbid_i int);
+CREATE TABLE YhCode (Yhname nvarchar(50) NOT NULL PRIMARY KEY, AccessMm nvarchar(50), GroupId nvarchar(50), Yhcan_i int, IsForbid_i int);
 -- 用户组
 CREATE TABLE YhzCode (GroupId nvarchar(50) NOT NULL PRIMARY KEY);
 -- 用户组对各数据表的权限 (没有行时按用户组取缺省权限)

@@ -1,0 +1,85 @@
+Imports System.IO
+Imports Xunit
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj2
+Imports SchoolAll
+
+'信息库的管理：向导（以样板新建）、系统设置、快捷工具条、备份与恢复、信息库工具；各测试在自己新建的信息库上进行
+<Collection("App")>
+Public Class XxkAdminTests
+    Private ReadOnly F As AppFixture
+
+    Public Sub New(ByVal oFixture As AppFixture)
+        F = oFixture
+    End Sub
+
+    '同向导：以样板‘自定义题库’在数据集文件夹下新建信息库 cXxkmc，返回其 wj8 行
+    Private Function z_NewXxk(ByVal cXxkmc As String) As DataRowView
+        Dim cModPath As String = modGloba2.Model_Path(Enums.SjkTYpe.Xxk) & "\自定义题库"
+        Dim nXxkbh As Integer = forXxkXd.CreaXxk(forXxkXd.ModWj8RowV("自定义题库", cModPath), modGlobal.shaDataConllPath & "\" & cXxkmc,
+                                                 cXxkmc, " zm='" & cXxkmc & "', xmmc='项目', wjfl='单元', purpose=20")
+        Assert.True(nXxkbh > 0)
+        Return F.Wj8RowV(nXxkbh)
+    End Function
+
+    '重建主界面的信息库名称及菜单，等连接线程结束
+    Private Sub z_ShowXxkNew()
+        F.Ui(Sub() F.oMain.z_ShowXxkNew())
+        Assert.True(F.Ui(Function() F.oMain.zo_AsyncThread).Join(60000))
+    End Sub
+
+    Private Function z_Rqsj(ByVal oWj8RowV As DataRowView, ByVal cTbName As String) As String()
+        Dim oTable As DataTable = claDatumBusi.GetXxkTable(cTbName, oWj8RowV, "Select rqsj From " & cTbName)
+        Return oTable.Rows.Cast(Of DataRow).Select(Function(o) o("rqsj").ToString.Trim).OrderBy(Function(c) c).ToArray
+    End Function
+
+    '在界面线程中先启动计时器：标题为 cTitle 的窗口（模式对话框）出现时对它执行 a
+    Private Sub z_OnDialog(ByVal cTitle As String, ByVal a As Action(Of Form))
+        Dim oTimer As New Timer With {.Interval = 100}
+        AddHandler oTimer.Tick, Sub()
+                                    For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                        If oForm.Text = cTitle AndAlso oForm.Visible Then oTimer.Stop() : oTimer.Dispose() : a(oForm) : Exit For
+                                    Next
+                                End Sub
+        oTimer.Start()
+    End Sub
+
+    <Fact>
+    Public Sub Wizard_CreatesLibraryFromTemplateAndShowsItsLabel()
+        Dim aResult() As String = F.Ui(
+            Function()
+                Dim oWj8RowV As DataRowView = z_NewXxk("向导新库")
+                Try
+                    Dim oJl As DataTable = claDatumBusi.GetJlTable("wj8", "Select xxkmc, xxklj From wj8 Where xxkbh=" & oWj8RowV("xxkbh").ToString)
+                    Return {oJl.Rows(0)("xxkmc").ToString & "|" & oJl.Rows(0)("xxklj").ToString,
+                            claDatumBusi.GetWj6RowV(oWj8RowV)("zm").ToString,
+                            String.Join(",", claDatumBusi.GetWj5View(oWj8RowV).Cast(Of DataRowView).Select(Function(o) o("bmc").ToString.Trim))}
+                Finally
+                    forXxkTools.z_DeleXxk(oWj8RowV, False)
+                End Try
+            End Function)
+        Assert.Equal({"向导新库|<Sjjlj>\向导新库", "向导新库", "002,997,998"}, aResult)
+    End Sub
+
+    <Fact>
+    Public Sub Wizard_RefusesPathThatAlreadyHoldsALibrary()
+        Dim cMess As String = Nothing
+        Dim lClosed As Boolean = F.Ui(
+            Function()
+                Dim oWj8RowV As DataRowView = F.Wj8RowV(1)
+                Dim oForm As New forWj6Edit(claDatumBusi.GetWj6RowV(oWj8RowV), Enums.FunNewOrEdit.niNew_Xxk, oWj8RowV("xxklj").ToString, "", "")
+                oForm.Show()
+                oForm.Controls.Find("texXxkmc", True)(0).Text = "另一个题库"
+                z_OnDialog("提示", Sub(o)
+                                     cMess = String.Join("", o.Controls.Cast(Of Control).Select(Function(c) c.Text)) & o.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(o)?.ToString
+                                     o.Close()
+                                 End Sub)
+                CType(oForm.Controls.Find("butConfirm", True)(0), Button).PerformClick()
+                Dim lResult As Boolean = oForm.IsDisposed OrElse Not oForm.Visible
+                oForm.Close()
+                Return lResult
+            End Function)
+        Assert.False(lClosed)
+        Assert.Contains("当前‘信息库路径’中发现已有信息库了", cMess)
+    End Sub
+End Class
