@@ -203,7 +203,7 @@ Public Module DataBase
     Public Function Wj1CreateStr(ByVal oWj1bTable As DataTable, ByVal cBmc As String) As String
         Dim aFd As New List(Of String), aNames As New List(Of String)
         For i As Integer = 0 To za_Wj1Base.GetLength(0) - 1
-            aFd.Add(za_Wj1Base(i, 0) & " " & za_Wj1Base(i, 1))
+            aFd.Add(za_Wj1Base(i, 0) & " " & za_Wj1Base(i, 1) & If(za_Wj1Base(i, 1) = "ntext", " DEFAULT ''", ""))
             aNames.Add(za_Wj1Base(i, 0).ToUpper)
         Next
         If oWj1bTable IsNot Nothing Then
@@ -223,7 +223,7 @@ Public Module DataBase
     ''' <summary>CREATE TABLE wj1_bmc c (附件文本索引)</summary>
     Public Function Wj1c_CreateStr(ByVal cBmc As String) As String
         Return "CREATE TABLE wj1_" & cBmc & "c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50)" _
-            & ", wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext, wbnr_sy nvarchar(255))"
+            & ", wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext DEFAULT '', wbnr_sy nvarchar(255) DEFAULT '')"
     End Function
 #End Region
 

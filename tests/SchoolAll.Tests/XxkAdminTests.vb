@@ -44,6 +44,11 @@ Public Class XxkAdminTests
         oTimer.Start()
     End Sub
 
+    '（Mono 的）消息框的文字
+    Private Function z_MessText(ByVal oForm As Form) As String
+        Return CStr(oForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oForm))
+    End Function
+
     <Fact>
     Public Sub Wizard_CreatesLibraryFromTemplateAndShowsItsLabel()
         Dim aResult() As String = F.Ui(
@@ -71,8 +76,7 @@ Public Class XxkAdminTests
                 oForm.Show()
                 oForm.Controls.Find("texXxkmc", True)(0).Text = "另一个题库"
                 z_OnDialog("提示", Sub(o)
-                                     cMess = String.Join("", o.Controls.Cast(Of Control).Select(Function(c) c.Text)) & o.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(o)?.ToString
-                                     o.Close()
+                                     cMess = z_MessText(o) : o.Close()
                                  End Sub)
                 CType(oForm.Controls.Find("butConfirm", True)(0), Button).PerformClick()
                 Dim lResult As Boolean = oForm.IsDisposed OrElse Not oForm.Visible
@@ -81,5 +85,59 @@ Public Class XxkAdminTests
             End Function)
         Assert.False(lClosed)
         Assert.Contains("当前‘信息库路径’中发现已有信息库了", cMess)
+    End Sub
+    <Fact>
+    Public Sub Backup_FullBackupRestoredOverChangedLibraryBringsRecordsBack()
+        Dim aResult()() As String = F.Ui(
+            Function()
+                Dim oWj8RowV As DataRowView = z_NewXxk("备份测试库")
+                Try
+                    Dim cFolder As String = modGlobal.shaDataConllPath & "\备份测试"
+                    Dim aRqsj() As String = F.AddRecords(CInt(oWj8RowV("xxkbh")), "002", {"WJ1_C01", "甲"}, {"WJ1_C01", "乙"})
+                    Dim cFile As String = Path.GetTempFileName()
+                    File.WriteAllText(cFile, "附件")
+                    Assert.Equal("", claDatumBusi.AddFileToLjwj(oWj8RowV, "002", aRqsj(0), "说明.txt", cFile))
+                    Assert.Equal("", forBakAndRes.z_BakOrRes(oWj8RowV, cFolder, 0))
+                    '备份后的改动：删去一个记录及附件、加一个记录
+                    claDatumBusi.ChangeTable(oWj8RowV, "Delete From wj1_002 Where rqsj='" & aRqsj(0) & "'")
+                    Directory.Delete(claDatumBusi.GetLjwjJ(oWj8RowV, "002", aRqsj(0)), True)
+                    F.AddRecords(CInt(oWj8RowV("xxkbh")), "002", {"WJ1_C01", "丙"})
+                    Dim cMess As String = ""
+                    z_OnDialog("claDatumBusi.RestoreMdfSjk --提示", Sub(o)
+                                                                         cMess = z_MessText(o) : o.Close()
+                                                                     End Sub)
+                    Assert.Equal("", forBakAndRes.z_BakOrRes(oWj8RowV, cFolder, 3) & cMess)
+                    Return New String()() {z_Rqsj(oWj8RowV, "wj1_002"), aRqsj.OrderBy(Function(c) c).ToArray,
+                            New String() {File.ReadAllText(claDatumBusi.GetLjwjJ(oWj8RowV, "002", aRqsj(0)) & "\说明.txt"), oWj8RowV("bfklj").ToString}}
+                Finally
+                    forXxkTools.z_DeleXxk(oWj8RowV, False)
+                End Try
+            End Function)
+        Assert.Equal(aResult(1), aResult(0))
+        Assert.Equal({"附件", modGlobal.shaDataConllPath & "\备份测试"}, aResult(2))
+    End Sub
+
+    <Fact>
+    Public Sub Backup_DifferentialBackupAddsOnlyTheChangeToTheBackup()
+        Dim aResult()() As String = F.Ui(
+            Function()
+                Dim oWj8RowV As DataRowView = z_NewXxk("差异备份测试库")
+                Try
+                    Dim cFolder As String = modGlobal.shaDataConllPath & "\差异备份测试"
+                    Dim nXxkbh As Integer = CInt(oWj8RowV("xxkbh"))
+                    Dim aRqsj() As String = F.AddRecords(nXxkbh, "002", {"WJ1_C01", "甲"})
+                    Assert.Equal("", forBakAndRes.z_BakOrRes(oWj8RowV, cFolder, 0))
+                    '备份库中另有的记录：差异备份只重做备份以后的改动，不重建备份库，这个记录仍在
+                    Dim oBack As DataRowView = forXxkXd.ModWj8RowV("", cFolder)
+                    claDatumBusi.ChangeTable(oBack, "Insert Into wj1_002 (rqsj, bmc, wjfl) Values ('0-只在备份中', '002', '')")
+                    Threading.Thread.Sleep(1100)
+                    Dim aNew() As String = F.AddRecords(nXxkbh, "002", {"WJ1_C01", "丙"})
+                    Assert.Equal("", forBakAndRes.z_BakOrRes(oWj8RowV, cFolder, 2))
+                    Return New String()() {z_Rqsj(oBack, "wj1_002"), New String() {"0-只在备份中", aRqsj(0), aNew(0)}.OrderBy(Function(c) c).ToArray}
+                Finally
+                    forXxkTools.z_DeleXxk(oWj8RowV, False)
+                End Try
+            End Function)
+        Assert.Equal(aResult(1), aResult(0))
     End Sub
 End Class

@@ -25,8 +25,8 @@ INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_t
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000013', '101', 'WJ1_C82', '姓名', 20, 80, 2, '', 0, 0);
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000014', '101', 'WJ1_C83', '考试编号', 20, 100, 3, '', 0, 0);
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000015', '101', 'WJ1_I81', '成绩', 4, 60, 4, '', 0, 0);
-CREATE TABLE wj1_101 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext, wjzy ntext, rowfcolor int, WJ1_C81 nvarchar(20), WJ1_C82 nvarchar(20), WJ1_C83 nvarchar(20), WJ1_I81 int);
-CREATE TABLE wj1_101c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext, wbnr_sy nvarchar(255));
+CREATE TABLE wj1_101 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext DEFAULT '', wjzy ntext DEFAULT '', rowfcolor int, WJ1_C81 nvarchar(20), WJ1_C82 nvarchar(20), WJ1_C83 nvarchar(20), WJ1_I81 int);
+CREATE TABLE wj1_101c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext DEFAULT '', wbnr_sy nvarchar(255) DEFAULT '');
 
 -- 数据表 102 数学: 分类 (wj2)、字段 (wj1b)、记录表及附件文本表
 INSERT INTO wj2 (bkey, bmc, wjfl, flsm, flsx) VALUES ('202401020000000000016', '102', '', '不分类型', '');
@@ -38,8 +38,8 @@ INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_t
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000022', '102', 'WJ1_C82', '姓名', 20, 80, 2, '', 0, 0);
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000023', '102', 'WJ1_C83', '考试编号', 20, 100, 3, '', 0, 0);
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000024', '102', 'WJ1_I81', '成绩', 4, 60, 4, '', 0, 0);
-CREATE TABLE wj1_102 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext, wjzy ntext, rowfcolor int, WJ1_C81 nvarchar(20), WJ1_C82 nvarchar(20), WJ1_C83 nvarchar(20), WJ1_I81 int);
-CREATE TABLE wj1_102c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext, wbnr_sy nvarchar(255));
+CREATE TABLE wj1_102 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext DEFAULT '', wjzy ntext DEFAULT '', rowfcolor int, WJ1_C81 nvarchar(20), WJ1_C82 nvarchar(20), WJ1_C83 nvarchar(20), WJ1_I81 int);
+CREATE TABLE wj1_102c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext DEFAULT '', wbnr_sy nvarchar(255) DEFAULT '');
 
 -- 数据表 103 英语: 分类 (wj2)、字段 (wj1b)、记录表及附件文本表
 INSERT INTO wj2 (bkey, bmc, wjfl, flsm, flsx) VALUES ('202401020000000000025', '103', '', '不分类型', '');
@@ -51,8 +51,8 @@ INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_t
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000031', '103', 'WJ1_C82', '姓名', 20, 80, 2, '', 0, 0);
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000032', '103', 'WJ1_C83', '考试编号', 20, 100, 3, '', 0, 0);
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000033', '103', 'WJ1_I81', '成绩', 4, 60, 4, '', 0, 0);
-CREATE TABLE wj1_103 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext, wjzy ntext, rowfcolor int, WJ1_C81 nvarchar(20), WJ1_C82 nvarchar(20), WJ1_C83 nvarchar(20), WJ1_I81 int);
-CREATE TABLE wj1_103c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext, wbnr_sy nvarchar(255));
+CREATE TABLE wj1_103 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext DEFAULT '', wjzy ntext DEFAULT '', rowfcolor int, WJ1_C81 nvarchar(20), WJ1_C82 nvarchar(20), WJ1_C83 nvarchar(20), WJ1_I81 int);
+CREATE TABLE wj1_103c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext DEFAULT '', wbnr_sy nvarchar(255) DEFAULT '');
 
 -- 数据表 403 考试细目: 分类 (wj2)、字段 (wj1b)、记录表及附件文本表
 INSERT INTO wj2 (bkey, bmc, wjfl, flsm, flsx) VALUES ('202401020000000000034', '403', '', '不分类型', '');
@@ -67,13 +67,13 @@ INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_t
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000041', '403', 'WJ1_I04', '良好分', 4, 60, 6, '', 0, 0);
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000042', '403', 'WJ1_I05', '中等分', 4, 60, 7, '', 0, 0);
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000043', '403', 'WJ1_I06', '及格分', 4, 60, 8, '', 0, 0);
-CREATE TABLE wj1_403 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext, wjzy ntext, rowfcolor int, WJ1_C83 nvarchar(20), WJ1_C84 nvarchar(20), WJ1_T03 datetime, WJ1_I81 int, WJ1_I03 int, WJ1_I04 int, WJ1_I05 int, WJ1_I06 int);
-CREATE TABLE wj1_403c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext, wbnr_sy nvarchar(255));
+CREATE TABLE wj1_403 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext DEFAULT '', wjzy ntext DEFAULT '', rowfcolor int, WJ1_C83 nvarchar(20), WJ1_C84 nvarchar(20), WJ1_T03 datetime, WJ1_I81 int, WJ1_I03 int, WJ1_I04 int, WJ1_I05 int, WJ1_I06 int);
+CREATE TABLE wj1_403c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext DEFAULT '', wbnr_sy nvarchar(255) DEFAULT '');
 
 -- 数据表 903 考试单元: 分类 (wj2)、字段 (wj1b)、记录表及附件文本表
 INSERT INTO wj2 (bkey, bmc, wjfl, flsm, flsx) VALUES ('202401020000000000044', '903', '', '不分类型', '');
 INSERT INTO wj2 (bkey, bmc, wjfl, flsm, flsx) VALUES ('202401020000000000045', '903', 'zzzzzz', '废纸篓', 'zzzzzz');
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000046', '903', 'WJ1_C01', '单元名称', 50, 150, 1, '', 0, 0);
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401020000000000047', '903', 'WJ1_I02', '单元分数', 4, 60, 2, '', 0, 0);
-CREATE TABLE wj1_903 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext, wjzy ntext, rowfcolor int, WJ1_C01 nvarchar(50), WJ1_I02 int);
-CREATE TABLE wj1_903c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext, wbnr_sy nvarchar(255));
+CREATE TABLE wj1_903 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext DEFAULT '', wjzy ntext DEFAULT '', rowfcolor int, WJ1_C01 nvarchar(50), WJ1_I02 int);
+CREATE TABLE wj1_903c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext DEFAULT '', wbnr_sy nvarchar(255) DEFAULT '');

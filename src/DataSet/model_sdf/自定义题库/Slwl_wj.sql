@@ -35,8 +35,8 @@ INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_t
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401010000000000016', '002', 'WJ1_I98', '使用次数', 6, 60, 8, '', 0, 0);
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401010000000000017', '002', 'WJ1_Tad', '编写时间', 0, 130, 9, '', 0, 0);
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401010000000000018', '002', 'WJ1_T02', '修改时间', 0, 130, 10, '', 0, 0);
-CREATE TABLE wj1_002 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext, wjzy ntext, rowfcolor int, WJ1_I99 int, WJ1_Ctx nvarchar(20), WJ1_C01 nvarchar(255), WJ1_I02 int, WJ1_I03 int, WJ1_I04 int, WJ1_C02 nvarchar(100), WJ1_I98 int, WJ1_Tad datetime, WJ1_T02 datetime);
-CREATE TABLE wj1_002c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext, wbnr_sy nvarchar(255));
+CREATE TABLE wj1_002 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext DEFAULT '', wjzy ntext DEFAULT '', rowfcolor int, WJ1_I99 int, WJ1_Ctx nvarchar(20), WJ1_C01 nvarchar(255), WJ1_I02 int, WJ1_I03 int, WJ1_I04 int, WJ1_C02 nvarchar(100), WJ1_I98 int, WJ1_Tad datetime, WJ1_T02 datetime);
+CREATE TABLE wj1_002c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext DEFAULT '', wbnr_sy nvarchar(255) DEFAULT '');
 
 -- 数据表 997 试题使用记录: 分类 (wj2)、字段 (wj1b)、记录表及附件文本表
 INSERT INTO wj2 (bkey, bmc, wjfl, flsm, flsx) VALUES ('202401010000000000019', '997', '', '不分类型', '');
@@ -46,5 +46,5 @@ INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_t
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401010000000000023', '997', 'WJ1_T01', '使用日期', 0, 130, 3, '', 0, 0);
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401010000000000024', '997', 'WJ1_C03', '试卷标识', 30, 150, 4, '', 0, 0);
 INSERT INTO wj1b (uniquekey, bmc, sx_zd, sx_mc, sx_cd, sx_kd, sx_sx, sx_bz, sx_tp, sx_yh) VALUES ('202401010000000000025', '997', 'WJ1_I01', '题号', 4, 50, 5, '', 0, 0);
-CREATE TABLE wj1_997 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext, wjzy ntext, rowfcolor int, WJ1_C01 nvarchar(100), WJ1_C02 nvarchar(50), WJ1_T01 datetime, WJ1_C03 nvarchar(30), WJ1_I01 int);
-CREATE TABLE wj1_997c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext, wbnr_sy nvarchar(255));
+CREATE TABLE wj1_997 (rqsj nvarchar(50) NOT NULL PRIMARY KEY, bmc nvarchar(10), wjfl nvarchar(100), wjdj int, yhname nvarchar(50), wj1mtime datetime, rqsj_p nvarchar(50), bmc_p nvarchar(10), filenames ntext DEFAULT '', wjzy ntext DEFAULT '', rowfcolor int, WJ1_C01 nvarchar(100), WJ1_C02 nvarchar(50), WJ1_T01 datetime, WJ1_C03 nvarchar(30), WJ1_I01 int);
+CREATE TABLE wj1_997c (uniquekey nvarchar(50) NOT NULL PRIMARY KEY, rqsj_1c nvarchar(50), wjmc_1c nvarchar(255), wjcc_1c int, xgrq_1c datetime, wbnr_1c ntext DEFAULT '', wbnr_sy nvarchar(255) DEFAULT '');
