@@ -15,7 +15,7 @@ Public Class forSystemSet
     Private Sub butConfirm_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butConfirm.Click
         Dim cPicFile As String = CjFileBrowser1.texFile.Text.Trim
         If texMcXxk.Text.Trim = "" Then MessageBox.Show("称呼不能为空！", "提示") : Exit Sub
-        If cPicFile <> "" AndAlso Not IO.File.Exists(cPicFile) Then MessageBox.Show("图片文件不存在！", "提示") : Exit Sub
+        If cPicFile <> "" AndAlso cPicFile <> dllEvrerel_cj2.claPubuni2.MainPicFile AndAlso Not IO.File.Exists(cPicFile) Then MessageBox.Show("图片文件不存在！", "提示") : Exit Sub
         dllEvrerel_cj2.claPubuni2.cMc_Xxk = texMcXxk.Text.Trim
         If cPicFile <> dllEvrerel_cj2.claPubuni2.MainPicFile Then
             dllEvrerel_cj2.claPubuni2.MainPicFile = cPicFile

@@ -140,4 +140,112 @@ Public Class XxkAdminTests
             End Function)
         Assert.Equal(aResult(1), aResult(0))
     End Sub
+    <Fact>
+    Public Sub Tools_AddsFieldAndTableFromTemplateToALibrary()
+        Dim aResult()() As String = F.Ui(
+            Function()
+                Dim oWj8RowV As DataRowView = z_NewXxk("工具测试库")
+                Try
+                    Assert.Equal("", forXxkTools.z_AddZd(oWj8RowV, "002", "备注", "WJ1_C05"))
+                    Assert.Equal("", forXxkTools.z_NewXm(oWj8RowV, "002", "试题二"))
+                    Dim oWj5 As DataView = claDatumBusi.GetWj5View(oWj8RowV)
+                    Dim oWj1b As DataTable = claDatumBusi.GetXxkTable("wj1b", oWj8RowV, "Select sx_zd, sx_mc From wj1b Where bmc='003' Order By sx_sx")
+                    Dim oWj1 As DataTable = claDatumBusi.GetXxkTable("wj1_003", oWj8RowV, "Select * From wj1_003 Where 1=2")
+                    Return New String()() {
+                        oWj5.Cast(Of DataRowView).Select(Function(o) o("bmc").ToString.Trim & ":" & o("bxm").ToString.Trim).ToArray,
+                        oWj1b.Rows.Cast(Of DataRow).Select(Function(o) o("sx_zd").ToString.Trim & ":" & o("sx_mc").ToString.Trim).Skip(9).ToArray,
+                        New String() {oWj1.Columns.Contains("WJ1_C05").ToString, claDatumBusi.GetXxkTable("wj2", oWj8RowV, "Select * From wj2 Where bmc='003'").Rows.Count.ToString}}
+                Finally
+                    forXxkTools.z_DeleXxk(oWj8RowV, False)
+                End Try
+            End Function)
+        Assert.Equal({"002:试题", "997:试题使用记录", "998:试题篮", "003:试题二"}, aResult(0))
+        Assert.Equal({"WJ1_T02:修改时间", "WJ1_C05:备注"}, aResult(1))
+        Assert.Equal({"True", "5"}, aResult(2))
+    End Sub
+
+    <Fact>
+    Public Sub Tools_DeleteRemovesLibraryFilesAndDetachKeepsThem()
+        Dim oDele As DataRowView = F.Ui(Function() z_NewXxk("删除测试库"))
+        Dim oDetach As DataRowView = F.Ui(Function() z_NewXxk("分离测试库"))
+        Dim cDele As String = oDele("xxklj").ToString, cDetach As String = oDetach("xxklj").ToString
+        Dim nDele As Integer = CInt(oDele("xxkbh")), nDetach As Integer = CInt(oDetach("xxkbh"))
+        z_ShowXxkNew()    '删除只对已连接（有数据表菜单）的信息库进行
+        Try
+            F.Ui(Sub()
+                     Assert.Equal("", forXxkTools.z_DeleXxk(oDele, True))
+                     Assert.Equal("", forXxkTools.z_DeleXxk(oDetach, False))
+                 End Sub)
+        Finally
+            z_ShowXxkNew()
+        End Try
+        Assert.False(Directory.Exists(cDele))
+        Assert.True(File.Exists(cDetach & "\Slwl_wj.sdf"))
+        Assert.Equal(0, CInt(F.Ui(Function() claDatumBusi.GetJlScalar("Select Count(*) From wj8 Where xxkbh IN (" & nDele & ", " & nDetach & ")"))))
+        Assert.Equal(2, F.Ui(Function() modGloba2.shaWJ8_v.Count))
+    End Sub
+
+    <Fact>
+    Public Sub Tools_RepairRewritesLibraryFileAndReportsUnreadableOne()
+        Dim cBad As String = Path.Combine(F.cDataPath, "坏库.sdf")
+        File.WriteAllText(cBad, "不是数据库")
+        Dim aResult() As String = F.Ui(Function() {forXxkTools.z_RepareSjk_sdf(F.Wj8RowV(2)("xxklj").ToString & "\Slwl_wj.sdf"), forXxkTools.z_RepareSjk_sdf(cBad)})
+        Assert.Equal("", aResult(0))
+        Assert.StartsWith("修复数据库‘" & cBad & "’有误：", aResult(1))
+    End Sub
+
+    <Fact>
+    Public Sub SystemSet_SavedAndReadBackAtNextStart()
+        Dim aResult() As String = F.Ui(
+            Function()
+                Dim cOld As String = claPubuni2.cMc_Xxk, aOldMenu() As String = claPriPar_a.z_GetSystemSe_b()
+                Try
+                    Dim oForm As New forSystemSet
+                    oForm.Show()
+                    oForm.Controls.Find("texMcXxk", True)(0).Text = "资料库"
+                    z_OnDialog("菜单设置", Sub(o)
+                                             CType(o.Controls.Find("cheStudScore", True)(0), CheckBox).Checked = False
+                                             CType(o.Controls.Find("butConfirm", True)(0), Button).PerformClick()
+                                         End Sub)
+                    CType(oForm.Controls.Find("butMenuSet", True)(0), Button).PerformClick()
+                    CType(oForm.Controls.Find("butConfirm", True)(0), Button).PerformClick()
+                    claPubuni2.cMc_Xxk = "信息库"
+                    claPubuni2.InitPropValue()      '同下次启动（MainMdiForm.z_Load）
+                    Return {claPubuni2.cMc_Xxk, String.Join(",", claPriPar_a.z_GetSystemSe_b())}
+                Finally
+                    claPubuni2.cMc_Xxk = cOld : claPubuni2.SavePubunit()
+                    claPriPar_a.z_PutSystemSe_b(aOldMenu) : F.oMain.z_MenuSet(aOldMenu)
+                End Try
+            End Function)
+        Assert.Equal({"资料库", "True,False"}, aResult)
+    End Sub
+
+    <Fact>
+    Public Sub ToolBar_ChosenButtonsSavedAndShownAtNextStart()
+        Dim aResult() As Boolean = F.Ui(
+            Function()
+                Dim oStrip As ToolStrip = CType(F.oMain.Controls.Find("ToolStrip1", True)(0), ToolStrip)
+                Dim oItem As ToolStripItem = oStrip.Items("TB1XXKXD")
+                Dim cOld As String = claPubuni2.MainToolStrip
+                Try
+                    '对话框中第一项（信息库向导）不勾选
+                    z_OnDialog("快捷工具条", Sub(o)
+                                            Dim oList As CheckedListBox = CType(o, dllEvrerel_cj2.for_Mod1).SpliForm.Panel1.Controls.OfType(Of CheckedListBox).First
+                                            oList.SetItemChecked(0, False)
+                                            CType(o, dllEvrerel_cj2.for_Mod1).butConfirm.PerformClick()
+                                        End Sub)
+                    Dim lChanged As Boolean = modToolStrip.ShowTooSetForm1(oStrip)
+                    Dim lShown As Boolean = oItem.Available
+                    '下次启动：按保存的设置显示
+                    oItem.Available = True : claPubuni2.MainToolStrip = ""
+                    claPubuni2.InitPropValue()
+                    modToolStrip.ToolStripSet1(oStrip, claPubuni2.MainToolStrip)
+                    Return {lChanged, lShown, oItem.Available, oStrip.Items("TB1WJJS").Available}
+                Finally
+                    claPubuni2.MainToolStrip = cOld : claPubuni2.SavePubunit()
+                    oItem.Available = True : oItem.Tag = Nothing
+                End Try
+            End Function)
+        Assert.Equal({True, False, False, True}, aResult)
+    End Sub
 End Class
