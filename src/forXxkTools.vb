@@ -42,7 +42,9 @@ Public Class forXxkTools
             Dim cErr As String = z_RepareSjk_sdf(cXxklj & "\Slwl_wj.sdf")
             MessageBox.Show(If(cErr = "", "修复完成！", cErr), "提示")
         ElseIf sender Is butProperty Then
-            If z_XxkProperty(oWj8RowV) Then My.Forms.MainMdiForm.z_ShowXxkNew()
+            If Not z_XxkProperty(oWj8RowV) Then Exit Sub
+            lisXxk.Items(lisXxk.SelectedIndex) = oWj8RowV("xxkmc").ToString.Trim
+            My.Forms.MainMdiForm.z_ShowXxkNew()
         ElseIf sender Is butDelete Then
             Dim oResult As DialogResult = MessageBox.Show("是：删除信息库‘" & lisXxk.Text & "’的数据库及全部附件；" & vbCrLf & _
                 "否：只从信息库列表中移去（分离），不删除文件。", "删除信息库", MessageBoxButtons.YesNoCancel)
