@@ -89,8 +89,10 @@ Public Class forXxkTools
         zo_XmStrip.Close()
         Dim oWj8RowV As DataRowView = dllEvrerel_cj2.modGloba2.shaWJ8_v(lisXxk.SelectedIndex)
         Dim cBmc As String = CType(sender, ToolStripMenuItem).Name
-        Dim oWj1bView As DataView = claDatumBusi.GetWj1bView("wj1b", oWj8RowV, "Select * From wj1b Where bmc='" & cBmc & "' Order By sx_sx", "")
+        Dim oWj1bView As DataView = claDatumBusi.GetWj1bView("wj1b", oWj8RowV, "Select * From wj1b Order By sx_sx", "")
         If oWj1bView Is Nothing Then MessageBox.Show("读取字段设置有误！", "提示") : Exit Sub
+        Dim oWj1b As DataTable = New DataView(oWj1bView.Table, "bmc='" & cBmc & "'", "sx_sx", DataViewRowState.CurrentRows).ToTable
+        oWj1b.AcceptChanges() : oWj1bView = oWj1b.DefaultView
         If e.ClickedItem.Name = "Zdzd" Then
             Dim ofWj1bEdit As New forWj1bEdit_a(oWj1bView)
             If ofWj1bEdit.ShowDialog() <> DialogResult.OK Then Exit Sub
@@ -176,8 +178,8 @@ Public Class forXxkTools
     ''' <summary>在信息库 oWj8RowV 的数据表 cBmc 中添加字段 cSxZd（名称 cSxmc）：字段定义（wj1b）及记录表的栏目；返回错误信息</summary>
     Public Shared Function z_AddZd(ByVal oWj8RowV As DataRowView, ByVal cBmc As String, ByVal cSxmc As String, ByVal cSxZd As String) As String
         Dim nLen As Integer = If(cSxZd.StartsWith("WJ1_C", StringComparison.OrdinalIgnoreCase), 50, 0)
-        Dim oSx As Object = claDatumBusi.GetXmTbScalar(oWj8RowV, "Select Max(sx_sx) From wj1b Where bmc='" & cBmc.Replace("'", "''") & "'")
-        Dim nSx As Double = If(oSx Is Nothing OrElse oSx Is DBNull.Value, 0, CDbl(oSx)) + 1
+        Dim oSx As Object = claDatumBusi.GetXxkTable("wj1b", oWj8RowV, "Select bmc, sx_sx From wj1b").Compute("Max(sx_sx)", "bmc='" & cBmc & "'")
+        Dim nSx As Double = If(oSx Is DBNull.Value, 0, CDbl(oSx)) + 1
         Dim cKey As String = dllEvrerel_cj.modUniqueId.UniqueStr()
         Dim cWhere As String = " Where uniquekey='" & cKey & "'"
         Dim cErr As String = claDatumBusi.ChangeTable(oWj8RowV, _

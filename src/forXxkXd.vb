@@ -107,8 +107,7 @@ Public Class forXxkXd
         If cWj6Change <> "" Then claDatumBusi.ChangeTable(oWj8RowV_new, "Update wj6 Set" & cWj6Change)
 
         oNewRow("xxklj") = claDatumBusi.GetXxkljInit(cXxklj)
-        claDatumBusi.ChangeJlTable("Insert Into Wj8 " _
-            & dllEvrerel_cj.DataBase.InsertFdValExpe(oNewRow, ",Tmp_nConn,Tmp_cXxkRelaPath,Tmp_nXxkFull,Tmp_nAcceKeepDays,"))
+        dllEvrerel_cj.DatumDea_s.AddFromTable(dllEvrerel_cj.modGlobal.shaDataConllPath & "\JL.sdf", "wj8", dllEvrerel_cj.DataBase.NewRow(oNewRow).Table)
         oNewRow("xxklj") = cXxklj
         oNewRow("YhName") = "u--k" : oNewRow("AccessMm") = "<ACCESS_PASSWORD>"
         dllEvrerel_cj2.modGloba2.shaWJ8_v.Table.Rows.Add(oNewRow)

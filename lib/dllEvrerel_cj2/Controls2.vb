@@ -182,7 +182,7 @@ Public Class cjCombItemsEdit
         CjTextBox1 = New dllEvrerel_cj.cjTextBox
         CjLabel1.Text = "候选值 (每行一项, 第一项为默认值)："
         CjLabel1.Dock = DockStyle.Top
-        CjTextBox1.Multiline = True
+        CjTextBox1.Multiline = True : CjTextBox1.AcceptsReturn = True   '每行一项: 回车换行, 不是“确定”
         CjTextBox1.ScrollBars = ScrollBars.Vertical
         CjTextBox1.Dock = DockStyle.Fill
         Me.Controls.Add(CjTextBox1)
