@@ -39,18 +39,16 @@ Public Class forXxkXd
     Private Sub butNewXxk_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butNewXxk.Click
         zo_ModStrip = New claXxkCMStrip(0, butNewXxk.Font.Size)
         modCMStripCre_a.z_XxkStripAdd(zo_ModStrip)
+        For Each oItem As ToolStripMenuItem In zo_ModStrip.Items.OfType(Of ToolStripMenuItem)()
+            If oItem.HasDropDownItems Then AddHandler oItem.DropDown.ItemClicked, AddressOf zo_ModStrip_ItemClicked
+        Next
         zo_ModStrip.Show(butNewXxk, New Point(0, butNewXxk.Height))
     End Sub
 
     '样板菜单及其学科子菜单（初中题库等）中的样板项
     Private Sub zo_ModStrip_ItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles zo_ModStrip.ItemClicked
         Dim oItem As ToolStripMenuItem = TryCast(e.ClickedItem, ToolStripMenuItem)
-        If oItem Is Nothing Then Exit Sub
-        If oItem.HasDropDownItems Then
-            RemoveHandler oItem.DropDown.ItemClicked, AddressOf zo_ModStrip_ItemClicked
-            AddHandler oItem.DropDown.ItemClicked, AddressOf zo_ModStrip_ItemClicked
-            Exit Sub
-        End If
+        If oItem Is Nothing OrElse oItem.HasDropDownItems Then Exit Sub
         zo_ModStrip.Close()
         z_NewXxk(oItem)
     End Sub
