@@ -748,7 +748,7 @@ Public Class MainMdiForm
     End Sub
 
     '－－－－－－－－－－－－－ 信息库分类别菜单 － 名称设置 －－－－－－－－－－－－－
-    Private Sub z_XxkFl_mc()
+    Public Sub z_XxkFl_mc()
         M1XXKXD.Text = claPubuni2.cMc_Xxk & "向导" : M3PackTable.Text = "清理" & claPubuni2.cMc_Xxk
         M3XxkTools.Text = claPubuni2.cMc_Xxk & "工具"
 

@@ -19,9 +19,10 @@ Public Class forSystemSet
         dllEvrerel_cj2.claPubuni2.cMc_Xxk = texMcXxk.Text.Trim
         If cPicFile <> dllEvrerel_cj2.claPubuni2.MainPicFile Then
             dllEvrerel_cj2.claPubuni2.MainPicFile = cPicFile
-            If cPicFile <> "" Then My.Forms.MainMdiForm.Panel1.BackgroundImage = Image.FromFile(cPicFile)
+            My.Forms.MainMdiForm.Panel1.BackgroundImage = If(cPicFile <> "", Image.FromFile(cPicFile), Nothing)
         End If
         dllEvrerel_cj2.claPubuni2.SavePubunit()
+        My.Forms.MainMdiForm.z_XxkFl_mc()
         z_close(1)
     End Sub
 End Class

@@ -209,15 +209,16 @@ Public Class XxkAdminTests
                                          End Sub)
                     CType(oForm.Controls.Find("butMenuSet", True)(0), Button).PerformClick()
                     CType(oForm.Controls.Find("butConfirm", True)(0), Button).PerformClick()
+                    Dim cShown As String = CType(F.oMain.Controls.Find("ToolStrip1", True)(0), ToolStrip).Items("TB1XXKXD").ToolTipText
                     claPubuni2.cMc_Xxk = "信息库"
                     claPubuni2.InitPropValue()      '同下次启动（MainMdiForm.z_Load）
-                    Return {claPubuni2.cMc_Xxk, String.Join(",", claPriPar_a.z_GetSystemSe_b())}
+                    Return {cShown, claPubuni2.cMc_Xxk, String.Join(",", claPriPar_a.z_GetSystemSe_b())}
                 Finally
-                    claPubuni2.cMc_Xxk = cOld : claPubuni2.SavePubunit()
+                    claPubuni2.cMc_Xxk = cOld : claPubuni2.SavePubunit() : F.oMain.z_XxkFl_mc()
                     claPriPar_a.z_PutSystemSe_b(aOldMenu) : F.oMain.z_MenuSet(aOldMenu)
                 End Try
             End Function)
-        Assert.Equal({"资料库", "True,False"}, aResult)
+        Assert.Equal({"资料库向导", "资料库", "True,False"}, aResult)
     End Sub
 
     <Fact>
