@@ -37,6 +37,7 @@ Public Class forBakAndRes
         Dim cErr As String = z_BakOrRes(oWj8RowV, cFolder, nOper)
         Me.Cursor = Cursors.Default
         If cErr <> "" Then MessageBox.Show(cErr, "备份与恢复 --有误") : Exit Sub
+        If nOper = 3 Then My.Forms.MainMdiForm.z_ShowXxkNew() '恢复后数据表可能不同，重建主界面的数据表菜单
         MessageBox.Show(If(nOper = 3, "恢复", "备份") & "完成！", "提示")
         z_close(1)
     End Sub

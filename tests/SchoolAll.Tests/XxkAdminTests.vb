@@ -118,6 +118,26 @@ Public Class XxkAdminTests
     End Sub
 
     <Fact>
+    Public Sub Backup_AttachmentsOnlyCopiesTheAttachmentFolders()
+        Dim aResult() As Boolean = F.Ui(
+            Function()
+                Dim oWj8RowV As DataRowView = z_NewXxk("附件备份测试库")
+                Try
+                    Dim cFolder As String = modGlobal.shaDataConllPath & "\附件备份测试"
+                    Dim aRqsj() As String = F.AddRecords(CInt(oWj8RowV("xxkbh")), "002", {"WJ1_C01", "甲"})
+                    Dim cFile As String = Path.GetTempFileName()
+                    File.WriteAllText(cFile, "附件")
+                    Assert.Equal("", claDatumBusi.AddFileToLjwj(oWj8RowV, "002", aRqsj(0), "说明.txt", cFile))
+                    Assert.Equal("", forBakAndRes.z_BakOrRes(oWj8RowV, cFolder, 1))
+                    Return {File.Exists(cFolder & "\Slwl_fj\Ljwj_002\" & aRqsj(0) & "\说明.txt"), File.Exists(cFolder & "\Slwl_wj.sdf")}
+                Finally
+                    forXxkTools.z_DeleXxk(oWj8RowV, False)
+                End Try
+            End Function)
+        Assert.Equal({True, False}, aResult)
+    End Sub
+
+    <Fact>
     Public Sub Backup_DifferentialBackupAddsOnlyTheChangeToTheBackup()
         Dim aResult()() As String = F.Ui(
             Function()
