@@ -8,4 +8,24 @@ Public Module modDeleteFile
         Next
         Return aRqsj
     End Function
+
+    ''' <summary>
+    ''' 数据管理器 oManager 中选中的记录 oSeleView 移到‘废纸篓’（wjfl='zzzzzz'），lDelete 时彻底删除（包括附件文件夹）；
+    ''' 随后从表格中去掉。返回错误信息（"" 为无误）。
+    ''' </summary>
+    Public Function z_DeleteFile(ByVal oManager As forFileMana_, ByVal oSeleView As DataView, ByVal lDelete As Boolean) As String
+        Dim aRqsj() As String = z_GetRqsjArr(oSeleView), cErr As String
+        If lDelete Then
+            cErr = claDatumBusi.Wj1DelFromTb(oManager.Wj8RowV, oSeleView, oManager.zo_WaitMess)
+        Else
+            Dim cSql As String = "Update wj1_" & oManager.wj5RowV("bmc").ToString.Trim & " Set wjfl='zzzzzz' Where rqsj= ?"
+            Dim aSql(aRqsj.Length - 1) As String
+            For i As Integer = 0 To aSql.Length - 1
+                aSql(i) = cSql
+            Next
+            cErr = claDatumBusi.ChangeTable(oManager.Wj8RowV, aSql, aRqsj, dllEvrerel_cj.Enums.DatumOperDetail.Modify)
+        End If
+        oManager.DelSeleDtView(aRqsj, False)
+        Return cErr
+    End Function
 End Module

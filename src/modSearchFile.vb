@@ -4,9 +4,7 @@ Public Module modSearchFile
     '新的检索记录行 (SearRecno 的结构, 已加入其表; 文字为 "", 数值为 0, 日期为当前时间)
     Public Function CreaSearRow() As DataRow
         Dim oTable As DataTable = claDatumBusi.GetJlTable("SearRecno", "Select * From SearRecno Where 1=0")
-        Dim oRow As DataRow = DataBase.Wj1NewRow(oTable, "")
-        oTable.Rows.Add(oRow)
-        Return oRow
+        Return DataBase.Wj1NewRow(oTable, "")
     End Function
 
     '检索范围的说明: 信息库名称 / 数据表 / 类别

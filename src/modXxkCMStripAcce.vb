@@ -135,10 +135,21 @@ Public Module modXxkCMStripAcce
         Return oStrip.zen_XxkQx
     End Function
 
+    ''' <summary>在‘文件标识’窗口（forWjnrQx）中输入了正确标识的记录（rqsj）</summary>
+    Public za_WjnrQx_rqsj As New List(Of String)
+
     ''' <summary>
     ''' 当前用户对记录 oWj1Row 的文件内容的访问权限：0 可访问，大于 0 不可访问（2 及以上为完全受限）。
+    ''' 即记录的文件等级（wjdj）超出当前用户在其数据表中允许的等级（WjdjAllow_i，0 为不限）的级数；
+    ''' lFlag 为 True 时，已输入‘文件标识’的记录（超出 1 级）可访问。
     ''' </summary>
     Public Function z_CheckWjnrQx(ByVal oWj1Row As DataRow, ByVal lFlag As Boolean) As Integer
-        Throw New NotImplementedException()
+        Dim oWj5RowV As DataRowView = GetWj5RowV(dllEvrerel_cj2.claPubuni2.CurXxkbh, oWj1Row("bmc").ToString)
+        If oWj5RowV Is Nothing Then Return 2
+        Dim nAllow As Integer = CInt(Val(oWj5RowV("WjdjAllow_i").ToString))
+        If nAllow <= 0 OrElse Not oWj1Row.Table.Columns.Contains("wjdj") Then Return 0
+        Dim nQx As Integer = Math.Max(0, CInt(Val(oWj1Row("wjdj").ToString)) - nAllow)
+        If nQx = 1 AndAlso lFlag AndAlso za_WjnrQx_rqsj.Contains(oWj1Row("rqsj").ToString.Trim) Then Return 0
+        Return nQx
     End Function
 End Module

@@ -78,7 +78,7 @@ Public Module DataBase
 #End Region
 
 #Region "行与表"
-    ''' <summary>新行: 各栏目填默认值 (文字 ""、数值 0、日期 当前时间), 用户名栏目为 cYhname; 不加入表</summary>
+    ''' <summary>新行: 各栏目填默认值 (文字 ""、数值 0、日期 当前时间), 用户名栏目为 cYhname; 已加入表 (如 z_AddTb_903 由表保存各行)</summary>
     Public Function Wj1NewRow(ByVal oTable As DataTable, ByVal cYhname As String) As DataRow
         If oTable Is Nothing Then Return Nothing
         Dim oRow As DataRow = oTable.NewRow
@@ -96,6 +96,7 @@ Public Module DataBase
             End Select
         Next
         If cYhname <> "" AndAlso oTable.Columns.Contains("yhname") Then oRow("yhname") = cYhname
+        oTable.Rows.Add(oRow)
         Return oRow
     End Function
 

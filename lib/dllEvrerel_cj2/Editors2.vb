@@ -174,8 +174,16 @@ Public Class cjNumerBut
         Return butNum.Visible
     End Function
 
+    '值为同一面板中各考试单元 (WJ1_ITmp_n, 排在本字段之后) 的分数之和
     Private Sub butNum_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butNum.Click
-        Throw New NotImplementedException()
+        If Me.Parent Is Nothing Then Exit Sub
+        Dim nSum As Decimal = 0
+        For Each oCtrl As Control In Me.Parent.Controls
+            If TypeOf oCtrl Is cjCombNumer_sz AndAlso oCtrl.Name.StartsWith("WJ1_ITmp_", StringComparison.OrdinalIgnoreCase) Then
+                nSum += CType(oCtrl, cjCombNumer_sz).CjNumeric1.Value
+            End If
+        Next
+        z_Value(nSum.ToString(Globalization.CultureInfo.InvariantCulture))
     End Sub
 End Class
 
@@ -265,6 +273,31 @@ Public Class cj2TexBut
 
     '从信息库中选取记录, 填入两个文字框
     Private Sub CjButton1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CjButton1.Click
-        Throw New NotImplementedException()
+        If zo_Form Is Nothing OrElse zo_Form.zo_GetXxkTable Is Nothing OrElse modGloba2.shaWJ8_v Is Nothing Then Exit Sub
+        Dim oWj8RowV As DataRowView = Nothing
+        For Each oRowV As DataRowView In modGloba2.shaWJ8_v
+            If CInt(oRowV("xxkbh")) = zn_Xxkbh Then oWj8RowV = oRowV : Exit For
+        Next
+        If oWj8RowV Is Nothing Then Exit Sub
+        Dim cFields As String = zc_Flag1 & If(zc_Flag2 = "", "", ", " & zc_Flag2)
+        Dim oTable As DataTable = zo_Form.zo_GetXxkTable("wj1_" & zc_Bmc, oWj8RowV, "Select Distinct " & cFields & " From wj1_" & zc_Bmc & _
+                " Where (wjfl IS NULL OR wjfl<>'zzzzzz') Order By " & zc_Flag1)
+        If oTable Is Nothing OrElse oTable.Rows.Count = 0 Then
+            MessageBox.Show("没有可选取的记录！", CjGroupBox1.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
+        Dim oForm As New for_Mod1 With {.Text = CjGroupBox1.Text, .Size = New Size(320, 400)}
+        Dim oList As New ListBox With {.Dock = DockStyle.Fill, .Name = "lisSele"}
+        For Each oRow As DataRow In oTable.Rows
+            oList.Items.Add(oRow(0).ToString.Trim & If(zc_Flag2 = "", "", "  " & oRow(1).ToString.Trim))
+        Next
+        oForm.SpliForm.Panel1.Controls.Add(oList)
+        AddHandler oForm.butConfirm.Click, Sub() oForm.z_close(1)
+        AddHandler oList.DoubleClick, Sub() oForm.z_close(1)
+        If oForm.ShowDialog(Me) = DialogResult.OK AndAlso oList.SelectedIndex >= 0 Then
+            CjTextBox1.Text = oTable.Rows(oList.SelectedIndex)(0).ToString.Trim
+            If zc_Flag2 <> "" Then CjTextBox2.Text = oTable.Rows(oList.SelectedIndex)(1).ToString.Trim
+        End If
+        oForm.Dispose()
     End Sub
 End Class

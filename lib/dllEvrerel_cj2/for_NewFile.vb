@@ -13,6 +13,7 @@ Public Class for_NewFile
     Public wj1Row As DataRow                '正在编辑的记录
     Public zen_XxkPurpose As XxkPurpose     '信息库的用途
     Public zn_IsChiMana As Integer          '1: 子管理方式
+    Public zo_GetXxkTable As Func(Of String, DataRowView, String, DataTable)   '读取信息库中的表 (表名, wj8 行, Select 命令), 供 cj2TexBut 选取记录
 
     Public Sub New()
         CjPanel1 = New dllEvrerel_cj.cjPanel
