@@ -11,7 +11,7 @@ Public Module modDeleteFile
 
     ''' <summary>
     ''' 数据管理器 oManager 中选中的记录 oSeleView 移到‘废纸篓’（wjfl='zzzzzz'），lDelete 时彻底删除（包括附件文件夹）；
-    ''' 随后从表格中去掉。返回错误信息（"" 为无误）。
+    ''' 随后重新读取表格的记录（或从表格中去掉）。返回错误信息（"" 为无误）。
     ''' </summary>
     Public Function z_DeleteFile(ByVal oManager As forFileMana_, ByVal oSeleView As DataView, ByVal lDelete As Boolean) As String
         Dim aRqsj() As String = z_GetRqsjArr(oSeleView), cErr As String
@@ -25,7 +25,12 @@ Public Module modDeleteFile
             Next
             cErr = claDatumBusi.ChangeTable(oManager.Wj8RowV, aSql, aRqsj, dllEvrerel_cj.Enums.DatumOperDetail.Modify)
         End If
-        oManager.DelSeleDtView(aRqsj, False)
+        dllEvrerel_cj.modNoWaitMess.NoShow(oManager.zo_WaitMess)
+        If TypeOf oManager Is forFileManager Then
+            CType(oManager, forFileManager).NewGridView()
+        Else
+            oManager.DelSeleDtView(aRqsj, False)
+        End If
         Return cErr
     End Function
 End Module

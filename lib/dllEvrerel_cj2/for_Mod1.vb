@@ -28,6 +28,8 @@ Public Class for_Mod1
         SpliBottom.FixedPanel = FixedPanel.Panel2
         SpliBottom.IsSplitterFixed = True
         SpliBottom.Name = "SpliBottom"
+        SpliBottom.Size = New Size(300, 50)     '固定的 Panel2 容下两个按钮
+        SpliBottom.SplitterDistance = 160
         butConfirm.Name = "butConfirm"
         butConfirm.Text = "确定"
         butConfirm.Location = New Point(3, 11)
