@@ -4,7 +4,7 @@ Imports dllEvrerel_cj
 Imports dllEvrerel_cj2
 Imports SchoolAll
 
-'记录：新增（forFileNew）、修改（forFileProperty）、删除（forDeleteFile），文件内容的访问权限，考试单元的分数。
+'记录：新增（forFileNew，含学生考试成绩库的考试单元）、修改（forFileProperty）、删除（forDeleteFile），文件内容的访问权限。
 '记录放在试题库 002 的类别‘第三单元’（03）中，测试结束时删去。
 <Collection("App")>
 Public Class RecordsTests
@@ -197,15 +197,36 @@ Public Class RecordsTests
     End Sub
 
     <Fact>
-    Public Sub AddTb903_SavesEveryUnitScoreOfTheRecord()
+    Public Sub NewScoreRecord_PickedExamGivesUnitEditorsWhoseScoresAreSaved()
         F.Ui(Sub()
-                 Dim oWj8RowV As DataRowView = F.Wj8RowV(2), cRqsj As String = modUniqueId.UniqueStr()
+                 Dim oWj8RowV As DataRowView = F.Wj8RowV(2), cRqsj As String = Nothing
+                 Dim cExam As String = F.AddRecords(2, "403", {"WJ1_C83", "T-units", "WJ1_C84", "语文"})(0)
+                 F.AddRecords(2, "903", {"bmc_p", "403", "rqsj_p", cExam, "WJ1_C01", "选择题", "WJ1_I02", 40},
+                                        {"bmc_p", "403", "rqsj_p", cExam, "WJ1_C01", "作文", "WJ1_I02", 60})
                  Try
-                     Assert.Equal("", mod_NewFile_st.z_AddTb_903(oWj8RowV, "101", cRqsj, {"选择题", "填空题"}, {30, 42}))
-                     Dim oTable As DataTable = claDatumBus_st.z_GetWj1_903(oWj8RowV, "101", cRqsj)
-                     Assert.Equal({"选择题:30", "填空题:42"}, oTable.Rows.Cast(Of DataRow).Select(Function(o) o("WJ1_C01").ToString & ":" & o("WJ1_I02").ToString).ToArray)
+                     claPubuni2.CurXxkbh = 2 : claPubuni2.CurBmc = "101" : claPubuni2.Curwjfl = ""
+                     Dim oForm As New forFileNew
+                     oForm.Show()
+                     Dim oPanel As Control = oForm.CjPanel1
+                     CType(oPanel.Controls("_CtrlNewFile81-82"), cj2TexBut).CjTextBox1.Text = "S-units"
+                     CType(oPanel.Controls("_CtrlNewFile83-84"), cj2TexBut).CjTextBox1.Text = "T-units"
+                     '选定考试后，其考试单元的分数编辑器排在成绩之后
+                     CType(oPanel.Controls("WJ1_ITmp_1"), cjCombNumer_sz).CjNumeric1.Value = 35
+                     CType(oPanel.Controls("WJ1_ITmp_2"), cjCombNumer_sz).CjNumeric1.Value = 50
+                     Dim oTotal As cjNumerBut = CType(oPanel.Controls("WJ1_I81"), cjNumerBut)
+                     oTotal.butNum.PerformClick()
+                     Assert.Equal(85D, oTotal.CjNumeric1.Value)
+                     cRqsj = oForm.wj1Row("rqsj").ToString
+                     oForm.butConfirm.PerformClick()
+                     Dim oTable As DataTable = claDatumBusi.GetXxkTable("wj1_101", oWj8RowV, "Select * From wj1_101 Where rqsj='" & cRqsj & "'")
+                     Assert.Equal({"S-units", "T-units", "85"}, {oTable.Rows(0)("WJ1_C81").ToString, oTable.Rows(0)("WJ1_C83").ToString, oTable.Rows(0)("WJ1_I81").ToString})
+                     oTable = claDatumBus_st.z_GetWj1_903(oWj8RowV, "101", cRqsj)
+                     Assert.Equal({"选择题:35", "作文:50"}, oTable.Rows.Cast(Of DataRow).Select(Function(o) o("WJ1_C01").ToString & ":" & o("WJ1_I02").ToString).ToArray)
                  Finally
-                     claDatumBusi.ChangeTable(oWj8RowV, "Delete From wj1_903 Where rqsj_p='" & cRqsj & "'")
+                     claDatumBusi.ChangeTable(oWj8RowV, "Delete From wj1_903 Where rqsj_p='" & cExam & "' OR rqsj_p='" & cRqsj & "'")
+                     claDatumBusi.ChangeTable(oWj8RowV, "Delete From wj1_403 Where rqsj='" & cExam & "'")
+                     claDatumBusi.ChangeTable(oWj8RowV, "Delete From wj1_101 Where rqsj='" & cRqsj & "'")
+                     claPubuni2.CurXxkbh = 1 : claPubuni2.CurBmc = "002" : claPubuni2.Curwjfl = ""
                  End Try
              End Sub)
     End Sub
