@@ -49,14 +49,10 @@ Public Class forFileProperty
 
     Private Sub butConfirm_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butConfirm.Click
         If Not forFileNew.z_EditorsToRow(Me, Nothing, Nothing) Then Exit Sub
-        Dim cTbName As String = "wj1_" & wj1Row("bmc").ToString.Trim
-        Dim cWhere As String = " Where rqsj='" & wj1Row("rqsj").ToString.Trim.Replace("'", "''") & "'"
-        Dim cSet As String = DataBase.UpdateFdValExpe(wj1Row, ",rqsj,wjzy,filenames,")
+        '文件内容（wjzy）只在可访问时保存
+        Dim cSet As String = DataBase.UpdateFdValExpe(wj1Row, ",rqsj,filenames," & If(zl_Wjnr, "", "wjzy,"))
         Dim nRet As Integer = 1
-        If cSet <> "" Then nRet = claDatumBusi.ChangeTable(wj8RowV, "Update " & cTbName & " Set " & cSet & cWhere)
-        If nRet > 0 AndAlso zl_Wjnr AndAlso Not Object.Equals(wj1Row("wjzy", DataRowVersion.Original), wj1Row("wjzy")) Then
-            nRet = claDatumBusi.ChangeTable(wj8RowV, "Update " & cTbName & " Set wjzy= ?" & cWhere, wj1Row("wjzy").ToString)
-        End If
+        If cSet <> "" Then nRet = claDatumBusi.ChangeTable(wj8RowV, "Update wj1_" & wj1Row("bmc").ToString.Trim & " Set " & cSet & " Where rqsj= ?", wj1Row("rqsj").ToString.Trim)
         If nRet <= 0 Then
             MessageBox.Show("保存修改有误！", "修改数据", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub

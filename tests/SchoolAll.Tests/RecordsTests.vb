@@ -125,10 +125,11 @@ Public Class RecordsTests
                      oForm.Show()
                      Assert.Equal("Edit me", CType(oForm.CjPanel1.Controls("WJ1_C01"), cjCombTex_zf).CjTextBox1.Text)
                      CType(oForm.CjPanel1.Controls("WJ1_C02"), cjCombTex_zf).CjTextBox1.Text = "练习册"
+                     CType(oForm.panBz.Controls(0), cjDhtmlBrowse).CjWebBrowsEdit1.Text = "Mitosis"
                      oForm.butConfirm.PerformClick()
                      Assert.True(oForm.IsDisposed)
                      Assert.Equal("练习册", z_DbRow(cRqsj)("WJ1_C02").ToString)
-                     Assert.Equal("Edit me", z_DbRow(cRqsj)("WJ1_C01").ToString)
+                     Assert.Equal({"Edit me", "Mitosis"}, {z_DbRow(cRqsj)("WJ1_C01").ToString, z_DbRow(cRqsj)("wjzy").ToString})
                      Assert.Equal("练习册", oManager.wj1View(0)("WJ1_C02").ToString)
                  Finally
                      z_Clear()
