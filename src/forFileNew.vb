@@ -26,6 +26,9 @@ Public Class forFileNew
     Private Sub butConfirm_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butConfirm.Click
         Dim aDymc() As String = Nothing, aDyVal() As Double = Nothing
         If Not z_EditorsToRow(Me, aDymc, aDyVal) Then Exit Sub
+        '未注册软件的限定容量：记录数已满时不能再添加
+        Dim nXxkFull As XxkIsFull = claDatumBusi.z_XxkFullState(wj8RowV)
+        If nXxkFull >= XxkIsFull.Manner_1000 Then claDatumBusi.RegiNote(wj8RowV, nXxkFull) : Exit Sub
         If claDatumBusi.Wj1AddJl(wj8RowV, wj1Row) <= 0 Then
             MessageBox.Show("保存新记录有误！", "新增数据", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
