@@ -53,12 +53,6 @@ Public Class for_Mod1
     End Sub
 
     '关闭对话框: 1 (成功) 为 OK, 其他为 Cancel
-    '按钮区 (SpliBottom.Panel2) 在窗口定下大小后留出两个按钮的宽度
-    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
-        SpliBottom.SplitterDistance = Math.Max(1, SpliBottom.Width - SpliBottom.SplitterWidth - 136)
-        MyBase.OnLoad(e)
-    End Sub
-
     Public Sub z_close(ByVal nReturn As Integer)
         Me.DialogResult = If(nReturn = 1, DialogResult.OK, DialogResult.Cancel)
         Me.Close()
