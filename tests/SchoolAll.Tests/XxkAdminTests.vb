@@ -50,7 +50,7 @@ Public Class XxkAdminTests
     End Function
 
     <Fact>
-    Public Sub Wizard_CreatesLibraryFromTemplateAndShowsItsLabel()
+    Public Sub Wizard_CreatesLibraryFromTemplateAndRegistersItInWj8()
         Dim aResult() As String = F.Ui(
             Function()
                 Dim oWj8RowV As DataRowView = z_NewXxk("向导新库")
@@ -202,7 +202,7 @@ Public Class XxkAdminTests
         Assert.False(Directory.Exists(cDele))
         Assert.True(File.Exists(cDetach & "\Slwl_wj.sdf"))
         Assert.Equal(0, CInt(F.Ui(Function() claDatumBusi.GetJlScalar("Select Count(*) From wj8 Where xxkbh IN (" & nDele & ", " & nDetach & ")"))))
-        Assert.Equal(2, F.Ui(Function() modGloba2.shaWJ8_v.Count))
+        Assert.False(F.Ui(Function() modGloba2.shaWJ8_v.Cast(Of DataRowView).Any(Function(o) CInt(o("xxkbh")) = nDele OrElse CInt(o("xxkbh")) = nDetach)))
     End Sub
 
     <Fact>
