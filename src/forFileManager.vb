@@ -9,7 +9,7 @@ Public Class forFileManager
     Public zo_SCondiView As DataView = Nothing       '当前检索条件（SCondi）
     Public zo_SCondiVie_c As DataView = Nothing      '子项目（bmc_c）的检索条件
     Private zn_AllRecNu As Integer = 0               '分页时的记录总数
-    Private zo_Wj1cTable As DataTable = Nothing      '当前记录的附件文本（wj1_<bmc>c）
+    Private zo_Wj1cTable As DataTable = Nothing      '已读过的附件文本（rqsj_1c, wjmc_1c, wbnr_1c）
     Private zc_Wj1cRqsj As String = ""
 
     ''' <summary>主界面“处理”菜单及其工具按钮，随数据管理器的打开/关闭而可用/不可用</summary>
@@ -314,26 +314,14 @@ Public Class forFileManager
         Return ""
     End Function
 
-    '附件 cFjName 的文本：信息库的附件文本表 wj1_<bmc>c 中的，没有时直接读取文本文件（.txt）
+    '附件 cFjName 的文本（已读过的记在 zo_Wj1cTable 中）
     Private Function z_GetFjText(ByVal oRow As DataRow, ByVal cFjName As String) As String
-        Dim cBmc As String = oRow("bmc").ToString.Trim, cRqsj As String = oRow("rqsj").ToString.Trim
-        If zo_Wj1cTable Is Nothing OrElse zc_Wj1cRqsj <> cRqsj Then
-            modNoWaitMess.ShowMess("读取附件文本 ...", zo_WaitMess)
-            zo_Wj1cTable = claDatumBusi.GetXxkTable("wj1_" & cBmc & "c", Wj8RowV, "Select wjmc_1c, wbnr_1c From wj1_" & cBmc & _
-                                "c Where rqsj_1c='" & cRqsj.Replace("'", "''") & "'")
-            zc_Wj1cRqsj = cRqsj
-            modNoWaitMess.NoShow(zo_WaitMess)
+        If zo_Wj1cTable Is Nothing Then
+            zo_Wj1cTable = New DataTable
+            zo_Wj1cTable.Columns.Add("rqsj_1c") : zo_Wj1cTable.Columns.Add("wjmc_1c") : zo_Wj1cTable.Columns.Add("wbnr_1c")
         End If
-        If zo_Wj1cTable IsNot Nothing Then
-            For Each oRow1c As DataRow In zo_Wj1cTable.Rows
-                If String.Equals(oRow1c("wjmc_1c").ToString.Trim, cFjName, StringComparison.OrdinalIgnoreCase) Then Return oRow1c("wbnr_1c").ToString
-            Next
-        End If
-        If Not modEvrerelJudge.IsWebPath(Wj8RowV("xxklj").ToString) AndAlso IO.Path.GetExtension(cFjName).ToLower = ".txt" Then
-            Dim cFile As String = claDatumBusi.GetLjwjJ(Wj8RowV, cBmc, cRqsj) & "\" & cFjName
-            If IO.File.Exists(cFile) Then Return IO.File.ReadAllText(cFile, System.Text.Encoding.Default)
-        End If
-        Return ""
+        zc_Wj1cRqsj = oRow("rqsj").ToString.Trim
+        Return modAppData.z_GetFjText(Wj8RowV, zo_WaitMess, oRow, zo_Wj1cTable, cFjName)
     End Function
 #End Region
 
