@@ -24,6 +24,8 @@ Partial Class forLjwjManager
         Me.butDele = New dllEvrerel_cj.cjButton
         Me.butRename = New dllEvrerel_cj.cjButton
         Me.butOpen = New dllEvrerel_cj.cjButton
+        Me.butPaste = New dllEvrerel_cj.cjButton
+        Me.butNew = New dllEvrerel_cj.cjButton
         Me.SpliForm.Panel1.SuspendLayout()
         Me.SpliForm.SuspendLayout()
         Me.SuspendLayout()
@@ -37,6 +39,8 @@ Partial Class forLjwjManager
         Me.SpliForm.Panel1.Controls.Add(Me.butDele)
         Me.SpliForm.Panel1.Controls.Add(Me.butRename)
         Me.SpliForm.Panel1.Controls.Add(Me.butOpen)
+        Me.SpliForm.Panel1.Controls.Add(Me.butPaste)
+        Me.SpliForm.Panel1.Controls.Add(Me.butNew)
         Me.SpliForm.Size = New System.Drawing.Size(480, 340)
         Me.SpliForm.SplitterDistance = 290
         '
@@ -95,6 +99,22 @@ Partial Class forLjwjManager
         Me.butOpen.TabIndex = 6
         Me.butOpen.Text = "打开"
         '
+        'butPaste
+        '
+        Me.butPaste.Location = New System.Drawing.Point(362, 204)
+        Me.butPaste.Name = "butPaste"
+        Me.butPaste.Size = New System.Drawing.Size(106, 25)
+        Me.butPaste.TabIndex = 7
+        Me.butPaste.Text = "粘贴"
+        '
+        'butNew
+        '
+        Me.butNew.Location = New System.Drawing.Point(362, 236)
+        Me.butNew.Name = "butNew"
+        Me.butNew.Size = New System.Drawing.Size(106, 25)
+        Me.butNew.TabIndex = 8
+        Me.butNew.Text = "新建…"
+        '
         'forLjwjManager
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
@@ -115,5 +135,7 @@ Partial Class forLjwjManager
     Friend WithEvents butDele As dllEvrerel_cj.cjButton
     Friend WithEvents butRename As dllEvrerel_cj.cjButton
     Friend WithEvents butOpen As dllEvrerel_cj.cjButton
+    Friend WithEvents butPaste As dllEvrerel_cj.cjButton
+    Friend WithEvents butNew As dllEvrerel_cj.cjButton
 
 End Class
