@@ -133,17 +133,6 @@ Public Class forLjwjManager
         z_Refresh()
     End Sub
 
-    '等待后台线程 nIndex 结束（-1 为线程都在使用，-2 为出错）
-    Private Sub z_WaitThread(ByVal nIndex As Integer)
-        If nIndex < 0 Then
-            MessageBox.Show("不能开始后台操作，请稍后再试。", "提示") : Exit Sub
-        End If
-        Dim oThread As Threading.Thread = claDatumBus_1.za_AsyncThread(nIndex)
-        While oThread IsNot Nothing AndAlso Not oThread.Join(50)
-            Application.DoEvents()
-        End While
-    End Sub
-
     '数据管理器重新读取记录，取其中的当前记录
     Private Sub z_Refresh()
         Dim cRqsj As String = zo_Wj1Row("rqsj").ToString.Trim

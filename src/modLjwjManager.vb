@@ -24,6 +24,17 @@ Public Module modLjwjManager
         Return dllEvrerel_cj.modGlobal.shaDataConllPath & "\Temp\FjClip"
     End Function
 
+    ''' <summary>等待 claDatumBus_1 的后台线程 nIndex 结束（-1 为线程都在使用，-2 为出错）</summary>
+    Public Sub z_WaitThread(ByVal nIndex As Integer)
+        If nIndex < 0 Then
+            MessageBox.Show("不能开始后台操作，请稍后再试。", "提示") : Exit Sub
+        End If
+        Dim oThread As Threading.Thread = claDatumBus_1.za_AsyncThread(nIndex)
+        While oThread IsNot Nothing AndAlso Not oThread.Join(50)
+            Application.DoEvents()
+        End While
+    End Sub
+
     ''' <summary>把记录（cBmc, cRqsj）的附件 aFNames 复制（Web 信息库为下载）到文件夹 cTargetF（后台线程执行）</summary>
     Public Sub z_FjCopy(ByVal cTargetF As String, ByVal cBmc As String, ByVal cRqsj As String, _
                         ByVal aFNames() As String, ByVal oWj8RowV As DataRowView)
