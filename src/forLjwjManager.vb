@@ -39,6 +39,10 @@ Public Class forLjwjManager
         zo_LjwjTable.AcceptChanges()
     End Sub
 
+    Private Sub butConfirm_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butConfirm.Click
+        z_close(1)
+    End Sub
+
     Private Sub butOpen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butOpen.Click
         If lisFj.SelectedIndex < 0 Then Exit Sub
         claDatumBusi.OpenLjwj(zo_Wj1Row, zo_FileMana.Wj8RowV, lisFj.SelectedItem.ToString)
@@ -87,7 +91,7 @@ Public Class forLjwjManager
                 modLjwjManager.zo_ClipWj8RowV = oWj8RowV : modLjwjManager.zo_ClipWj1Row = zo_Wj1Row
                 butPaste.Enabled = True
             ElseIf sender Is butDele Then
-                If MessageBox.Show("删除附件“" & cName & "”？", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+                If MessageBox.Show("删除附件‘" & cName & "’？", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
                 oRow.Delete()
                 z_FjManga("", Nothing, False)
             ElseIf sender Is butRename Then
@@ -138,8 +142,14 @@ Public Class forLjwjManager
         Dim cRqsj As String = zo_Wj1Row("rqsj").ToString.Trim
         Dim oMana As forFileManager = TryCast(zo_FileMana, forFileManager)
         If oMana IsNot Nothing Then oMana.NewGridView()
-        For Each oRowV As DataRowView In zo_FileMana.wj1View
-            If oRowV("rqsj").ToString.Trim = cRqsj Then zo_Wj1Row = oRowV.Row : Exit For
+        For Each oGridRow As DataGridViewRow In zo_FileMana.CjWj1Grid1.Rows
+            Dim oRowV As DataRowView = TryCast(oGridRow.DataBoundItem, DataRowView)
+            If oRowV Is Nothing OrElse oRowV("rqsj").ToString.Trim <> cRqsj Then Continue For
+            zo_Wj1Row = oRowV.Row
+            zo_FileMana.CjWj1Grid1.ClearSelection()
+            zo_FileMana.CjWj1Grid1.CurrentCell = oGridRow.Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+            oGridRow.Selected = True
+            Exit For
         Next
         z_ShowFj()
     End Sub

@@ -37,6 +37,8 @@ Public Module modMainMdi
             End If
             Dim cJlFile As String = cPath & "\JL.sdf"
             If Not IO.File.Exists(cJlFile) Then z_CreaSdf(cJlFile, New String() {shaDefaultPath & "\JL.sql"})
+            '附件样板（modLjwjManager.z_GetFjybPath）
+            If Not IO.Directory.Exists(cPath & "\_Fjyb") Then FileSysOperation(shaDefaultPath & "\_Fjyb", cPath & "\_Fjyb", Enums.DatumOperDetail.Copy_FileFolder_24, False)
             '数据集内的缺省信息库（wj8.xxklj 为 "<Sjjlj>\样板名"）
             Dim oWj8Table As DataTable = DatumDea_s.GetTable(cJlFile, "Select xxklj From wj8", "wj8")
             If oWj8Table IsNot Nothing Then
