@@ -28,6 +28,7 @@ Public Class for_Mod1
         SpliBottom.FixedPanel = FixedPanel.Panel2
         SpliBottom.IsSplitterFixed = True
         SpliBottom.Name = "SpliBottom"
+        SpliBottom.Size = New Size(400, 40) : SpliBottom.SplitterDistance = 260   '按钮所在的 Panel2 宽 136（FixedPanel，窗体变大后仍保持）
         butConfirm.Name = "butConfirm"
         butConfirm.Text = "确定"
         butConfirm.Location = New Point(3, 11)
