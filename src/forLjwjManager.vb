@@ -72,7 +72,10 @@ Public Class forLjwjManager
                 For Each oRow As DataRow In oTable.Rows
                     oRow.Delete()
                 Next
-                z_WaitThread(claDatumBus_1.z_FjManga(Nothing, modLjwjManager.zo_ClipWj8RowV, modLjwjManager.zo_ClipWj1Row, oTable, "", Nothing, False, 0, True))
+                Dim oSouRow As DataRow = modLjwjManager.zo_ClipWj1Row      '剪切自本记录时，取刚粘贴后的记录
+                If CInt(modLjwjManager.zo_ClipWj8RowV("xxkbh")) = CInt(zo_FileMana.Wj8RowV("xxkbh")) AndAlso _
+                    oSouRow("rqsj").ToString.Trim = zo_Wj1Row("rqsj").ToString.Trim Then oSouRow = zo_Wj1Row
+                z_WaitThread(claDatumBus_1.z_FjManga(Nothing, modLjwjManager.zo_ClipWj8RowV, oSouRow, oTable, "", Nothing, False, 0, True))
                 modLjwjManager.za_ClipFiles = Nothing : butPaste.Enabled = False
                 z_Refresh()
             End If
