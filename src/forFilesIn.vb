@@ -59,7 +59,6 @@ Public Class forFilesIn
             oRow("rqsj") = aRqsj(i) : oRow("bmc") = cBmc : oRow("wjfl") = cWjfl
             If oTable.Columns.Contains("WJ1_C01") Then oRow("WJ1_C01") = Path.GetFileNameWithoutExtension(aFiles(i))
             oRow("filenames") = FInfoToFilenames(New FileInfo(aFiles(i)), "")
-            oTable.Rows.Add(oRow)
         Next
         Dim cErr As String = claDatumBusi.Wj1AddFromTb(oWj8RowV, oTable, Nothing)
         If cErr <> "" Then Return cErr
