@@ -219,19 +219,75 @@ Public Class cjXxkXmCombo
     Public DelegDeliver As cjXxkXmCombo_Deleg
     Public Property XmFl_CMStrip As claXmFlCMStrip
 
+    Private za_XxkBmc As New List(Of Object())     'CjComboBox1 各项的 {xxkbh, bmc}
+    Private zl_Loading As Boolean
+
     Public Sub New()
         Me.Controls.Add(CjComboBox1)
     End Sub
 
-    ''' <summary>载入信息库 nXxkbh 的数据表，选中 cBmc；nFlag 为提取方式，cNoBmc 为不列出的表编码（逗号结尾）</summary>
+    ''' <summary>
+    ''' 载入：列出已连接信息库中可查询的数据表（“信息库／数据表”，不列 cNoBmc 中的表编码，逗号结尾），
+    ''' 选中信息库 nXxkbh 的 cBmc（不可用时选其第一个数据表），并通知 DelegDeliver；nFlag 为提取方式（1：全部可查询的数据表）。
+    ''' </summary>
     Public Sub z_Load2(ByVal nXxkbh As Integer, ByVal cBmc As String, ByVal nFlag As Integer, ByVal cNoBmc As String)
-        Throw New NotImplementedException()
+        zl_Loading = True
+        CjComboBox1.Items.Clear() : za_XxkBmc.Clear()
+        Dim nSele As Integer = -1, nFirst As Integer = -1
+        If shaWJ8_v IsNot Nothing Then
+            For Each oWj8RowV As DataRowView In shaWJ8_v
+                Dim nBh As Integer = CInt(oWj8RowV("xxkbh"))
+                Dim oStrip As claXmFlCMStrip = modXxkCMStripAcce.GetXmFlCMStrip(nBh)
+                If oStrip Is Nothing OrElse oStrip.zo_Wj5View Is Nothing Then Continue For
+                For Each oWj5RowV As DataRowView In oStrip.zo_Wj5View
+                    Dim cB As String = oWj5RowV("bmc").ToString.Trim
+                    If ("," & If(cNoBmc, "")).IndexOf("," & cB & ",") >= 0 Then Continue For
+                    If CInt(oWj5RowV("XmQx_i")) < dllEvrerel_cj.Enums.XmAccessQx.QueryRt Then Continue For
+                    za_XxkBmc.Add(New Object() {nBh, cB})
+                    CjComboBox1.Items.Add(oWj8RowV("xxkmc").ToString.Trim & "／" & oWj5RowV("bxm").ToString.Trim)
+                    If nBh = nXxkbh AndAlso nFirst < 0 Then nFirst = za_XxkBmc.Count - 1
+                    If nBh = nXxkbh AndAlso cB = If(cBmc, "").Trim Then nSele = za_XxkBmc.Count - 1
+                Next
+            Next
+        End If
+        If nSele < 0 Then nSele = nFirst
+        If nSele < 0 AndAlso za_XxkBmc.Count > 0 Then nSele = 0
+        CjComboBox1.SelectedIndex = nSele
+        zl_Loading = False
+        z_Deliver()
     End Sub
 
-    ''' <summary>使用途在 aPurpose 之外的信息库不可选；返回选中的信息库编号，无可用时返回 -1</summary>
+    ''' <summary>使用途在 aPurpose 之外的信息库不可选（从列表中去掉）；返回选中的信息库编号，无可用时返回 -1</summary>
     Public Function z_DisEnableSet(ByVal aPurpose As dllEvrerel_cj.Enums.XxkPurpose()) As Integer
-        Throw New NotImplementedException()
+        Dim nOld As Integer = CjComboBox1.SelectedIndex
+        Dim oOld() As Object = If(nOld >= 0, za_XxkBmc(nOld), Nothing)
+        zl_Loading = True
+        For i As Integer = za_XxkBmc.Count - 1 To 0 Step -1
+            If Array.IndexOf(aPurpose, modXxkCMStripAcce.GetXxPurpose(CInt(za_XxkBmc(i)(0)))) < 0 Then
+                za_XxkBmc.RemoveAt(i) : CjComboBox1.Items.RemoveAt(i)
+            End If
+        Next
+        Dim nNew As Integer = If(oOld Is Nothing, -1, za_XxkBmc.IndexOf(oOld))
+        Dim lChanged As Boolean = nNew < 0
+        If nNew < 0 AndAlso za_XxkBmc.Count > 0 Then nNew = 0
+        CjComboBox1.SelectedIndex = nNew
+        zl_Loading = False
+        If nNew < 0 Then Return -1
+        If lChanged Then z_Deliver() '原选中的不可用时，改选第一个，并通知
+        Return CInt(za_XxkBmc(nNew)(0))
     End Function
+
+    Private Sub z_Deliver()
+        If CjComboBox1.SelectedIndex < 0 Then Exit Sub
+        Dim oItem() As Object = za_XxkBmc(CjComboBox1.SelectedIndex)
+        XmFl_CMStrip = modXxkCMStripAcce.GetXmFlCMStrip(CInt(oItem(0)))
+        If DelegDeliver IsNot Nothing Then DelegDeliver(CInt(oItem(0)), CStr(oItem(1)))
+    End Sub
+
+    Private Sub CjComboBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CjComboBox1.SelectedIndexChanged
+        If zl_Loading Then Exit Sub
+        z_Deliver()
+    End Sub
 End Class
 
 ''' <summary>下拉菜单式的选择框（字段或类别）</summary>
