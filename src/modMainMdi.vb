@@ -48,6 +48,10 @@ Public Module modMainMdi
                     End If
                 Next
             End If
+            '数据集的附件样板（_Fjyb），由数据集样板（_ModDataGroup）复制
+            If Not IO.Directory.Exists(cPath & "\_Fjyb") AndAlso IO.Directory.Exists(cModPath & "\_ModDataGroup\_Fjyb") Then
+                modFileSystem.FileSysOperation(cModPath & "\_ModDataGroup\_Fjyb", cPath & "\_Fjyb", Enums.DatumOperDetail.cmCopy, True)
+            End If
         Catch ex As Exception
             MessageBox.Show("建立数据集‘" & cPath & "’有误！" & vbCrLf & vbCrLf & ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False

@@ -112,13 +112,30 @@ Public Module modBaseData
         Return New DataView(oTable)
     End Function
 
-    '试题库的字段定义视图 (同 wj1b: sx_zd, sx_mc, sx_tp, sx_cd, sx_bz ...)
+    '试题库的字段定义视图 (同 wj1b: sx_zd, sx_mc, sx_cd, sx_kd, sx_sx): 试卷生成器两个表格的栏目及检索的栏目
     Public Function z_CreaWj1bView_tk() As DataView
-        Throw New NotImplementedException()
+        Dim aSxZdmc(,) As String = {{"WJ1_Ctx", "题型", "20"}, {"WJ1_C01", "标题", "255"}, {"WJ1_I02", "难度", "2"},
+                                    {"WJ1_I03", "分值", "4"}, {"WJ1_I04", "用时(分钟)", "4"}, {"WJ1_I98", "使用次数", "6"}}
+        Dim oTable As DataTable = dllEvrerel_cj.DataBase2.z_CreaWj1bTable()
+        For i As Integer = 0 To aSxZdmc.GetLength(0) - 1
+            Dim oRow As DataRow = oTable.NewRow
+            oRow("sx_zd") = aSxZdmc(i, 0)
+            oRow("sx_mc") = aSxZdmc(i, 1)
+            oRow("sx_cd") = CInt(aSxZdmc(i, 2))
+            oRow("sx_kd") = If(i = 1, 300, 60)
+            oRow("sx_sx") = i + 1
+            oRow("sx_tp") = "0"
+            oTable.Rows.Add(oRow)
+        Next
+        oTable.AcceptChanges()
+        Return New DataView(oTable, "", "sx_sx", DataViewRowState.CurrentRows)
     End Function
 
-    '给检索结果表添加临时列
+    '给检索结果表添加临时列: 检索时未取的基本栏目 (如 wjzy), 使其与新记录表 (Wj1Table_new) 的结构一致
     Public Sub Wj1TempFd_add(ByVal oTable As DataTable)
-        Throw New NotImplementedException()
+        If oTable Is Nothing Then Exit Sub
+        For Each oCol As DataColumn In dllEvrerel_cj.DataBase.Wj1BaseTable().Columns
+            If Not oTable.Columns.Contains(oCol.ColumnName) Then oTable.Columns.Add(oCol.ColumnName, oCol.DataType)
+        Next
     End Sub
 End Module
