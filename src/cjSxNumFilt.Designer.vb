@@ -70,7 +70,7 @@ Partial Class cjSxNumFilt
         'cjSxNumFilt
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Inherit   '随所在窗口缩放（本控件单独按字体缩放时，其中的‘数量’框移出控件之外）
         Me.BackColor = System.Drawing.Color.DarkGray
         Me.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.Controls.Add(Me.CjComboBox_fl)
