@@ -842,6 +842,7 @@ Partial Class forWordTest
         '
         Me.SplitContainer6.Panel2.Controls.Add(Me.butNewPre)
         Me.SplitContainer6.Panel2.Controls.Add(Me.butNewSave)
+        Me.SplitContainer6.Panel2MinSize = 64     '同 CjSplitCont2：Mono 的布局中 Panel2 缩到最小高度时，‘保存到目标’在其外
         Me.SplitContainer6.Size = New System.Drawing.Size(134, 423)
         Me.SplitContainer6.SplitterDistance = 345
         Me.SplitContainer6.TabIndex = 0
