@@ -192,39 +192,40 @@ Public Class WordTestTests
         Assert.StartsWith("试题数量: 3； 合计分数: 9；", cNote)
     End Sub
 
-    '‘机选文件’：按各题型的数量从类别中抽题；抽不够时给出代码自己的提示
+    '‘机选文件’：按各题型的数量从类别中抽题，不取本人用过的题（试题使用记录）；抽不够时给出代码自己的提示
     <Fact>
-    Public Sub OutSele_PicksCountPerTypeAndReportsShortfall()
+    Public Sub OutSele_PicksCountPerTypeSkipsUsedAndReportsShortfall()
         Dim aResult() As Object = F.Ui(
             Function()
-                z_AddQuestions({"单选题", "题甲", 3}, {"判断题", "题乙", 2}, {"单选题", "题丙", 4}, {"单选题", "题丁", 1})
+                Dim aRqsj() As String = z_AddQuestions({"单选题", "题甲", 3}, {"判断题", "题乙", 2}, {"单选题", "题丙", 4}, {"单选题", "题丁", 1})
+                Dim oUsed As DataTable = claDatumBusi.GetXxkTable("wj1_002", F.Wj8RowV(1), "Select * From wj1_002 Where rqsj='" & aRqsj(3) & "'")
+                Assert.Equal(1, modChiXmOper2.z_AddWj1Row_sj(F.Wj8RowV(1), oUsed.Rows(0), "旧卷", Now, 1, 1))
                 claPriPara.z_Put_WordTest({"-1", "", "", "--NO", "", "1", "", ""})
                 Dim oForm As New forWordTest
                 oForm.Show()
                 Dim lisMess As New List(Of String)
                 Dim oTimer As Timer = z_OnMessages(lisMess, DialogResult.Yes)
-                Dim aPicks()() As Object = {New Object() {"单选题", 2, "判断题", 1}, New Object() {"解答题", 50, "判断题", 0}}
-                Dim lisTx As New List(Of String())
-                For Each aPick As Object() In aPicks
-                    z_OnForm("forOutSele", Sub(oSele)
-                                               For i As Integer = 0 To aPick.Length - 1 Step 2
-                                                   Dim oRow As Control = z_Ctrl(Of Control)(oSele, "CjSxNumFilt" & (i \ 2 + 1).ToString)
-                                                   Dim oFl As ComboBox = z_Ctrl(Of ComboBox)(oRow, "CjComboBox_fl")
-                                                   oFl.SelectedIndex = oFl.Items.IndexOf("第三单元")
-                                                   Dim oTx As ComboBox = z_Ctrl(Of ComboBox)(oRow, "CjComboBox_tx")
-                                                   oTx.SelectedIndex = oTx.Items.IndexOf(aPick(i))
-                                                   CType(oRow.Controls("CjNumeric1"), NumericUpDown).Value = CInt(aPick(i + 1))
-                                               Next
-                                               z_Ctrl(Of Button)(oSele, "butConfirm").PerformClick()
-                                           End Sub)
-                    z_Ctrl(Of Button)(oForm, "butOutSele").PerformClick()
-                    Dim oView As DataView = CType(z_Field(oForm, "zo_Wj1View2"), DataView)
-                    lisTx.Add(oView.Cast(Of DataRowView).Select(Function(o) o("WJ1_Ctx").ToString.Trim & "|" & o("wjfl").ToString.Trim.Substring(0, 2)).OrderBy(Function(c) c, StringComparer.Ordinal).ToArray)
-                Next
+                '第三单元中：单选题 3 道、判断题 1 道；数据范围为‘排除本人用过的文件’
+                Dim aPick() As Object = {"单选题", 3, "判断题", 1}
+                z_OnForm("forOutSele", Sub(oSele)
+                                           z_Ctrl(Of ComboBox)(oSele, "comSjfw").SelectedIndex = 0
+                                           For i As Integer = 0 To aPick.Length - 1 Step 2
+                                               Dim oRow As Control = z_Ctrl(Of Control)(oSele, "CjSxNumFilt" & (i \ 2 + 1).ToString)
+                                               Dim oFl As ComboBox = z_Ctrl(Of ComboBox)(oRow, "CjComboBox_fl")
+                                               oFl.SelectedIndex = oFl.Items.IndexOf("第三单元")
+                                               Dim oTx As ComboBox = z_Ctrl(Of ComboBox)(oRow, "CjComboBox_tx")
+                                               oTx.SelectedIndex = oTx.Items.IndexOf(aPick(i))
+                                               CType(oRow.Controls("CjNumeric1"), NumericUpDown).Value = CInt(aPick(i + 1))
+                                           Next
+                                           z_Ctrl(Of Button)(oSele, "butConfirm").PerformClick()
+                                       End Sub)
+                z_Ctrl(Of Button)(oForm, "butOutSele").PerformClick()
                 oTimer.Dispose()
-                Return New Object() {lisTx(0), String.Join(";", lisMess)}
+                Dim oView As DataView = CType(z_Field(oForm, "zo_Wj1View2"), DataView)
+                Return New Object() {oView.Cast(Of DataRowView).Select(Function(o) o("WJ1_Ctx").ToString.Trim & "|" & o("WJ1_C01").ToString.Trim).OrderBy(Function(c) c, StringComparer.Ordinal).ToArray,
+                                     String.Join(";", lisMess)}
             End Function)
-        Assert.Equal({"判断题|03", "单选题|03", "单选题|03"}, aResult(0))
-        Assert.Contains("机选文件的总数是 50 ，", CStr(aResult(1)))
+        Assert.Equal({"判断题|题乙", "单选题|题丙", "单选题|题甲"}, aResult(0))
+        Assert.Matches("机选文件的总数是 4 ，\s*实际查询得到的记录数是 3 ！", CStr(aResult(1)))
     End Sub
 End Class
