@@ -25,8 +25,9 @@ Public Class WordTestTests
     Public Sub Dispose() Implements IDisposable.Dispose
         F.Ui(Sub()
                  Dim oWj8RowV As DataRowView = F.Wj8RowV(1)
-                 claDatumBusi.ChangeTable(oWj8RowV, {"Delete From wj1_997 Where rqsj_p IN (Select rqsj From wj1_002 Where WJ1_C02='" & cLy & "')",
-                                                     "Delete From wj1_002 Where WJ1_C02='" & cLy & "' OR WJ1_C01 Like '" & cBt & "%'"},
+                 Dim cMine As String = "(Select rqsj From wj1_002 Where WJ1_C02='" & cLy & "' OR WJ1_C01 Like '" & cBt & "%')"
+                 claDatumBusi.ChangeTable(oWj8RowV, {"Delete From wj1_997 Where rqsj_p IN " & cMine, "Delete From wj1_002c Where rqsj_1c IN " & cMine,
+                                                     "Delete From wj1_002 Where rqsj IN " & cMine},
                                           Enums.DatumOperDetail.Update)
                  claPriPara.z_Put_WordTest(If(za_Para, New String() {}))
                  For Each oForm As Form In Application.OpenForms.OfType(Of forWordTest).ToArray
