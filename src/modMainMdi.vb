@@ -37,6 +37,8 @@ Public Module modMainMdi
             End If
             Dim cJlFile As String = cPath & "\JL.sdf"
             If Not IO.File.Exists(cJlFile) Then z_CreaSdf(cJlFile, New String() {shaDefaultPath & "\JL.sql"})
+            '附件样板（modLjwjManager.z_GetFjybPath）
+            If Not IO.Directory.Exists(cPath & "\_Fjyb") Then FileSysOperation(shaDefaultPath & "\_Fjyb", cPath & "\_Fjyb", Enums.DatumOperDetail.Copy_FileFolder_24, False)
             '数据集内的缺省信息库（wj8.xxklj 为 "<Sjjlj>\样板名"）
             Dim oWj8Table As DataTable = DatumDea_s.GetTable(cJlFile, "Select xxklj From wj8", "wj8")
             If oWj8Table IsNot Nothing Then
@@ -47,10 +49,6 @@ Public Module modMainMdi
                         z_CreaXxkSdf(cPath & "\" & cName & "\Slwl_wj.sdf", cModPath, cName)
                     End If
                 Next
-            End If
-            '数据集的附件样板（_Fjyb），由数据集样板（_ModDataGroup）复制
-            If Not IO.Directory.Exists(cPath & "\_Fjyb") AndAlso IO.Directory.Exists(cModPath & "\_ModDataGroup\_Fjyb") Then
-                modFileSystem.FileSysOperation(cModPath & "\_ModDataGroup\_Fjyb", cPath & "\_Fjyb", Enums.DatumOperDetail.cmCopy, True)
             End If
         Catch ex As Exception
             MessageBox.Show("建立数据集‘" & cPath & "’有误！" & vbCrLf & vbCrLf & ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
