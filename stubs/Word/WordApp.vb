@@ -129,7 +129,8 @@ Public Class Document
     End Sub
 
     'SaveChanges: -1 保存，0 不保存
-    Public Sub Close(Optional ByVal SaveChanges As Object = Nothing, Optional ByVal OriginalFormat As Object = Nothing)
+    Public Sub Close(Optional ByVal SaveChanges As Object = Nothing, Optional ByVal OriginalFormat As Object = Nothing,
+                     Optional ByVal RouteDocument As Object = Nothing)
         If z_Int(SaveChanges, 0) = -1 Then Save()
         Application.Documents.za_Docs.Remove(Me)
         If Application.zo_Active Is Me Then
@@ -270,17 +271,35 @@ Public Class Paragraph
 End Class
 
 Public Class Font
-    Private ReadOnly zo_Sele As Selection
-    Friend Sub New(ByVal oSele As Selection)
-        zo_Sele = oSele
+    Private ReadOnly zo_Range As Range
+    Friend Sub New(ByVal oRange As Range)
+        zo_Range = oRange
     End Sub
-    Public WriteOnly Property Bold As Boolean
-        Set(ByVal value As Boolean)
-            Dim oRtb As RichTextBox = zo_Sele.z_Doc.zo_Rtb
-            zo_Sele.z_Doc.z_Select(zo_Sele.Start, zo_Sele.End)
-            If oRtb.SelectionLength = 0 Then Exit Property
-            Dim oFont As Drawing.Font = If(oRtb.SelectionFont, oRtb.Font)
-            oRtb.SelectionFont = New Drawing.Font(oFont, If(value, oFont.Style Or Drawing.FontStyle.Bold, oFont.Style And Not Drawing.FontStyle.Bold))
+    '加粗：全部为 -1 (True)，没有为 0，有的加粗为 9999999 (wdUndefined)
+    Public Property Bold As Integer
+        Get
+            Dim aBold = zo_Range.z_Runs.Select(Function(o) o.Font.Bold).Distinct.ToArray
+            If aBold.Length <> 1 Then Return If(aBold.Length = 0, 0, 9999999)
+            Return If(aBold(0), -1, 0)
+        End Get
+        Set(ByVal value As Integer)
+            zo_Range.z_SetRuns(Function(o) New Drawing.Font(o, If(value <> 0, o.Style Or Drawing.FontStyle.Bold, o.Style And Not Drawing.FontStyle.Bold)), Nothing)
+        End Set
+    End Property
+    '字号（磅）
+    Public WriteOnly Property Size As Single
+        Set(ByVal value As Single)
+            zo_Range.z_SetRuns(Function(o) New Drawing.Font(o.FontFamily, value, o.Style), Nothing)
+        End Set
+    End Property
+    '颜色：Word 的颜色值（红色在低位字节），-16777216 为自动（文档的默认颜色），颜色不一为 9999999
+    Public Property Color As Integer
+        Get
+            Dim aColor = zo_Range.z_Runs.Select(Function(o) o.Color).Distinct.ToArray
+            Return If(aColor.Length = 1, aColor(0), 9999999)
+        End Get
+        Set(ByVal value As Integer)
+            zo_Range.z_SetRuns(Nothing, value)
         End Set
     End Property
 End Class
@@ -289,12 +308,10 @@ End Class
 Public Class Selection
     Inherits Range
     Private ReadOnly zo_App As Application
-    Public ReadOnly Font As Font
 
     Friend Sub New(ByVal oApp As Application)
         MyBase.New(Nothing, 0, 0)
         zo_App = oApp
-        Font = New Font(Me)
     End Sub
 
     Friend ReadOnly Property z_Doc As Document
