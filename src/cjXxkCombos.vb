@@ -239,22 +239,67 @@ Public Class cjCombCMStrip
     Inherits UserControl
     Public WithEvents CjComboBox1 As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Dock = DockStyle.Fill}
     Public zo_DelegDeliver As cjCombCMStrip_Deleg
+    Private za_Texts As New List(Of String), za_Names As New List(Of String)    '全部菜单项的文字、名称
+    Private za_NoEnable As New List(Of String)     '不可用菜单项的名称
+    Private za_Shown As New List(Of Integer)       'CjComboBox1 各项在菜单项中的序号
+    Private zl_Loading As Boolean
 
     Public Sub New()
         Me.Controls.Add(CjComboBox1)
     End Sub
 
-    ''' <summary>字段菜单：由 wj1b 生成，lWjdj 时另加‘文件等级’等字段</summary>
+    ''' <summary>字段菜单：由 wj1b 生成（名称为 sx_zd），lWjdj 时另加‘文件等级’(WJDJ)，末项为‘字段颜色’(ROWFCOLOR)；选中名称为 cCaption 的项</summary>
     Public Sub z_Load(ByVal cCaption As String, ByVal oWj1bView As DataView, ByVal lWjdj As Boolean)
-        Throw New NotImplementedException()
+        za_Texts.Clear() : za_Names.Clear() : za_NoEnable.Clear()
+        If oWj1bView IsNot Nothing Then
+            For Each oRowV As DataRowView In oWj1bView
+                za_Texts.Add(oRowV("sx_mc").ToString.Trim)
+                za_Names.Add(oRowV("sx_zd").ToString.Trim)
+            Next
+        End If
+        If lWjdj Then za_Texts.Add("文件等级") : za_Names.Add("WJDJ")
+        za_Texts.Add("字段颜色") : za_Names.Add("ROWFCOLOR")
+        z_Fill(cCaption)
     End Sub
-    ''' <summary>类别菜单</summary>
+    ''' <summary>类别菜单：首项为全部类别（名称 "FL"），其后为 oFlCMStrip 的各项（名称 "FL" &amp; wjfl）；选中名称为 cCaption 的项。nFlag 为菜单来源（1 信息库的类别菜单，2 其去掉部分类别的副本）</summary>
     Public Sub z_Load(ByVal cCaption As String, ByVal oFlCMStrip As claFlCMStrip, ByVal nFlag As Integer)
-        Throw New NotImplementedException()
+        za_Texts.Clear() : za_Names.Clear() : za_NoEnable.Clear()
+        za_Texts.Add("（全部）") : za_Names.Add("FL")
+        For Each oItem As ToolStripItem In oFlCMStrip.Items
+            If Not oItem.Name.StartsWith("FL") Then Continue For
+            za_Texts.Add(oItem.Text) : za_Names.Add(oItem.Name)
+        Next
+        z_Fill(cCaption)
     End Sub
 
-    ''' <summary>使名为 aNames 的菜单项可用/不可用</summary>
+    ''' <summary>使名为 aNames 的菜单项可用/不可用（不可用的项不列出）</summary>
     Public Sub z_EnableSet1(ByVal aNames As String(), ByVal lEnable As Boolean)
-        Throw New NotImplementedException()
+        Dim cSele As String = If(CjComboBox1.SelectedIndex >= 0, za_Names(za_Shown(CjComboBox1.SelectedIndex)), "")
+        For Each cName As String In aNames
+            za_NoEnable.Remove(cName.ToUpper)
+            If Not lEnable Then za_NoEnable.Add(cName.ToUpper)
+        Next
+        z_Fill(cSele)
+    End Sub
+
+    '列出可用的菜单项，选中名称为 cName 的项（不通知）
+    Private Sub z_Fill(ByVal cName As String)
+        zl_Loading = True
+        CjComboBox1.Items.Clear() : za_Shown.Clear()
+        Dim nSele As Integer = -1
+        For i As Integer = 0 To za_Names.Count - 1
+            If za_NoEnable.Contains(za_Names(i).ToUpper) Then Continue For
+            If String.Equals(za_Names(i), If(cName, ""), StringComparison.OrdinalIgnoreCase) Then nSele = za_Shown.Count
+            za_Shown.Add(i)
+            CjComboBox1.Items.Add(za_Texts(i))
+        Next
+        CjComboBox1.SelectedIndex = nSele
+        zl_Loading = False
+    End Sub
+
+    Private Sub CjComboBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CjComboBox1.SelectedIndexChanged
+        If zl_Loading OrElse CjComboBox1.SelectedIndex < 0 Then Exit Sub
+        Dim n As Integer = za_Shown(CjComboBox1.SelectedIndex)
+        If zo_DelegDeliver IsNot Nothing Then zo_DelegDeliver(za_Texts(n), za_Names(n))
     End Sub
 End Class
