@@ -825,6 +825,7 @@ Public Class forSxBatch
     Private Sub butConfirm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butConfirm.Click
         Dim nRtn As Integer
         Dim n1 As Integer = Me.TabControl1.SelectedIndex
+        If Me.TabControl1.SelectedTab Is Me.TabPage4 Then n1 = 3   ' 没有‘分离答案’页时，核查重复试题是第 2 页
         nRtn = 0
 
         ' 执行批处理
