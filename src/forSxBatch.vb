@@ -991,6 +991,7 @@ Public Class forSxBatch
         arrCommand2_para = Nothing
         nBatchNum2 = -1
 
+        modWordInput.zl_WordOk = True
         nIdTkt = namEnvironment.UniqueLong()
         cTime = namDates.DateToStr_s(Now())
         cErr = ""
@@ -1044,6 +1045,7 @@ Public Class forSxBatch
                 modWordInput.z_CreaDocFile(klj2)
             End If
 
+            modWordInput.zc_TiFile = klj1   ' 题.doc 保存回原文件
             cTi_nr = modWordInput.z_ChecTiandDa(wpsDocument, klj2, nFirstWordLine, nDaCount, cDaFileNames, aColor, aKeys)
             If nDaCount > 0 Then    ' 分离了答案
                 nAllCount += 1

@@ -25,7 +25,7 @@ Public Module modNoWaitMess
         If oLabel.InvokeRequired Then Return CType(oLabel.Invoke(New Func(Of String, Label, Label)(AddressOf ShowMess), cMess, oLabel), Label)
         oLabel.Text = cMess
         z_Center(oLabel)
-        oLabel.Visible = True
+        oLabel.Visible = (cMess <> "")     '空的提示（窗体载入时建立标签）不显示
         oLabel.BringToFront()
         oLabel.Refresh()
         If oLabel.Parent IsNot Nothing Then oLabel.Parent.Update()
