@@ -36,7 +36,7 @@ Public Class SxBatchTests
 
     '主界面 处理 › 字段值批处理：窗口显示后执行 aDo，再关闭窗口；其间的提示框记下文字后按 OK（“是否退出本对话框？”按 No）
     Private Function z_Batch(ByVal aDo As Action(Of forSxBatch)) As List(Of String)
-        Dim lisMess As New List(Of String), oBatch As Form = Nothing
+        Dim lisMess As New List(Of String), oBatch As Form = Nothing, exDo As Exception = Nothing
         Dim oTimer As New Timer With {.Interval = 50}
         AddHandler oTimer.Tick,
             Sub()
@@ -50,7 +50,11 @@ Public Class SxBatchTests
                     ElseIf TypeOf oForm Is forSxBatch AndAlso oForm.Visible AndAlso oBatch Is Nothing Then
                         oBatch = oForm
                         oForm.BeginInvoke(New MethodInvoker(Sub()
-                                                                           aDo(CType(oForm, forSxBatch))
+                                                                           Try
+                                                                               aDo(CType(oForm, forSxBatch))
+                                                                           Catch ex As Exception
+                                                                               exDo = ex
+                                                                           End Try
                                                                            oForm.Close()
                                                                        End Sub))
                         Exit Sub
@@ -65,6 +69,7 @@ Public Class SxBatchTests
             oTimer.Dispose()
             If oBatch IsNot Nothing Then oBatch.Dispose()
         End Try
+        If exDo IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(exDo).Throw()
         Return lisMess
     End Function
 
