@@ -24,7 +24,7 @@ Partial Public Class forWordInput
     ''' <summary>软回车符（手动换行符）替换为段落标记</summary>
     Private Sub z_ReplToEnter(ByVal oDoc As Object)
         If oDoc Is Nothing Then Exit Sub
-        Dim oFind As Object = oDoc.Content.Find
+        Dim oFind As Object = oDoc.Range.Find
         oFind.ClearFormatting()
         With oFind
             .Text = "^l"
@@ -47,8 +47,14 @@ Partial Public Class forWordInput
     End Function
 
     ''' <summary>试题的分值：由题序号及题型（标题中的分值说明）求得</summary>
+    ''' 题型标题中的每题分值 cTxFs；组合题（题号如 "3-5"）为各小题分值之和
     Private Function z_GetTiFs(ByVal cTiXh As String, ByVal cTxFs As String) As Integer
-        Throw New NotImplementedException()
+        Dim nFs As Integer = Val(cTxFs)
+        Dim aTiXh() As String = modWordInput.z_SpliTiXh(cTiXh)
+        If aTiXh IsNot Nothing AndAlso aTiXh.Length = 2 AndAlso Val(aTiXh(1)) > Val(aTiXh(0)) Then
+            nFs = nFs * (Val(aTiXh(1)) - Val(aTiXh(0)) + 1)
+        End If
+        Return nFs
     End Function
 
     ''' <summary>字符字段的值超过 wj1b 定义的长度时截断</summary>

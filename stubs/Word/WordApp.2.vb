@@ -108,7 +108,7 @@ Partial Public Class Selection
 
     '选中整个文档（含结束段落标记）
     Public Sub WholeStory()
-        z_Set(z_Doc, 0, z_Doc.zo_Rtb.TextLength + 1)
+        z_Set(z_Doc, 0, z_Doc.zo_Rtb.TextLength)
     End Sub
 
     'Unit 4 (wdParagraph)：插入点下移 Count 段，到该段的开头
@@ -132,19 +132,16 @@ Partial Public Class Selection
     '粘贴剪贴板的内容（RTF，否则文字）替换选中的内容，插入点在所粘贴的内容之后
     Public Sub Paste()
         Dim oRtb As RichTextBox = z_Doc.zo_Rtb, nLen As Integer = oRtb.TextLength
-        z_Doc.z_Select(zn_Start, zn_End)
-        Dim nSele As Integer = oRtb.SelectionLength
+        Dim nAt As Integer = Math.Min(zn_Start, nLen - 1)
+        z_Doc.z_Replace(nAt, zn_End, "")
         If Clipboard.ContainsData(DataFormats.Rtf) Then
-            Try
-                oRtb.SelectedRtf = CStr(Clipboard.GetData(DataFormats.Rtf))
-            Catch ex As NullReferenceException
-                'Mono 的 RichTextBox 在插入之后定位插入点时可能出错，内容已插入
-            End Try
+            nLen = z_RtfInsert(oRtb, nAt, CStr(Clipboard.GetData(DataFormats.Rtf)), False)
         Else
-            oRtb.SelectedText = Clipboard.GetText.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf)
+            nLen = oRtb.TextLength
+            z_Doc.z_Replace(nAt, nAt, Clipboard.GetText)
+            nLen = oRtb.TextLength - nLen
         End If
-        Dim nAfter As Integer = zn_Start + oRtb.TextLength - nLen + nSele
-        z_Set(z_Doc, nAfter, nAfter)
+        z_Set(z_Doc, nAt + nLen, nAt + nLen)
     End Sub
 End Class
 

@@ -1,6 +1,6 @@
 '替代品：Microsoft Word（程序以后期绑定的 "Word.Application" 调用）。不是 Word：文档是 RTF 文件（以 .doc 为名），
 '打开后放在一个 RichTextBox 中编辑，保存时写回 RTF。只有程序调用的成员。
-'位置按 Word 的方式计：文档的文字之后有一个结束段落标记，段落标记在 Text 中为 vbCr。
+'位置按 Word 的方式计：文档的文字之后有一个结束段落标记（RichTextBox 中的最后一个 vbLf），段落标记在 Text 中为 vbCr。
 Imports System.Runtime.InteropServices
 
 <ProgId("Word.Application"), ComVisible(True)>
@@ -100,32 +100,40 @@ Public Class Document
     Friend Sub New(ByVal oApp As Application, ByVal cFile As String, ByVal lReadOnly As Boolean)
         Application = oApp : zc_File = cFile : zl_ReadOnly = lReadOnly
         Dim cHead As String = IO.File.ReadAllText(cFile, System.Text.Encoding.Default)
+        zo_Rtb.Text = vbLf
         If cHead.StartsWith("{\rtf") Then
-            zo_Rtb.LoadFile(cFile, RichTextBoxStreamType.RichText)
+            z_RtfInsert(zo_Rtb, 0, cHead, True)
         Else
-            zo_Rtb.Text = cHead
+            z_Replace(0, 0, cHead)
         End If
     End Sub
 
+    '各文档的选中区域各自保留（新打开的在开头）
+    Friend za_Sele() As Integer = {0, 0}
     Public Sub Activate()
+        Dim oPrev As Document = Application.zo_Active
+        If oPrev IsNot Nothing AndAlso oPrev IsNot Me Then oPrev.za_Sele = {Application.Selection.Start, Application.Selection.End}
         Application.zo_Active = Me
-        Application.Selection.z_Set(Me, 0, 0)
+        Dim nMax As Integer = zo_Rtb.TextLength
+        Application.Selection.z_Set(Me, Math.Min(za_Sele(0), nMax), Math.Min(za_Sele(1), nMax))
     End Sub
 
     '文档全部（无参数）或从 Start 到 End 的区域
     Public Function Range(Optional ByVal Start As Object = Nothing, Optional ByVal [End] As Object = Nothing) As Range
-        If z_Int(Start, -1) < 0 Then Return New Range(Me, 0, zo_Rtb.TextLength + 1)
+        If z_Int(Start, -1) < 0 Then Return New Range(Me, 0, zo_Rtb.TextLength)
         Return New Range(Me, CInt(Start), z_Int([End], CInt(Start)))
     End Function
 
     Public ReadOnly Property Paragraphs As Paragraphs
         Get
-            Return New Paragraphs(Me, 0, zo_Rtb.TextLength + 1)
+            Return New Paragraphs(Me, 0, zo_Rtb.TextLength)
         End Get
     End Property
 
     Public Sub Save()
-        If Not zl_ReadOnly Then IO.File.WriteAllText(zc_File, z_Rtf(zo_Rtb.Rtf, zo_Rtb.Text), System.Text.Encoding.ASCII)
+        If zl_ReadOnly Then Exit Sub
+        z_Select(0, zo_Rtb.TextLength - 1)     '结束段落标记之前的（Mono 在最后一行之后也写 \par）
+        IO.File.WriteAllText(zc_File, z_Rtf(zo_Rtb.SelectedRtf, zo_Rtb.SelectedText), System.Text.Encoding.ASCII)
     End Sub
 
     'SaveChanges: -1 保存，0 不保存
@@ -142,7 +150,7 @@ Public Class Document
 
     '文字（段落标记为 vbCr）及插入、删除
     Friend Function z_Text(ByVal nStart As Integer, ByVal nEnd As Integer) As String
-        Dim cWhole As String = zo_Rtb.Text & vbCr
+        Dim cWhole As String = zo_Rtb.Text
         nStart = Math.Max(0, Math.Min(nStart, cWhole.Length)) : nEnd = Math.Max(nStart, Math.Min(nEnd, cWhole.Length))
         Return cWhole.Substring(nStart, nEnd - nStart).Replace(vbLf, vbCr)
     End Function
@@ -151,7 +159,7 @@ Public Class Document
         zo_Rtb.Select(nStart, Math.Max(0, Math.Min(nEnd, zo_Rtb.TextLength) - nStart))
     End Sub
     Friend Sub z_Replace(ByVal nStart As Integer, ByVal nEnd As Integer, ByVal cText As String)
-        z_Select(nStart, nEnd)
+        z_Select(Math.Min(nStart, zo_Rtb.TextLength - 1), Math.Min(nEnd, zo_Rtb.TextLength - 1))   '结束段落标记不删
         zo_Rtb.SelectedText = cText.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf)
     End Sub
 End Class
@@ -178,7 +186,7 @@ Public Class Range
             Return zn_End
         End Get
         Set(ByVal value As Integer)
-            zn_End = Math.Max(0, Math.Min(value, zo_Doc.zo_Rtb.TextLength + 1))
+            zn_End = Math.Max(0, Math.Min(value, zo_Doc.zo_Rtb.TextLength))
             If zn_Start > zn_End Then zn_Start = zn_End
         End Set
     End Property
@@ -218,9 +226,13 @@ Public Class Range
 
     '复制到剪贴板（RTF 及文字）
     Public Sub Copy()
-        zo_Doc.z_Select(zn_Start, zn_End)
+        '含结束段落标记时只选到其前，再加 \par：Mono 的 RichTextBox 选到最后一行（空行）时写出的 RTF 有误
+        Dim nLen As Integer = zo_Doc.zo_Rtb.TextLength
+        zo_Doc.z_Select(zn_Start, Math.Min(zn_End, nLen - 1))
+        Dim cRtf As String = z_Rtf(zo_Doc.zo_Rtb.SelectedRtf, zo_Doc.zo_Rtb.SelectedText)
+        If zn_End >= nLen AndAlso zn_Start < nLen Then cRtf = cRtf.Substring(0, cRtf.LastIndexOf("}"c)) & "\par }"
         Dim oData As New DataObject
-        oData.SetData(DataFormats.Rtf, z_Rtf(zo_Doc.zo_Rtb.SelectedRtf, zo_Doc.zo_Rtb.SelectedText))
+        oData.SetData(DataFormats.Rtf, cRtf)
         oData.SetData(DataFormats.UnicodeText, Text.Replace(vbCr, vbCrLf))
         Clipboard.SetDataObject(oData, True)
     End Sub
@@ -236,6 +248,7 @@ Public Class Paragraphs
         Dim cText As String = oDoc.zo_Rtb.Text
         Dim nPara As Integer = 0
         Do
+            If nPara >= cText.Length Then Exit Do
             Dim nMark As Integer = cText.IndexOf(vbLf, nPara)
             Dim nParaEnd As Integer = If(nMark < 0, cText.Length + 1, nMark + 1)
             If nParaEnd > nStart AndAlso (nPara < nEnd OrElse nPara = nStart) Then za_Start.Add(nPara)
@@ -325,7 +338,7 @@ Public Class Selection
 
     'Unit 6 (wdStory)：插入点移到文档末尾
     Public Sub EndKey(Optional ByVal Unit As Object = Nothing, Optional ByVal Extend As Object = Nothing)
-        z_Set(z_Doc, z_Doc.zo_Rtb.TextLength, z_Doc.zo_Rtb.TextLength)
+        z_Set(z_Doc, z_Doc.zo_Rtb.TextLength - 1, z_Doc.zo_Rtb.TextLength - 1)
     End Sub
 
     '以段落标记替换选中的内容，插入点在其后
@@ -337,22 +350,23 @@ Public Class Selection
     '文字加在选中区域之后，选中区域随之扩大
     Public Sub InsertAfter(ByVal Text As String)
         Dim cText As String = Text.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf)
-        Dim nAt As Integer = Math.Min(zn_End, z_Doc.zo_Rtb.TextLength)
+        Dim nAt As Integer = Math.Min(zn_End, z_Doc.zo_Rtb.TextLength - 1)
         z_Doc.z_Replace(nAt, nAt, cText)
         zn_End = nAt + cText.Length
     End Sub
 
     '在插入点插入文件（RTF 保留格式），插入点移到所插内容之后
     Public Sub InsertFile(ByVal FileName As String)
-        Dim nAt As Integer = zn_Start, nLen As Integer = z_Doc.zo_Rtb.TextLength
-        Using oOther As New RichTextBox
-            Dim cHead As String = IO.File.ReadAllText(FileName, System.Text.Encoding.Default)
-            If cHead.StartsWith("{\rtf") Then oOther.LoadFile(FileName, RichTextBoxStreamType.RichText) Else oOther.Text = cHead
-            z_Doc.z_Select(zn_Start, zn_End)
-            z_Doc.zo_Rtb.SelectedRtf = z_Rtf(oOther.Rtf, oOther.Text)
-        End Using
-        Dim nAfter As Integer = nAt + z_Doc.zo_Rtb.TextLength - nLen + (zn_End - zn_Start)
-        z_Set(z_Doc, nAfter, nAfter)
+        Dim cHead As String = IO.File.ReadAllText(FileName, System.Text.Encoding.Default)
+        Dim nAt As Integer = Math.Min(zn_Start, z_Doc.zo_Rtb.TextLength - 1), nLen As Integer = z_Doc.zo_Rtb.TextLength
+        z_Doc.z_Replace(nAt, zn_End, "")
+        If cHead.StartsWith("{\rtf") Then
+            nLen = z_RtfInsert(z_Doc.zo_Rtb, nAt, cHead, True)
+        Else
+            z_Doc.z_Replace(nAt, nAt, cHead)
+            nLen = z_Doc.zo_Rtb.TextLength - nLen
+        End If
+        z_Set(z_Doc, nAt + nLen, nAt + nLen)
     End Sub
 
     '删除选中的内容；没有选中时删除其后的 Count 个字符
@@ -369,7 +383,7 @@ Public Class Selection
         z_Move(-z_Int(Count, 1), z_Int(Extend, 0) = 1)
     End Sub
     Private Sub z_Move(ByVal nCount As Integer, ByVal lExtend As Boolean)
-        Dim nMax As Integer = z_Doc.zo_Rtb.TextLength
+        Dim nMax As Integer = z_Doc.zo_Rtb.TextLength - 1
         If lExtend Then
             Dim nTo As Integer = Math.Max(0, Math.Min(nMax, zn_End + nCount))
             If nTo < zn_Start Then z_Set(z_Doc, nTo, zn_Start) Else zn_End = nTo
