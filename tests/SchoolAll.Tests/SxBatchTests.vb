@@ -209,4 +209,45 @@ Public Class SxBatchTests
         Assert.Equal(1, aWjfl.Take(2).Count(Function(c) c = "zzzzzz"))
         Assert.Equal("03", aWjfl(2))
     End Sub
+    '文字的 RTF：非 ASCII 字符写成 \uN?
+    Private Shared Function z_RtfText(ByVal cText As String) As String
+        Return String.Concat(cText.Select(Function(c) If(AscW(c) < 128, c.ToString, "\u" & CShort(AscW(c) - If(AscW(c) > 32767, 65536, 0)).ToString & "?")))
+    End Function
+
+    '分离答案：题.doc 中红字的答案移到答案.doc，记录的附件信息随之更新
+    <Fact>
+    Public Sub SplitAnswer_MovesRedAnswerIntoAnswerDoc()
+        Dim aRqsj() As String = F.Ui(Function() F.AddRecords(1, "002", {"wjfl", "03"}))
+        Dim aResult() As Object = F.Ui(
+            Function()
+                Dim lisMess As List(Of String) = Nothing, aText() As String = Nothing
+                Dim cDir As String = claDatumBusi.GetLjwjJ(F.Wj8RowV(1), "002", aRqsj(0))
+                IO.Directory.CreateDirectory(cDir)
+                IO.File.WriteAllText(cDir & "\题.doc", "{\rtf1\ansi\deff0{\fonttbl{\f0 SimSun;}}{\colortbl ;\red0\green0\blue0;\red255\green0\blue0;}" &
+                                     "\f0\cf1 " & z_RtfText("细胞分裂分为哪几个时期？") & "\par\cf2 " & z_RtfText("间期、前期、中期、后期、末期") & "\par}")
+                z_Run(aRqsj, aRqsj,
+                      Sub(oMana)
+                          lisMess = z_Batch(Sub(oForm)
+                                                oForm.Controls.Find("butColor1", True)(0).BackColor = Color.Red
+                                                z_Confirm(oForm, 2)
+                                            End Sub)
+                          aText = New String() {z_DocText(cDir & "\题.doc"), z_DocText(cDir & "\答案.doc"), z_Db("filenames", aRqsj(0)),
+                                  CStr(claDatumBusi.GetXmTbScalar(F.Wj8RowV(1), "Select Count(*) From wj1_002c Where rqsj_1c='" & aRqsj(0) & "' AND wjmc_1c='答案.doc'"))}
+                      End Sub)
+                Return New Object() {lisMess, aText}
+            End Function)
+        Dim lisMes As List(Of String) = CType(aResult(0), List(Of String)), aTxt() As String = CType(aResult(1), String())
+        Assert.Contains("‘分离答案’记录数 1", lisMes(0))
+        Assert.Equal("细胞分裂分为哪几个时期？", aTxt(0).Trim)
+        Assert.Contains("间期、前期、中期、后期、末期", aTxt(1))
+        Assert.Contains("答案.doc", aTxt(2))
+        Assert.Equal("1", aTxt(3))
+    End Sub
+
+    Private Shared Function z_DocText(ByVal cFile As String) As String
+        Using oRtb As New RichTextBox
+            oRtb.LoadFile(cFile, RichTextBoxStreamType.RichText)
+            Return oRtb.Text
+        End Using
+    End Function
 End Class
