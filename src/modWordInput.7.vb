@@ -64,6 +64,10 @@ Partial Public Class modWordInput
     ''' <summary>把 nStart～nEnd 的答案剪切到答案文档（前加 cLabel）；返回 1 表示已粘贴</summary>
     Private Shared Function z_CutDaFromStart(ByVal oActiveDoc1 As Object, ByVal nStart As Integer, ByVal nEnd As Integer, ByVal oDocument2 As Object, ByVal cLabel As String) As Integer
         Dim nPaste As Integer = 0
+        ' Up to the next sub-question: its preceding paragraph mark stays in the question, and the
+        ' answer document gets a paragraph mark instead.
+        Dim lNextPara As Boolean = nEnd < oActiveDoc1.Range.End AndAlso nEnd > nStart + 1
+        If lNextPara Then nEnd -= 1
         My.Computer.Clipboard.Clear()
         oActiveDoc1.Activate()
         oActiveDoc1.Application.Selection.Start = nStart
@@ -76,6 +80,10 @@ Partial Public Class modWordInput
                 oDocument2.Application.Selection.Start = oDocument2.Application.Selection.End
             End If
             oDocument2.Application.Selection.Paste()
+            If lNextPara Then
+                oDocument2.Application.Selection.InsertAfter(vbCr)
+                oDocument2.Application.Selection.Start = oDocument2.Application.Selection.End
+            End If
             nPaste = 1
         End If
         oActiveDoc1.Activate()

@@ -268,7 +268,7 @@ Partial Public Class modWordInput
             ' Trailing blanks are removed only when nFlag is 0 and a trailing score was found.
             If nFlag = 0 Then
                 If Not aFs_end Is Nothing Then
-                    nPos_end_end = line1.Length - line1_new.Length    '末尾空格和回车数
+                    nPos_end_end = line1.TrimEnd(ChrW(13), ChrW(10)).Length - line1_new.Length    '分值及末尾空格的字数（段落标记不删）
                     cDeltaStart_da = oActiveDoc1.Paragraphs(1).Range.End
                     oActiveDoc1.Application.Selection.Start = cDeltaStart_da - 1
                     oActiveDoc1.Application.Selection.End = cDeltaStart_da - 1

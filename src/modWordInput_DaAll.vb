@@ -27,7 +27,7 @@ Partial Public Class modWordInput
             Else
                 ' No end question was found; this makes the scan below be skipped, and the last
                 ' paragraph ends the answer.
-                nParaEnd = nParaCount
+                nParaEnd = nParaCount + 1
             End If
         Else
             nParaEnd = nDaParaNum + 1
@@ -36,7 +36,7 @@ Partial Public Class modWordInput
         oRange_da = oDocument_test.Paragraphs(nDaParaNum).Range()
         nDaStart = oRange_da.Start
 
-        If nParaEnd < nParaCount Then
+        If nParaEnd <= nParaCount Then
             For nIndex = nParaEnd To nParaCount
                 oRange_da = oDocument_test.Paragraphs(nIndex).Range()
                 lDaOk = False

@@ -34,35 +34,6 @@ Friend Module modArgs
         If oArg Is Nothing OrElse TypeOf oArg Is Reflection.Missing Then Return nDefault
         Return CInt(oArg)
     End Function
-
-    ''' <summary>
-    ''' RichTextBox 内容（cText 为其文字）的 RTF：Mono 把 0x7F 以上的字符写成 \'（字符码的十六进制，可多于两位），
-    ''' 读回时只取两位，故按文字中这些字符的顺序改写为 \uN?。
-    ''' </summary>
-    Friend Function z_Rtf(ByVal cRtf As String, ByVal cText As String) As String
-        Dim oSb As New System.Text.StringBuilder(cRtf.Length)
-        Dim nText As Integer = 0, i As Integer = 0
-        Do While i < cRtf.Length
-            If cRtf(i) = "\"c AndAlso i + 1 < cRtf.Length AndAlso cRtf(i + 1) = "'"c Then
-                Do While nText < cText.Length AndAlso AscW(cText(nText)) < &H80
-                    nText += 1
-                Loop
-                If nText < cText.Length Then
-                    Dim cHex As String = AscW(cText(nText)).ToString("X2")
-                    If String.Compare(cRtf, i + 2, cHex, 0, cHex.Length, StringComparison.OrdinalIgnoreCase) = 0 Then
-                        oSb.Append("\u").Append(CShort(AscW(cText(nText)) - If(AscW(cText(nText)) > 32767, 65536, 0)).ToString).Append("?")
-                        i += 2 + cHex.Length : nText += 1
-                        Continue Do
-                    End If
-                End If
-            ElseIf cRtf(i) = "\"c AndAlso i + 1 < cRtf.Length Then
-                oSb.Append(cRtf, i, 2) : i += 2
-                Continue Do
-            End If
-            oSb.Append(cRtf(i)) : i += 1
-        Loop
-        Return oSb.ToString
-    End Function
 End Module
 
 Public Class Documents
@@ -132,8 +103,7 @@ Public Class Document
 
     Public Sub Save()
         If zl_ReadOnly Then Exit Sub
-        z_Select(0, zo_Rtb.TextLength - 1)     '结束段落标记之前的（Mono 在最后一行之后也写 \par）
-        IO.File.WriteAllText(zc_File, z_Rtf(zo_Rtb.SelectedRtf, zo_Rtb.SelectedText), System.Text.Encoding.ASCII)
+        IO.File.WriteAllText(zc_File, z_RtfWrite(New Range(Me, 0, zo_Rtb.TextLength - 1)), System.Text.Encoding.ASCII)
     End Sub
 
     'SaveChanges: -1 保存，0 不保存
@@ -226,11 +196,7 @@ Public Class Range
 
     '复制到剪贴板（RTF 及文字）
     Public Sub Copy()
-        '含结束段落标记时只选到其前，再加 \par：Mono 的 RichTextBox 选到最后一行（空行）时写出的 RTF 有误
-        Dim nLen As Integer = zo_Doc.zo_Rtb.TextLength
-        zo_Doc.z_Select(zn_Start, Math.Min(zn_End, nLen - 1))
-        Dim cRtf As String = z_Rtf(zo_Doc.zo_Rtb.SelectedRtf, zo_Doc.zo_Rtb.SelectedText)
-        If zn_End >= nLen AndAlso zn_Start < nLen Then cRtf = cRtf.Substring(0, cRtf.LastIndexOf("}"c)) & "\par }"
+        Dim cRtf As String = z_RtfWrite(Me)
         Dim oData As New DataObject
         oData.SetData(DataFormats.Rtf, cRtf)
         oData.SetData(DataFormats.UnicodeText, Text.Replace(vbCr, vbCrLf))

@@ -110,4 +110,42 @@ Public Class WordInputTests
         Assert.Equal({"二加三等于几？", "答案：5"}, lisRec(1).Take(2))
         Assert.Equal({"三乘三等于几？", "答案：9"}, lisRec(2).Take(2))
     End Sub
+    '答案以标识字符‘【答案】’开始，至本题末尾；组合题（2-3）各小题的答案前加 [n]，分值为各小题分值之和
+    <Fact>
+    Public Sub Import_AnswersByKeyCharacters_GroupScoreFromHeading()
+        z_Paper("卷二.doc", "一、填空题（每小题3分）", "1．太阳从哪边升起？【答案】东边", "2-3．填空。", "2．一年有几个月？【答案】十二", "3．一周有几天？【答案】七")
+        z_Import(Sub(oForm)
+                     z_Ctrl(Of ComboBox)(oForm, "comDaPosition").SelectedIndex = 0
+                     z_Ctrl(Of RadioButton)(oForm, "radDaKeys").Checked = True
+                     z_Ctrl(Of TextBox)(oForm, "texDaStart1").Text = "【答案】"
+                 End Sub)
+        Dim lisRec As List(Of String()) = z_Records()
+        Assert.Equal(2, lisRec.Count)
+        Assert.Equal({"太阳从哪边升起？", "【答案】东边", "太阳从哪边升起？", "3"}, lisRec(0).Take(4))
+        Assert.Equal({"填空。" & vbCr & "[1] 一年有几个月？" & vbCr & "[2] 一周有几天？", "[1] 【答案】十二" & vbCr & "[2] 【答案】七", "填空。", "6"}, lisRec(1).Take(4))
+    End Sub
+
+    '答案在‘参考答案’之后，按题号对应
+    <Fact>
+    Public Sub Import_AnswersAfterAllQuestions_MatchedByNumber()
+        z_Paper("卷三.doc", "一、简答题（每小题5分）", "1．水的化学式是什么？（4分）", "2．一天有几小时？", "参考答案", "1．H2O", "2．24")
+        z_Import(Sub(oForm) z_Ctrl(Of ComboBox)(oForm, "comDaPosition").SelectedIndex = 1)
+        Dim lisRec As List(Of String()) = z_Records()
+        Assert.Equal(2, lisRec.Count)
+        Assert.Equal({"水的化学式是什么？", "H2O", "水的化学式是什么？", "4"}, lisRec(0).Take(4))
+        Assert.Equal({"一天有几小时？", "24", "一天有几小时？", "5"}, lisRec(1).Take(4))
+    End Sub
+
+    '题号不连续：问题文件对话框说明原因（按‘跳过’），不导入，文件留在原处
+    <Fact>
+    Public Sub Import_BrokenNumbering_ReportsAndSkipsPaper()
+        z_Paper("卷四.doc", "一、计算题（每小题2分）", "1．一加一等于几？[2]", "3．三加三等于几？[6]")
+        Dim lisMess As List(Of String) = z_Import(Sub(oForm)
+                                                      z_Ctrl(Of ComboBox)(oForm, "comDaPosition").SelectedIndex = 0
+                                                      z_Ctrl(Of Button)(oForm, "butColor1").BackColor = Color.Red
+                                                  End Sub)
+        Assert.Contains("题序号不连续（前一题序号是 1，当前题序号是 3）", lisMess(0))
+        Assert.Empty(z_Records())
+        Assert.True(File.Exists(Path.Combine(zc_Dir, "卷四.doc")))
+    End Sub
 End Class

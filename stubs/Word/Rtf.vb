@@ -127,3 +127,36 @@ Friend Module modRtfRead
         Return oText.Length
     End Function
 End Module
+
+'写 RTF：区域的文字（段落标记为 \par）及其颜色、加粗、字号。Mono 的 RichTextBox 写出的 RTF 中汉字有误（\'XXXX），
+'选区止于一行的开头时写出的 RTF 是空的，故自己写。
+Friend Module modRtfWrite
+    Friend Function z_RtfWrite(ByVal oRange As Range) As String
+        Dim cText As String = oRange.z_Document.zo_Rtb.Text, aRuns As List(Of Run) = oRange.z_Runs()
+        Dim aColors As List(Of Integer) = aRuns.Select(Function(o) o.Color).Where(Function(n) n <> -16777216).Distinct.ToList
+        Dim oSb As New System.Text.StringBuilder("{\rtf1\ansi\deff0{\fonttbl{\f0 SimSun;}}{\colortbl ;")
+        For Each nColor As Integer In aColors
+            oSb.AppendFormat("\red{0}\green{1}\blue{2};", nColor And 255, (nColor >> 8) And 255, (nColor >> 16) And 255)
+        Next
+        oSb.Append("}\f0 ")
+        Dim nRun As Integer = 0
+        For i As Integer = oRange.Start To Math.Min(oRange.End, cText.Length) - 1
+            Dim c As Char = cText(i)
+            If c = vbLf Then oSb.Append("\par ") : Continue For
+            If nRun < aRuns.Count AndAlso aRuns(nRun).nStart = i Then
+                Dim oRun As Run = aRuns(nRun)
+                oSb.Append("\plain\fs" & CInt(oRun.Font.Size * 2).ToString & If(oRun.Font.Bold, "\b", "") &
+                           If(oRun.Color = -16777216, "", "\cf" & (aColors.IndexOf(oRun.Color) + 1).ToString) & " ")
+                nRun += 1
+            End If
+            If c = "\"c OrElse c = "{"c OrElse c = "}"c Then
+                oSb.Append("\"c).Append(c)
+            ElseIf AscW(c) >= &H80 Then
+                oSb.Append("\u" & CShort(AscW(c) - If(AscW(c) > 32767, 65536, 0)).ToString & "?")
+            Else
+                oSb.Append(c)
+            End If
+        Next
+        Return oSb.Append("}").ToString
+    End Function
+End Module
