@@ -825,6 +825,7 @@ Public Class forSxBatch
     Private Sub butConfirm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butConfirm.Click
         Dim nRtn As Integer
         Dim n1 As Integer = Me.TabControl1.SelectedIndex
+        If Me.TabControl1.SelectedTab Is Me.TabPage4 Then n1 = 3   ' 没有‘分离答案’页时，核查重复试题是第 2 页
         nRtn = 0
 
         ' 执行批处理
@@ -990,6 +991,7 @@ Public Class forSxBatch
         arrCommand2_para = Nothing
         nBatchNum2 = -1
 
+        modWordInput.zl_WordOk = True
         nIdTkt = namEnvironment.UniqueLong()
         cTime = namDates.DateToStr_s(Now())
         cErr = ""
@@ -1043,6 +1045,7 @@ Public Class forSxBatch
                 modWordInput.z_CreaDocFile(klj2)
             End If
 
+            modWordInput.zc_TiFile = klj1   ' 题.doc 保存回原文件
             cTi_nr = modWordInput.z_ChecTiandDa(wpsDocument, klj2, nFirstWordLine, nDaCount, cDaFileNames, aColor, aKeys)
             If nDaCount > 0 Then    ' 分离了答案
                 nAllCount += 1
