@@ -186,7 +186,7 @@ Public Class cjXxkCombo
         zl_Loading = False
     End Sub
 
-    ''' <summary>去掉用途不在 aPurpose 中的信息库；返回选中的信息库编号，无可用时返回 -1</summary>
+    ''' <summary>去掉用途不在 aPurpose 中的信息库；返回选中的信息库编号（原选中的不可用时改选第一个），无可用时返回 -1</summary>
     Public Function z_DisEnableSet(ByVal aPurpose As Integer()) As Integer
         Dim nSele As Integer = -1
         If CjComboBox1.SelectedIndex >= 0 Then nSele = za_Xxkbh(CjComboBox1.SelectedIndex)
@@ -197,14 +197,12 @@ Public Class cjXxkCombo
                 CjComboBox1.Items.RemoveAt(i)
             End If
         Next
-        CjComboBox1.SelectedIndex = za_Xxkbh.IndexOf(nSele)
+        CjComboBox1.SelectedIndex = If(za_Xxkbh.Contains(nSele), za_Xxkbh.IndexOf(nSele), Math.Min(0, za_Xxkbh.Count - 1))
         zl_Loading = False
-        If CjComboBox1.SelectedIndex < 0 Then
-            If za_Xxkbh.Count = 0 Then Return -1
-            CjComboBox1.SelectedIndex = 0      '原选中的不可用时，改选第一个，并通知
-        End If
+        If CjComboBox1.SelectedIndex < 0 Then Return -1
         Return za_Xxkbh(CjComboBox1.SelectedIndex)
     End Function
+
 
     Private Sub CjComboBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CjComboBox1.SelectedIndexChanged
         If zl_Loading OrElse CjComboBox1.SelectedIndex < 0 Then Exit Sub

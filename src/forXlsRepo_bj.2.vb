@@ -188,6 +188,8 @@ Partial Public Class forXlsRepo_bj
             Call Me.z_EnableSet(False)
             Exit Sub
         End If
+        nXxkbh = lnRetu
+
 
         Dim oXmFlCMStrip As modXxkCMStripCrea.claXmFlCMStrip
         oXmFlCMStrip = modXxkCMStripAcce.GetXmFlCMStrip(nXxkbh)

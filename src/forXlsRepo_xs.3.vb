@@ -148,6 +148,8 @@ Partial Public Class forXlsRepo_xs
             Me.z_EnableSet(False)
             Exit Sub
         End If
+        nXxkbh = nTemp
+
 
         Dim oXmFlCMStrip As modXxkCMStripCrea.claXmFlCMStrip = _
                         modXxkCMStripAcce.GetXmFlCMStrip(nXxkbh)

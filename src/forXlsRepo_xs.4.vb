@@ -288,7 +288,7 @@ Partial Public Class forXlsRepo_xs
         Next
 
         Dim cKsbh As String
-        cKsbh = texKsbhSele1.Text.Trim
+        cKsbh = texKsbhSele2.Text.Trim
         Dim cTable_sou As String
         cTable_sou = "Wj1_403"
         Dim cOrder_Sql As String

@@ -52,8 +52,14 @@ Public Module modFilesOu2
         oRowV.EndEdit()
         Return oRowV
     End Function
-    '样板文件上传后: 提取其内容并更新有关表 (wj1, wj1c, wj2i)
+    '样板文件上传后: web 信息库由上传在服务器上维护; 本地信息库是直接复制的, 在此把该文件 (cRelaLjwjPath 为
+    'Slwl_fj\Ljwj_<bmc>\<样板文件名>) 记入信息库的修改记录, 差异备份时一并复制
     Public Sub ReportOper(ByVal oWj8RowV As DataRowView, ByVal cLocalFile As String, ByVal cRelaLjwjPath As String)
-        Throw New NotImplementedException()
+        If dllEvrerel_cj.modEvrerelJudge.IsWebPath(oWj8RowV("xxklj")) Then Exit Sub
+        Dim aPart() As String = cRelaLjwjPath.Split("\"c)
+        Dim cBmc As String = aPart(aPart.Length - 2).Substring("Ljwj_".Length)
+        modAutoBackup_s.FjOperate(oWj8RowV, claDatumBusi.GetLjwjJ(oWj8RowV, cBmc, aPart(aPart.Length - 1)), _
+                                  dllEvrerel_cj.Enums.DatumOperDetail.Copy_File_23)
     End Sub
+
 End Module

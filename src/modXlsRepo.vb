@@ -3,19 +3,33 @@ Public Module modXlsRepo
 
     ''' <summary>学生成绩表(页面 1、2)的统计项：(i,0) 名称，(i,1) 字段</summary>
     Public Function z_arrTjItems_12() As String(,)
-        Throw New NotImplementedException()
+        Return New String(,) {{"满分分数", "WJ1_IMffs"}, {"年级排名", "WJ1_INjpm"}, {"班级排名", "WJ1_IBjpm"}, _
+                              {"年级平均", "WJ1_INjpj"}, {"班级平均", "WJ1_IBjpj"}, {"年级最高", "WJ1_INjzg"}, _
+                              {"班级最高", "WJ1_IBjzg"}, {"年级N1名", "WJ1_IN1"}, {"年级N2名", "WJ1_IN2"}, {"年级N3名", "WJ1_IN3"}}
     End Function
     ''' <summary>学生名次表(页面 3)的统计项</summary>
     Public Function z_arrTjItems_3() As String(,)
-        Throw New NotImplementedException()
+        Return New String(,) {{"年级排名", "WJ1_INjpm"}, {"班级排名", "WJ1_IBjpm"}, {"排名变化", "WJ1_IPmbh"}}
     End Function
     ''' <summary>班级成绩表(页面 1)的统计项：先分数等级各项，最后 3 项为 N1、N2、N3</summary>
     Public Function z_arrTjItems_bj1() As String(,)
-        Throw New NotImplementedException()
+        Return z_arrTjItems_bj(z_arrFsdjMc1())
     End Function
     ''' <summary>班级成绩表(页面 2)的统计项</summary>
     Public Function z_arrTjItems_bj2() As String(,)
-        Throw New NotImplementedException()
+        Return z_arrTjItems_bj(z_arrFsdjMc2())
+    End Function
+    '各分数等级一项（字段 WJ1_IFsdj<序号>），再加 ≥N1、≥N2、≥N3 三项
+    Private Function z_arrTjItems_bj(ByVal aFsdjMc() As String) As String(,)
+        Dim nDj As Integer = aFsdjMc.Length
+        Dim aItems(nDj + 2, 1) As String
+        For i As Integer = 0 To nDj - 1
+            aItems(i, 0) = aFsdjMc(i) : aItems(i, 1) = "WJ1_IFsdj" & i.ToString
+        Next
+        For i As Integer = 1 To 3
+            aItems(nDj + i - 1, 0) = "≥N" & i.ToString & "分" : aItems(nDj + i - 1, 1) = "WJ1_IN" & i.ToString
+        Next
+        Return aItems
     End Function
 
     ''' <summary>分数等级名称（比分数段多一个，最后一个为不及格）</summary>
@@ -42,7 +56,17 @@ Public Module modXlsRepo
     End Function
     ''' <summary>各科汇总(总分)的分数段（从高到低）；未设置时返回 Nothing</summary>
     Public Function z_GetFsdjArr2(ByVal oWj8RowV As DataRowView, ByVal cKsbh As String, ByVal aHzkmBmc() As String) As Integer()
-        Throw New NotImplementedException()
+        If aHzkmBmc Is Nothing OrElse aHzkmBmc.Length = 0 Then Return Nothing
+        Dim aSum() As Integer = Nothing
+        For Each cBmc As String In aHzkmBmc          '各科同一等级的分数之和；有一科未设置时为 Nothing
+            Dim aFsdj() As Integer = z_GetFsdjArr1(oWj8RowV, cBmc, cKsbh)
+            If aFsdj Is Nothing Then Return Nothing
+            If aSum Is Nothing Then ReDim aSum(aFsdj.Length - 1)
+            For i As Integer = 0 To aSum.Length - 1
+                aSum(i) += aFsdj(i)
+            Next
+        Next
+        Return aSum
     End Function
 
     ''' <summary>数据表(wj5)中的考试科目：名称和编码（不含 001、403 及 900 以上的表）</summary>
@@ -94,6 +118,7 @@ Public Module modXlsRepo
     ''' <summary>输出用的数据表：每个输出字段 aSxZdmc(i,1) 一列（统计值可有小数，用 Object 列）</summary>
     Public Function z_CreaWj1Tb(ByVal aSxZdmc(,) As String) As DataTable
         Dim oTable As New DataTable
+        oTable.Columns.Add("wjfl", GetType(String))         '类别（班级）在前，输出字段在后
         For i As Integer = 0 To aSxZdmc.GetLength(0) - 1
             If Not oTable.Columns.Contains(aSxZdmc(i, 1)) Then oTable.Columns.Add(aSxZdmc(i, 1), GetType(Object))
         Next
@@ -102,19 +127,41 @@ Public Module modXlsRepo
 
     ''' <summary>班级成绩表的字段定义（类 wj1b：sx_zd, sx_mc, sx_cd）</summary>
     Public Function z_CreaWj1bV_bj12() As DataView
-        Throw New NotImplementedException()
+        Return z_CreaWj1bV({"WJ1_Cbj", "班级", "10"}, {"WJ1_Ipjz", "平均分", "1"}, {"WJ1_Ipm", "名次", "1"}, _
+                           {"WJ1_Izgz", "最高分", "1"}, {"WJ1_Izdz", "最低分", "1"}, {"WJ1_Iksrs", "考试人数", "1"})
     End Function
-    ''' <summary>学生成绩汇总表的字段定义：各科 aKmBXm/aKmBmc 加总分等</summary>
+    ''' <summary>学生成绩汇总表的字段定义：学号、姓名、总分（各科 aKmBXm/aKmBmc 的列由窗体在输出时加上）</summary>
     Public Function z_CreaWj1bV_2(ByVal aKmBXm() As String, ByVal aKmBmc() As String) As DataView
-        Throw New NotImplementedException()
+        Return z_CreaWj1bV({"WJ1_C81", "学号", "20"}, {"WJ1_C82", "姓名", "20"}, {"WJ1_I81", "总分", "4"})
     End Function
-    ''' <summary>学生名次表的字段定义</summary>
+    ''' <summary>学生名次表的字段定义（各次考试的列由窗体在输出时加上）</summary>
     Public Function z_CreaWj1bV_3() As DataView
-        Throw New NotImplementedException()
+        Return z_CreaWj1bV({"WJ1_C81", "学号", "20"}, {"WJ1_C82", "姓名", "20"})
+    End Function
+    '类 wj1b 的视图：每项为 {sx_zd, sx_mc, sx_cd}，按给出的次序 (sx_sx)
+    Private Function z_CreaWj1bV(ByVal ParamArray aFd()() As String) As DataView
+        Dim oTable As New DataTable("wj1b")
+        oTable.Columns.Add("uniquekey", GetType(String)) : oTable.Columns.Add("sx_zd", GetType(String))
+        oTable.Columns.Add("sx_mc", GetType(String)) : oTable.Columns.Add("sx_cd", GetType(Integer))
+        oTable.Columns.Add("sx_sx", GetType(Double))
+        For i As Integer = 0 To aFd.Length - 1
+            oTable.Rows.Add(i.ToString, aFd(i)(0), aFd(i)(1), CInt(aFd(i)(2)), i + 1)
+        Next
+        oTable.AcceptChanges()
+        Return New DataView(oTable, "", "sx_sx", DataViewRowState.CurrentRows)
     End Function
 
     ''' <summary>类别编码 cWjfl 的名称（取自类别菜单）</summary>
     Public Function GetWjflName(ByVal oFlCMStrip As modXxkCMStripCrea.claFlCMStrip, ByVal cWjfl As String) As String
-        Throw New NotImplementedException()
+        If oFlCMStrip Is Nothing Then Return cWjfl
+        Dim oWj2View As DataView = oFlCMStrip.zo_Wj2View
+        If oWj2View Is Nothing Then oWj2View = modXxkCMStripAcce.GetWj2View(oFlCMStrip.zn_xxkbh, oFlCMStrip.zc_bmc)
+        If oWj2View IsNot Nothing Then
+            For Each oRowV As DataRowView In oWj2View
+                If oRowV("wjfl").ToString.Trim = cWjfl.Trim Then Return oRowV("flsm").ToString.Trim
+            Next
+        End If
+        Return cWjfl
     End Function
+
 End Module

@@ -1,0 +1,154 @@
+Imports System.IO
+Imports Xunit
+Imports NPOI.HSSF.UserModel
+Imports NPOI.SS.UserModel
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj2
+Imports SchoolAll
+
+'成绩报表（学生成绩统计表、班级成绩统计表）：学生考试成绩库 (2) 中考试 XR1 的成绩，输出 .xls 后用 NPOI 读回
+<Collection("App")>
+Public Class XlsRepoTests
+    Private ReadOnly F As AppFixture
+    Private Const zc_Ksbh As String = "XR1"
+    Private Shared zl_Added As Boolean
+
+    Public Sub New(ByVal oFixture As AppFixture)
+        F = oFixture
+        F.Ui(Sub() z_AddScores())
+    End Sub
+
+    '考试 XR1：语文(101)、数学(102) 的满分与分数段 (403)；4 个学生，一班 X01、X02，二班 X03、X04
+    Private Sub z_AddScores()
+        If zl_Added Then Exit Sub
+        zl_Added = True
+        F.AddRecords(2, "403", {"WJ1_C83", zc_Ksbh, "WJ1_C84", "语文", "WJ1_I81", 100, "WJ1_I03", 90, "WJ1_I04", 80, "WJ1_I05", 70, "WJ1_I06", 60},
+                     {"WJ1_C83", zc_Ksbh, "WJ1_C84", "数学", "WJ1_I81", 100, "WJ1_I03", 85, "WJ1_I04", 75, "WJ1_I05", 65, "WJ1_I06", 55})
+        Dim aXs(,) As Object = {{"X01", "张一", "01", 90, 80}, {"X02", "李二", "01", 85, 85}, {"X03", "王三", "02", 70, 95}, {"X04", "赵四", "02", 90, 60}}
+        For k As Integer = 0 To 1
+            Dim aRec As New List(Of Object())
+            For i As Integer = 0 To 3
+                aRec.Add({"WJ1_C81", aXs(i, 0), "WJ1_C82", aXs(i, 1), "wjfl", aXs(i, 2), "WJ1_C83", zc_Ksbh, "WJ1_I81", aXs(i, 3 + k)})
+            Next
+            F.AddRecords(2, If(k = 0, "101", "102"), aRec.ToArray)
+        Next
+    End Sub
+
+    Private Function z_Ctrl(Of T As Control)(ByVal oForm As Form, ByVal cName As String) As T
+        Return CType(oForm.Controls.Find(cName, True)(0), T)
+    End Function
+
+    '在 oOwner 打开的模式对话框 T 中执行 a（对话框的消息循环中执行）
+    Private Sub z_OnDialog(Of T As Form)(ByVal oOwner As Control, ByVal a As Action(Of T))
+        oOwner.BeginInvoke(New MethodInvoker(
+            Sub()
+                Dim oDlg As T = Application.OpenForms.OfType(Of T).FirstOrDefault
+                If oDlg Is Nothing Then
+                    z_OnDialog(oOwner, a)
+                Else
+                    a(oDlg)
+                End If
+            End Sub))
+    End Sub
+
+    '报表窗体（同主界面的菜单）：显示，在 Shown 之后选择全年级（班级菜单的首项）
+    Private Function z_OpenForm(ByVal oForm As Form) As Form
+        F.Ui(Sub() oForm.Show())
+        F.Ui(Sub() z_Ctrl(Of cjCombCMStrip)(oForm, "CjCombCMStrip1").CjComboBox1.SelectedIndex = 0)
+        Return oForm
+    End Function
+
+    '页面 nTab：经 forKeyFdGrid 选择考试 XR1，执行 aSet，再‘输出’到临时文件；返回各行各单元格的文字
+    Private Function z_Output(ByVal oForm As Form, ByVal nTab As Integer, ByVal aSet As Action) As List(Of String())
+        Dim cOutFile As String = Path.Combine(F.cDataPath, "OutPut", "Xls" & Path.GetRandomFileName() & ".xls")
+        F.Ui(Sub()
+                 z_Ctrl(Of TabControl)(oForm, "CjTabCtrl1").SelectedIndex = nTab
+                 z_Ctrl(Of cjFileBrowser)(oForm, "CjFileBrowser1").texFile.Text = cOutFile
+                 z_OnDialog(Of forKeyFdGrid)(oForm,
+                     Sub(oDlg)
+                         Dim oGrid As DataGridView = z_Ctrl(Of DataGridView)(oDlg, "DataGridView1")
+                         oGrid.ClearSelection()
+                         oGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(0).Value.ToString.Trim = zc_Ksbh).Selected = True
+                         z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
+                     End Sub)
+                 z_Ctrl(Of Button)(oForm, "butKsbhSele" & (nTab + 1).ToString).PerformClick()
+                 If aSet IsNot Nothing Then aSet()
+                 z_Ctrl(Of Button)(oForm, "butOutput").PerformClick()
+             End Sub)
+        Assert.True(File.Exists(cOutFile), "没有输出 " & cOutFile)
+        Dim lisRows As New List(Of String())
+        Using oStream As New FileStream(cOutFile, FileMode.Open, FileAccess.Read)
+            Dim oSheet As ISheet = New HSSFWorkbook(oStream).GetSheetAt(0)
+            Dim oFormat As New DataFormatter
+            For r As Integer = 0 To oSheet.LastRowNum
+                Dim oRow As IRow = oSheet.GetRow(r)
+                If oRow Is Nothing Then lisRows.Add(New String() {}) : Continue For
+                lisRows.Add(Enumerable.Range(0, Math.Max(0, CInt(oRow.LastCellNum))).Select(
+                            Function(c) If(oRow.GetCell(c) Is Nothing, "", oFormat.FormatCellValue(oRow.GetCell(c)))).ToArray)
+            Next
+        End Using
+        Return lisRows
+    End Function
+
+    Private Sub z_Close(ByVal oForm As Form)
+        F.Ui(Sub() oForm.Close())
+    End Sub
+
+    '第 4 行（抬头）中名为 cHead 的列：各学生（按学号）的值，cTjmc 不空时为学生之后名为 cTjmc 的统计行（姓名列）的值
+    Private Function z_Col(ByVal aRows As List(Of String()), ByVal cHead As String, ByVal cTjmc As String) As String()
+        Dim aHead() As String = aRows(3)
+        Dim nCol As Integer = Array.IndexOf(aHead, cHead), nXh As Integer = Array.IndexOf(aHead, "学号"), nXm As Integer = Array.IndexOf(aHead, "姓名")
+        Assert.True(nCol >= 0, "没有列 " & cHead & "：" & String.Join(",", aHead))
+        Dim oResult As New SortedDictionary(Of String, String), cXh As String = ""
+        For r As Integer = 4 To aRows.Count - 1
+            If aRows(r).Length <= nCol Then Continue For
+            If aRows(r)(nXh).StartsWith("X") Then
+                cXh = aRows(r)(nXh)
+                If cTjmc = "" Then oResult(cXh) = aRows(r)(nCol)
+            ElseIf cTjmc <> "" AndAlso aRows(r)(nXm) = cTjmc AndAlso cXh <> "" Then
+                oResult(cXh) = aRows(r)(nCol)
+            End If
+        Next
+        Return oResult.Values.ToArray
+    End Function
+
+    '学生成绩统计表‘多科考试汇总表’：全年级的总分及年级排名（同分同名次）
+    <Fact>
+    Public Sub StudentReport_SummaryTableHoldsTotalsAndRanks()
+        Dim oForm As Form = z_OpenForm(F.Ui(Function() New forXlsRepo_xs))
+        Dim aRows As List(Of String())
+        Try
+            aRows = z_Output(oForm, 1, Nothing)
+        Finally
+            z_Close(oForm)
+        End Try
+        Assert.Equal({"170", "170", "165", "150"}, z_Col(aRows, "总分", ""))      'X01 .. X04
+        Assert.Equal({"1", "1", "3", "4"}, z_Col(aRows, "总分", "年级排名"))
+        Assert.Equal({"1", "1", "1", "2"}, z_Col(aRows, "总分", "班级排名"))
+    End Sub
+
+    '班级成绩统计表‘单科考试成绩表’（语文）：各班的平均分与分数段人数
+    <Fact>
+    Public Sub ClassReport_SingleSubjectHoldsAveragesAndBands()
+        Dim oForm As Form = F.Ui(Function() New forXlsRepo_bj)
+        F.Ui(Sub() oForm.Show())
+        Dim aRows As List(Of String())
+        Try
+            aRows = z_Output(oForm, 0,
+                Sub()
+                    z_Ctrl(Of ComboBox)(oForm, "comKskm1").SelectedIndex = 0
+                    z_Ctrl(Of ComboBox)(oForm, "comTjSele1").SelectedIndex = 1     '人数
+                End Sub)
+        Finally
+            z_Close(oForm)
+        End Try
+        Dim aHead() As String = aRows(3)
+        Dim aYiban() As String = aRows.First(Function(r) r.Length > 0 AndAlso r(0) = "一班")
+        Dim aErban() As String = aRows.First(Function(r) r.Length > 0 AndAlso r(0) = "二班")
+        Assert.Equal("87", aYiban(Array.IndexOf(aHead, "平均分")))      '(90 + 85) / 2，取整
+        Assert.Equal("80", aErban(Array.IndexOf(aHead, "平均分")))
+        Assert.Equal("1", aYiban(Array.IndexOf(aHead, "优人数")))        '>= 90
+        Assert.Equal("1", aYiban(Array.IndexOf(aHead, "良人数")))        '80 - 89
+        Assert.Equal("1", aErban(Array.IndexOf(aHead, "中人数")))        '70 - 79
+    End Sub
+End Class
