@@ -25,7 +25,11 @@ Public Module modSortField
         If cFirst.EndsWith("_DESC", StringComparison.OrdinalIgnoreCase) Then
             oSort.cColName = cFirst.Substring(0, cFirst.Length - 5)
             oSort.nSortDirection = ListSortDirection.Descending
+        ElseIf cFirst.EndsWith("_DES", StringComparison.OrdinalIgnoreCase) Then      '成绩报表写为 "WJ1_I81_DES"
+            oSort.cColName = cFirst.Substring(0, cFirst.Length - 4)
+            oSort.nSortDirection = ListSortDirection.Descending
         ElseIf cFirst.EndsWith("_ASC", StringComparison.OrdinalIgnoreCase) Then
+
             oSort.cColName = cFirst.Substring(0, cFirst.Length - 4)
         Else
             oSort.cColName = cFirst
