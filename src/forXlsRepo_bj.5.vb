@@ -66,7 +66,7 @@ Partial Public Class forXlsRepo_bj
         oNewRow.Item("ybgs") = cCreaV
 
         cBjwdwZhtjv = zc_Bmc_bj
-        cUnique = UniqueStr()
+        cUnique = oNewRow.Item("uniquekey").Trim
         ' The row is inserted with an empty ybgs, and the text is written by the parameterised
         ' update below, so line breaks and quotes in it are not spliced into the SQL. Only the
         ' name has its quotes doubled here.

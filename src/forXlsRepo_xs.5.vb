@@ -451,7 +451,7 @@ Partial Public Class forXlsRepo_xs
         Dim lYbbh% = oWj1dRowV("ybbh")
         Dim sYbmc1$ = oWj1dRowV("Ybmc").ToString.Trim
         Dim sYbTempPath$ = zc_YbTmpPath0 + "\" + zc_Bmc_ks
-        Dim sYbPathName$ = z_GetTempYbFile(sYbTempPath, sYbmc1)
+        Dim sYbPathName$ = modFilesOu2.z_GetTempYbFile(sYbTempPath, sYbmc1)
 
         ' A local file is only fetched for rows already saved. A newly added row has nothing
         ' stored to download.

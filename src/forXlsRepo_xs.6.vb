@@ -108,7 +108,7 @@ Partial Public Class forXlsRepo_xs
         oRowV("ybgs") = cYbgs
 
         Dim cBmc As String = zc_Bmc_ks '科室
-        Dim cUniqueKey As String = UniqueStr() '唯一关键字（可查找）
+        Dim cUniqueKey As String = oRowV("uniquekey").Trim '唯一关键字（可查找）
         ' The row is first inserted with an empty ybgs. The format text is written afterwards by
         ' the parameterised update.
         Dim cCommText1 As String = _
