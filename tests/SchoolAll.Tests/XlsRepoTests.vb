@@ -18,7 +18,7 @@ Public Class XlsRepoTests
         F.Ui(Sub() z_AddScores())
     End Sub
 
-    '考试 XR1：语文(101)、数学(102) 的满分与分数段 (403)；4 个学生，一班 X01、X02，二班 X03、X04
+    '考试 XR1：语文(101)、数学(102) 的满分与分数段 (403)；4 个学生，一班 X01、X02，二班 X03、X04；英语只有一个 0 分
     Private Sub z_AddScores()
         If zl_Added Then Exit Sub
         zl_Added = True
@@ -32,6 +32,7 @@ Public Class XlsRepoTests
             Next
             F.AddRecords(2, If(k = 0, "101", "102"), aRec.ToArray)
         Next
+        F.AddRecords(2, "103", {"WJ1_C81", "X01", "WJ1_C82", "张一", "wjfl", "01", "WJ1_C83", zc_Ksbh, "WJ1_I81", 0})     '英语：缺考
     End Sub
 
     Private Function z_Ctrl(Of T As Control)(ByVal oForm As Form, ByVal cName As String) As T
@@ -150,5 +151,60 @@ Public Class XlsRepoTests
         Assert.Equal("1", aYiban(Array.IndexOf(aHead, "优人数")))        '>= 90
         Assert.Equal("1", aYiban(Array.IndexOf(aHead, "良人数")))        '80 - 89
         Assert.Equal("1", aErban(Array.IndexOf(aHead, "中人数")))        '70 - 79
+    End Sub
+
+    '单科成绩表（语文，全年级，统计项为列）：同分同名次，其后的名次跳过
+    <Fact>
+    Public Sub StudentRanks_TiesShareRankAndNextRankSkips()
+        Dim oForm As Form = z_OpenForm(F.Ui(Function() New forXlsRepo_xs))
+        Dim aRows As List(Of String())
+        Try
+            aRows = z_Output(oForm, 0, Nothing)
+        Finally
+            z_Close(oForm)
+        End Try
+        Assert.Equal({"90", "85", "70", "90"}, z_Col(aRows, "成绩", ""))
+        Assert.Equal({"1", "3", "4", "1"}, z_Col(aRows, "年级排名", ""))
+    End Sub
+
+    '班级成绩统计表‘多科考试汇总表’：英语 (103) 只有 0 分，不计入总分；统计项只选 ≥N3分（N3 = 160）的人数
+    <Fact>
+    Public Sub ClassTotals_SubjectWithoutScoresIsLeftOut()
+        Dim oForm As Form = F.Ui(Function() New forXlsRepo_bj)
+        F.Ui(Sub() oForm.Show())
+        Dim aRows As List(Of String())
+        Try
+            aRows = z_Output(oForm, 1,
+                Sub()
+                    z_Ctrl(Of ComboBox)(oForm, "comTjSele2").SelectedIndex = 1     '人数
+                    z_Ctrl(Of NumericUpDown)(oForm, "numN3_2").Value = 160
+                    z_OnDialog(Of forItemsSele)(oForm,
+                        Sub(oDlg)
+                            Dim oList As CheckedListBox = z_Ctrl(Of CheckedListBox)(oDlg, "CheckedListBox1")
+                            For k As Integer = 0 To oList.Items.Count - 1
+                                oList.SetItemChecked(k, k = oList.Items.Count - 1)
+                            Next
+                            z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
+                        End Sub)
+                    z_Ctrl(Of Button)(oForm, "butTjSele2").PerformClick()
+                End Sub)
+        Finally
+            z_Close(oForm)
+        End Try
+        Dim aHead() As String = aRows(3)
+        Dim aYiban() As String = aRows.First(Function(r) r.Length > 0 AndAlso r(0) = "一班")
+        Dim aErban() As String = aRows.First(Function(r) r.Length > 0 AndAlso r(0) = "二班")
+        Assert.Equal({"170", "157"}, {aYiban, aErban}.Select(Function(r) r(Array.IndexOf(aHead, "平均分"))).ToArray)
+        Assert.Equal({"2", "1"}, {aYiban, aErban}.Select(Function(r) r(Array.IndexOf(aHead, "≥160分人数"))).ToArray)
+    End Sub
+
+    '总分的分数段为各科分数段之和；有一科未设置分数段时没有
+    <Fact>
+    Public Sub ScoreBands_TotalBandsAreSumsOfSubjectBands()
+        Dim aResult()() As Integer = F.Ui(Function() New Integer()() {
+            modXlsRepo.z_GetFsdjArr2(F.Wj8RowV(2), zc_Ksbh, {"101", "102"}),
+            modXlsRepo.z_GetFsdjArr2(F.Wj8RowV(2), zc_Ksbh, {"101", "102", "103"})})
+        Assert.Equal({175, 155, 135, 115}, aResult(0))
+        Assert.Null(aResult(1))
     End Sub
 End Class
