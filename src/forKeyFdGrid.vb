@@ -18,7 +18,7 @@ Public Class forKeyFdGrid
 
     Private Sub forKeyFdGrid_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Dim oWj8RowV As DataRowView = claDatumBusi.GetWj8RowV(shaWJ8_v, zn_Xxkbh)
-        Dim cSql As String = "Select " & String.Join(", ", za_MustFd) & " From Wj1_" & zc_Bmc
+        Dim cSql As String = "Select Distinct " & String.Join(", ", za_MustFd) & " From Wj1_" & zc_Bmc
         If zc_Where <> "" Then cSql = cSql & " Where " & zc_Where
         cSql = cSql & " Order By " & za_MustFd(0) & " Desc"
         Dim oTable As DataTable = claDatumBusi.GetXxkTable("KeyFd", oWj8RowV, cSql)

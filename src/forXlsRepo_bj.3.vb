@@ -509,7 +509,7 @@ Partial Public Class forXlsRepo_bj
             Dim cKm1 As String
             ' A subject must be selected in comKskm1, because SelectedIndex is used directly as
             ' the index.
-            cKm1 = za_Km_Bmc(comKskm1.SelectedIndex)
+            cKm1 = za_KmBmc1(comKskm1.SelectedIndex)
             Dim cKsbh1 As String
             cKsbh1 = Me.texKsbhSele1.Text.Trim
             nFsdjVal1 = z_GetFsdjArr1(zo_Wj8RowV, cKm1, cKsbh1)

@@ -89,8 +89,11 @@ Partial Public Class forXlsRepo_bj
             za_Ksbh3 = namArrays.StriToArra(cKsbh1, ", ")
             z_PutSxValue3(aZdmc_yb)
         End If
+        ' The combo now lists the exam's subjects (za_KmBmc1), so the template's subject is found there.
+        If zc_Bmc_bj = za_Bmc_bj(0) AndAlso za_KmBmc1 IsNot Nothing Then i2 = Math.Max(0, Array.IndexOf(za_KmBmc1, cKmBmc))
         If oComKskm IsNot Nothing Then oComKskm.SelectedIndex = i2
     End Sub
+
 
     Private Sub z_TjItemsSele(aTjItems$(,), ByRef aTjSele() As Boolean, texTjSele As TextBox)
         Dim oDlgRslt As DialogResult
@@ -485,8 +488,8 @@ Partial Public Class forXlsRepo_bj
             Dim nIndex%, cKmBmc$, aZdmc$()
             '档案、过程
             nIndex = comKskm1.SelectedIndex
-            ' Expects a subject to be selected. A SelectedIndex of -1 cannot index za_Km_Bmc.
-            cKmBmc = za_Km_Bmc(nIndex) '科目帮助码
+            ' Expects a subject to be selected. A SelectedIndex of -1 cannot index za_KmBmc1.
+            cKmBmc = za_KmBmc1(nIndex) '科目帮助码
             aZdmc = z_GetZdmcArr_sel(za_SxZdmc1) '去掉空的'
 
             If nFlag = 1 Then

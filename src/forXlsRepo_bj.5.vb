@@ -217,7 +217,7 @@ Partial Public Class forXlsRepo_bj
         '分析结果：已对数据排序；
         '暂不处理“其它含分数段的情况”；
         '20080128,不再进行合班处理；
-        Dim cHzkmBmh As String = za_Km_Bmc(Me.comKskm1.SelectedIndex)
+        Dim cHzkmBmh As String = za_KmBmc1(Me.comKskm1.SelectedIndex)
         Dim cKsbh As String = Me.texKsbhSele1.Text
         Dim i As Integer, nNew As Integer
 
