@@ -278,10 +278,11 @@ Partial Public Class forXlsRepo_xs
     End Function
     '显示的行数和排序字段所在科目是否添加年级名次字段
     Private Function z_HasNjData12(ByVal aTjSele() As Boolean, ByVal cWjfl As String) As Boolean
-        ' aTjSele needs at least nine entries. An empty cWjfl also counts as requiring the
-        ' grade-level data.
-        If (aTjSele(0) OrElse aTjSele(2) OrElse aTjSele(4) OrElse aTjSele(6) _
-            OrElse aTjSele(7) OrElse aTjSele(8)) OrElse cWjfl.Length = 0 Then
+        ' aTjSele needs at least ten entries: the grade items 1, 3, 5 and 7 to 9 read the grade
+        ' view. An empty cWjfl also counts as requiring the grade-level data.
+        If (aTjSele(1) OrElse aTjSele(3) OrElse aTjSele(5) OrElse aTjSele(7) _
+            OrElse aTjSele(8) OrElse aTjSele(9)) OrElse cWjfl.Length = 0 Then
+
             Return True
         Else
             Return False

@@ -167,6 +167,32 @@ Public Class XlsRepoTests
         Assert.Equal({"1", "3", "4", "1"}, z_Col(aRows, "年级排名", ""))
     End Sub
 
+    '单科成绩表只输出一班、只统计年级排名与年级最高：仍按全年级计算（赵四 90 分在二班）
+    <Fact>
+    Public Sub StudentRanks_OneClassIsRankedWithinTheGrade()
+        Dim oForm As Form = z_OpenForm(F.Ui(Function() New forXlsRepo_xs))
+        Dim aRows As List(Of String())
+        Try
+            F.Ui(Sub() z_Ctrl(Of cjCombCMStrip)(oForm, "CjCombCMStrip1").CjComboBox1.SelectedIndex = 1)     '一班
+            aRows = z_Output(oForm, 0,
+                Sub()
+                    z_OnDialog(Of forItemsSele)(oForm,
+                        Sub(oDlg)
+                            Dim oList As CheckedListBox = z_Ctrl(Of CheckedListBox)(oDlg, "CheckedListBox1")
+                            For k As Integer = 0 To oList.Items.Count - 1
+                                oList.SetItemChecked(k, k = 1 OrElse k = 5)
+                            Next
+                            z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
+                        End Sub)
+                    z_Ctrl(Of Button)(oForm, "butTjSele1").PerformClick()
+                End Sub)
+        Finally
+            z_Close(oForm)
+        End Try
+        Assert.Equal({"1", "3"}, z_Col(aRows, "年级排名", ""))      'X01、X02
+        Assert.Equal({"90", "90"}, z_Col(aRows, "年级最高", ""))
+    End Sub
+
     '班级成绩统计表‘多科考试汇总表’：英语 (103) 只有 0 分，不计入总分；统计项只选 ≥N3分（N3 = 160）的人数
     <Fact>
     Public Sub ClassTotals_SubjectWithoutScoresIsLeftOut()
