@@ -233,4 +233,37 @@ Public Class XlsRepoTests
         Assert.Equal({175, 155, 135, 115}, aResult(0))
         Assert.Null(aResult(1))
     End Sub
+
+    '用户设计的样板（第 1 行自定义）：输出时保留第 1 行、第 4 行为抬头并每 2 行重复；上传到信息库的附件文件夹并记入修改记录
+    <Fact>
+    Public Sub Template_DesignedRowIsKeptAndUploaded()
+        Dim cYb As String = Path.Combine(F.cDataPath, "Temp", "Yb" & Path.GetRandomFileName() & ".xls")
+        Dim cOut As String = Path.ChangeExtension(cYb, ".out.xls")
+        Directory.CreateDirectory(Path.GetDirectoryName(cYb))
+        Dim tStart As Date = Now.AddSeconds(-2)
+        Dim oBook As New HSSFWorkbook
+        oBook.CreateSheet().CreateRow(0).CreateCell(0).SetCellValue("第一中学")
+        Using oStream As New FileStream(cYb, FileMode.Create)
+            oBook.Write(oStream)
+        End Using
+        Dim oTable As New DataTable
+        oTable.Columns.Add("WJ1_C82") : oTable.Columns.Add("WJ1_I81", GetType(Integer))
+        oTable.Rows.Add("张一", 90) : oTable.Rows.Add("李二", 85) : oTable.Rows.Add("王三", 70)
+        Dim aResult() As Object = F.Ui(Function() New Object() {
+            modOutExcel.z_OutputExcel({{"姓名", "WJ1_C82", "20"}, {"成绩", "WJ1_I81", "4"}}, cYb, "", cOut, Nothing, oTable.DefaultView, True, 2, "报表"),
+            claDatumBusi.YbwjUpLoad(F.Wj8RowV(2), "ks9", "Yb9.xls", cYb, tStart),
+            claDatumBusi.GetXmTbScalar(F.Wj8RowV(2), "Select Count(*) From XxkModiLog Where CommStr_m Like '%Ljwj_ks9%Yb9.xls'")})
+        Assert.Equal(1, CInt(aResult(0)))
+        Dim aRows As New List(Of String)
+        Using oStream As New FileStream(cOut, FileMode.Open, FileAccess.Read)
+            Dim oSheet As ISheet = New HSSFWorkbook(oStream).GetSheetAt(0)
+            For r As Integer = 0 To oSheet.LastRowNum
+                aRows.Add(If(oSheet.GetRow(r) Is Nothing OrElse oSheet.GetRow(r).GetCell(0) Is Nothing, "", oSheet.GetRow(r).GetCell(0).ToString))
+            Next
+        End Using
+        Assert.Equal({"第一中学", "报表", "", "姓名", "张一", "李二", "姓名", "王三"}, aRows)
+        Assert.Equal("", CStr(aResult(1)))
+        Assert.True(File.Exists(Path.Combine(F.cDataPath, "学生考试成绩库", "Slwl_fj", "Ljwj_ks9", "Yb9.xls")))
+        Assert.Equal(1, CInt(aResult(2)))
+    End Sub
 End Class
