@@ -52,30 +52,30 @@ Public Class XlsRepoTests
             End Sub))
     End Sub
 
-    '报表窗体（同主界面的菜单）：显示，在 Shown 之后选择全年级（班级菜单的首项）
-    Private Function z_OpenForm(ByVal oForm As Form) As Form
-        F.Ui(Sub() oForm.Show())
-        F.Ui(Sub() z_Ctrl(Of cjCombCMStrip)(oForm, "CjCombCMStrip1").CjComboBox1.SelectedIndex = 0)
-        Return oForm
-    End Function
-
-    '页面 nTab：经 forKeyFdGrid 选择考试 XR1，执行 aSet，再‘输出’到临时文件；返回各行各单元格的文字
-    Private Function z_Output(ByVal oForm As Form, ByVal nTab As Integer, ByVal aSet As Action) As List(Of String())
+    '报表窗体 oForm（同主界面的菜单）：显示；学生成绩表在 Shown 之后选择班级菜单的第 nClass 项（0 为全年级）。
+    '页面 nTab：经 forKeyFdGrid 选择考试 XR1，执行 aSet，再‘输出’到临时文件，关闭窗体；返回各行各单元格的文字
+    Private Function z_Report(ByVal oForm As Form, ByVal nTab As Integer, ByVal nClass As Integer, ByVal aSet As Action(Of Form)) As List(Of String())
         Dim cOutFile As String = Path.Combine(F.cDataPath, "OutPut", "Xls" & Path.GetRandomFileName() & ".xls")
-        F.Ui(Sub()
-                 z_Ctrl(Of TabControl)(oForm, "CjTabCtrl1").SelectedIndex = nTab
-                 z_Ctrl(Of cjFileBrowser)(oForm, "CjFileBrowser1").texFile.Text = cOutFile
-                 z_OnDialog(Of forKeyFdGrid)(oForm,
-                     Sub(oDlg)
-                         Dim oGrid As DataGridView = z_Ctrl(Of DataGridView)(oDlg, "DataGridView1")
-                         oGrid.ClearSelection()
-                         oGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(0).Value.ToString.Trim = zc_Ksbh).Selected = True
-                         z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
-                     End Sub)
-                 z_Ctrl(Of Button)(oForm, "butKsbhSele" & (nTab + 1).ToString).PerformClick()
-                 If aSet IsNot Nothing Then aSet()
-                 z_Ctrl(Of Button)(oForm, "butOutput").PerformClick()
-             End Sub)
+        Try
+            F.Ui(Sub() oForm.Show())
+            F.Ui(Sub()
+                     If TypeOf oForm Is forXlsRepo_xs Then z_Ctrl(Of cjCombCMStrip)(oForm, "CjCombCMStrip1").CjComboBox1.SelectedIndex = nClass
+                     z_Ctrl(Of TabControl)(oForm, "CjTabCtrl1").SelectedIndex = nTab
+                     z_Ctrl(Of cjFileBrowser)(oForm, "CjFileBrowser1").texFile.Text = cOutFile
+                     z_OnDialog(Of forKeyFdGrid)(oForm,
+                         Sub(oDlg)
+                             Dim oGrid As DataGridView = z_Ctrl(Of DataGridView)(oDlg, "DataGridView1")
+                             oGrid.ClearSelection()
+                             oGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(0).Value.ToString.Trim = zc_Ksbh).Selected = True
+                             z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
+                         End Sub)
+                     z_Ctrl(Of Button)(oForm, "butKsbhSele" & (nTab + 1).ToString).PerformClick()
+                     If aSet IsNot Nothing Then aSet(oForm)
+                     z_Ctrl(Of Button)(oForm, "butOutput").PerformClick()
+                 End Sub)
+        Finally
+            F.Ui(Sub() oForm.Close())
+        End Try
         Assert.True(File.Exists(cOutFile), "没有输出 " & cOutFile)
         Dim lisRows As New List(Of String())
         Using oStream As New FileStream(cOutFile, FileMode.Open, FileAccess.Read)
@@ -91,9 +91,24 @@ Public Class XlsRepoTests
         Return lisRows
     End Function
 
-    Private Sub z_Close(ByVal oForm As Form)
-        F.Ui(Sub() oForm.Close())
+    '在 forItemsSele 中只选 aItems 各项（-1 为末项；按钮 cButton 打开它）
+    Private Sub z_TickItems(ByVal oForm As Form, ByVal cButton As String, ByVal ParamArray aItems() As Integer)
+        z_OnDialog(Of forItemsSele)(oForm,
+            Sub(oDlg)
+                Dim oList As CheckedListBox = z_Ctrl(Of CheckedListBox)(oDlg, "CheckedListBox1")
+                For k As Integer = 0 To oList.Items.Count - 1
+                    oList.SetItemChecked(k, Array.IndexOf(aItems, k) >= 0 OrElse (k = oList.Items.Count - 1 AndAlso Array.IndexOf(aItems, -1) >= 0))
+                Next
+                z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
+            End Sub)
+        z_Ctrl(Of Button)(oForm, cButton).PerformClick()
     End Sub
+
+    '班级成绩表中一班、二班两行名为 cHead 的列的值
+    Private Function z_BjCol(ByVal aRows As List(Of String()), ByVal cHead As String) As String()
+        Dim nCol As Integer = Array.IndexOf(aRows(3), cHead)
+        Return {"一班", "二班"}.Select(Function(c) aRows.First(Function(r) r.Length > 0 AndAlso r(0) = c)(nCol)).ToArray
+    End Function
 
     '第 4 行（抬头）中名为 cHead 的列：各学生（按学号）的值，cTjmc 不空时为学生之后名为 cTjmc 的统计行（姓名列）的值
     Private Function z_Col(ByVal aRows As List(Of String()), ByVal cHead As String, ByVal cTjmc As String) As String()
@@ -116,13 +131,7 @@ Public Class XlsRepoTests
     '学生成绩统计表‘多科考试汇总表’：全年级的总分及年级排名（同分同名次）
     <Fact>
     Public Sub StudentReport_SummaryTableHoldsTotalsAndRanks()
-        Dim oForm As Form = z_OpenForm(F.Ui(Function() New forXlsRepo_xs))
-        Dim aRows As List(Of String())
-        Try
-            aRows = z_Output(oForm, 1, Nothing)
-        Finally
-            z_Close(oForm)
-        End Try
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 1, 0, Nothing)
         Assert.Equal({"170", "170", "165", "150"}, z_Col(aRows, "总分", ""))      'X01 .. X04
         Assert.Equal({"1", "1", "3", "4"}, z_Col(aRows, "总分", "年级排名"))
         Assert.Equal({"1", "1", "1", "2"}, z_Col(aRows, "总分", "班级排名"))
@@ -131,38 +140,21 @@ Public Class XlsRepoTests
     '班级成绩统计表‘单科考试成绩表’（语文）：各班的平均分与分数段人数
     <Fact>
     Public Sub ClassReport_SingleSubjectHoldsAveragesAndBands()
-        Dim oForm As Form = F.Ui(Function() New forXlsRepo_bj)
-        F.Ui(Sub() oForm.Show())
-        Dim aRows As List(Of String())
-        Try
-            aRows = z_Output(oForm, 0,
-                Sub()
-                    z_Ctrl(Of ComboBox)(oForm, "comKskm1").SelectedIndex = 0
-                    z_Ctrl(Of ComboBox)(oForm, "comTjSele1").SelectedIndex = 1     '人数
-                End Sub)
-        Finally
-            z_Close(oForm)
-        End Try
-        Dim aHead() As String = aRows(3)
-        Dim aYiban() As String = aRows.First(Function(r) r.Length > 0 AndAlso r(0) = "一班")
-        Dim aErban() As String = aRows.First(Function(r) r.Length > 0 AndAlso r(0) = "二班")
-        Assert.Equal("87", aYiban(Array.IndexOf(aHead, "平均分")))      '(90 + 85) / 2，取整
-        Assert.Equal("80", aErban(Array.IndexOf(aHead, "平均分")))
-        Assert.Equal("1", aYiban(Array.IndexOf(aHead, "优人数")))        '>= 90
-        Assert.Equal("1", aYiban(Array.IndexOf(aHead, "良人数")))        '80 - 89
-        Assert.Equal("1", aErban(Array.IndexOf(aHead, "中人数")))        '70 - 79
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_bj), 0, 0,
+            Sub(oForm)
+                z_Ctrl(Of ComboBox)(oForm, "comKskm1").SelectedIndex = 0
+                z_Ctrl(Of ComboBox)(oForm, "comTjSele1").SelectedIndex = 1     '人数
+            End Sub)
+        Assert.Equal({"87", "80"}, z_BjCol(aRows, "平均分"))      '(90 + 85) / 2，取整
+        Assert.Equal({"1", "1"}, z_BjCol(aRows, "优人数"))        '>= 90
+        Assert.Equal({"1", "0"}, z_BjCol(aRows, "良人数"))        '80 - 89
+        Assert.Equal({"0", "1"}, z_BjCol(aRows, "中人数"))        '70 - 79
     End Sub
 
     '单科成绩表（语文，全年级，统计项为列）：同分同名次，其后的名次跳过
     <Fact>
     Public Sub StudentRanks_TiesShareRankAndNextRankSkips()
-        Dim oForm As Form = z_OpenForm(F.Ui(Function() New forXlsRepo_xs))
-        Dim aRows As List(Of String())
-        Try
-            aRows = z_Output(oForm, 0, Nothing)
-        Finally
-            z_Close(oForm)
-        End Try
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 0, 0, Nothing)
         Assert.Equal({"90", "85", "70", "90"}, z_Col(aRows, "成绩", ""))
         Assert.Equal({"1", "3", "4", "1"}, z_Col(aRows, "年级排名", ""))
     End Sub
@@ -170,25 +162,8 @@ Public Class XlsRepoTests
     '单科成绩表只输出一班、只统计年级排名与年级最高：仍按全年级计算（赵四 90 分在二班）
     <Fact>
     Public Sub StudentRanks_OneClassIsRankedWithinTheGrade()
-        Dim oForm As Form = z_OpenForm(F.Ui(Function() New forXlsRepo_xs))
-        Dim aRows As List(Of String())
-        Try
-            F.Ui(Sub() z_Ctrl(Of cjCombCMStrip)(oForm, "CjCombCMStrip1").CjComboBox1.SelectedIndex = 1)     '一班
-            aRows = z_Output(oForm, 0,
-                Sub()
-                    z_OnDialog(Of forItemsSele)(oForm,
-                        Sub(oDlg)
-                            Dim oList As CheckedListBox = z_Ctrl(Of CheckedListBox)(oDlg, "CheckedListBox1")
-                            For k As Integer = 0 To oList.Items.Count - 1
-                                oList.SetItemChecked(k, k = 1 OrElse k = 5)
-                            Next
-                            z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
-                        End Sub)
-                    z_Ctrl(Of Button)(oForm, "butTjSele1").PerformClick()
-                End Sub)
-        Finally
-            z_Close(oForm)
-        End Try
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 0, 1,     '一班
+                                                  Sub(oForm) z_TickItems(oForm, "butTjSele1", 1, 5))
         Assert.Equal({"1", "3"}, z_Col(aRows, "年级排名", ""))      'X01、X02
         Assert.Equal({"90", "90"}, z_Col(aRows, "年级最高", ""))
     End Sub
@@ -196,32 +171,14 @@ Public Class XlsRepoTests
     '班级成绩统计表‘多科考试汇总表’：英语 (103) 只有 0 分，不计入总分；统计项只选 ≥N3分（N3 = 160）的人数
     <Fact>
     Public Sub ClassTotals_SubjectWithoutScoresIsLeftOut()
-        Dim oForm As Form = F.Ui(Function() New forXlsRepo_bj)
-        F.Ui(Sub() oForm.Show())
-        Dim aRows As List(Of String())
-        Try
-            aRows = z_Output(oForm, 1,
-                Sub()
-                    z_Ctrl(Of ComboBox)(oForm, "comTjSele2").SelectedIndex = 1     '人数
-                    z_Ctrl(Of NumericUpDown)(oForm, "numN3_2").Value = 160
-                    z_OnDialog(Of forItemsSele)(oForm,
-                        Sub(oDlg)
-                            Dim oList As CheckedListBox = z_Ctrl(Of CheckedListBox)(oDlg, "CheckedListBox1")
-                            For k As Integer = 0 To oList.Items.Count - 1
-                                oList.SetItemChecked(k, k = oList.Items.Count - 1)
-                            Next
-                            z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
-                        End Sub)
-                    z_Ctrl(Of Button)(oForm, "butTjSele2").PerformClick()
-                End Sub)
-        Finally
-            z_Close(oForm)
-        End Try
-        Dim aHead() As String = aRows(3)
-        Dim aYiban() As String = aRows.First(Function(r) r.Length > 0 AndAlso r(0) = "一班")
-        Dim aErban() As String = aRows.First(Function(r) r.Length > 0 AndAlso r(0) = "二班")
-        Assert.Equal({"170", "157"}, {aYiban, aErban}.Select(Function(r) r(Array.IndexOf(aHead, "平均分"))).ToArray)
-        Assert.Equal({"2", "1"}, {aYiban, aErban}.Select(Function(r) r(Array.IndexOf(aHead, "≥160分人数"))).ToArray)
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_bj), 1, 0,
+            Sub(oForm)
+                z_Ctrl(Of ComboBox)(oForm, "comTjSele2").SelectedIndex = 1     '人数
+                z_Ctrl(Of NumericUpDown)(oForm, "numN3_2").Value = 160
+                z_TickItems(oForm, "butTjSele2", -1)                         '末项 ≥N3分
+            End Sub)
+        Assert.Equal({"170", "157"}, z_BjCol(aRows, "平均分"))
+        Assert.Equal({"2", "1"}, z_BjCol(aRows, "≥160分人数"))
     End Sub
 
     '总分的分数段为各科分数段之和；有一科未设置分数段时没有
