@@ -203,7 +203,6 @@ Public Class cjXxkCombo
         Return za_Xxkbh(CjComboBox1.SelectedIndex)
     End Function
 
-
     Private Sub CjComboBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CjComboBox1.SelectedIndexChanged
         If zl_Loading OrElse CjComboBox1.SelectedIndex < 0 Then Exit Sub
         If DelegDeliver IsNot Nothing Then DelegDeliver(za_Xxkbh(CjComboBox1.SelectedIndex))

@@ -352,7 +352,6 @@ Partial Public Class claDatumBusi
         ' newly created file never edited, so nothing is uploaded. (Under Mono the creation time is
         ' the time of the last change, so the times alone would keep every edited file back.)
         If DateToStr_s(tFileWrite) = DateToStr_s(tNowCrea) AndAlso New System.IO.FileInfo(cLocalFile).Length = 0 Then Return cErr     '为新建的空文件
-
         ' A file last written before tOldTime was not changed since then and is skipped.
         If DateTime.Compare(tFileWrite, tOldTime) < 0 Then Return cErr    '本地文件的操作时间比运行时的时间还早，不执行操作
 

@@ -190,7 +190,6 @@ Partial Public Class forXlsRepo_bj
         End If
         nXxkbh = lnRetu
 
-
         Dim oXmFlCMStrip As modXxkCMStripCrea.claXmFlCMStrip
         oXmFlCMStrip = modXxkCMStripAcce.GetXmFlCMStrip(nXxkbh)
         If oXmFlCMStrip Is Nothing Then

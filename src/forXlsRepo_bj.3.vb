@@ -481,6 +481,7 @@ Partial Public Class forXlsRepo_bj
         Dim xh3 As Integer = xh2 - 1
         cValue = " "
         For i As Integer = 0 To aHzkmcBmc.Length - 1
+            If xh3 <= Asc("a"c) Then Exit For      '只剩一个科目时没有连接条件
             Dim cbmc As String = aHzkmcBmc(i)
             If cKsWhere1 = "" OrElse cKsWhere1.IndexOf(cbmc & ",", StringComparison.CurrentCultureIgnoreCase) < 0 Then
                 xh2 -= 1

@@ -94,7 +94,6 @@ Partial Public Class forXlsRepo_bj
         If oComKskm IsNot Nothing Then oComKskm.SelectedIndex = i2
     End Sub
 
-
     Private Sub z_TjItemsSele(aTjItems$(,), ByRef aTjSele() As Boolean, texTjSele As TextBox)
         Dim oDlgRslt As DialogResult
         Dim oItemsSele As forItemsSele
@@ -288,10 +287,10 @@ Partial Public Class forXlsRepo_bj
         ElseIf CjTabCtrl1.SelectedIndex = 1 Then
             If cKsbh1 = "" Then
                 texKsbhSele2.Text = ""
-                Panel1.Enabled = False
+                Panel2.Enabled = False
             Else
                 texKsbhSele2.Text = cKsbh1
-                Panel1.Enabled = True
+                Panel2.Enabled = True
                 za_KmBXm2 = Nothing
                 za_KmBmc2 = Nothing
                 claDatumBus_st.z_GetKskmArr(zo_Wj8RowV, cKsbh1, za_KmBXm2, za_KmBmc2)

@@ -150,7 +150,6 @@ Partial Public Class forXlsRepo_xs
         End If
         nXxkbh = nTemp
 
-
         Dim oXmFlCMStrip As modXxkCMStripCrea.claXmFlCMStrip = _
                         modXxkCMStripAcce.GetXmFlCMStrip(nXxkbh)
         If oXmFlCMStrip Is Nothing Then

@@ -282,7 +282,6 @@ Partial Public Class forXlsRepo_xs
         ' view. An empty cWjfl also counts as requiring the grade-level data.
         If (aTjSele(1) OrElse aTjSele(3) OrElse aTjSele(5) OrElse aTjSele(7) _
             OrElse aTjSele(8) OrElse aTjSele(9)) OrElse cWjfl.Length = 0 Then
-
             Return True
         Else
             Return False

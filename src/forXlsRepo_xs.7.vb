@@ -357,6 +357,7 @@ Partial Public Class forXlsRepo_xs
         nAsc1 = nLetter : nAsc2 = nLetter - 1
 
         For i = 0 To za_HzkmBmc2.Length - 1
+            If nAsc2 <= Asc("a") Then Exit For      '只剩一个科目时没有连接条件
             cSkm = za_HzkmBmc2(i)
             If cKmNoCheHz = "" OrElse cKmNoCheHz.IndexOf(cSkm & ",", StringComparison.CurrentCultureIgnoreCase) < 0 Then
                 nAsc1 -= 1 : nAsc2 -= 1

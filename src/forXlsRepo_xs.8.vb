@@ -471,6 +471,7 @@ Partial Public Class forXlsRepo_xs
 		nChdBj2 = nChdBj1 - 1
 		cComma = " "
         For i = 0 To Me.za_HzkmBmc3.Length - 1
+            If nChdBj2 <= Asc("a") Then Exit For      '只剩一个科目时没有连接条件
             If cNotSele = "" OrElse cNotSele.IndexOf(za_HzkmBmc3(i) & ",", StringComparison.CurrentCultureIgnoreCase) < 0 Then
                 nChdBj1 = nChdBj1 - 1
                 nChdBj2 = nChdBj2 - 1

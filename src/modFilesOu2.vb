@@ -61,5 +61,4 @@ Public Module modFilesOu2
         modAutoBackup_s.FjOperate(oWj8RowV, claDatumBusi.GetLjwjJ(oWj8RowV, cBmc, aPart(aPart.Length - 1)), _
                                   dllEvrerel_cj.Enums.DatumOperDetail.Copy_File_23)
     End Sub
-
 End Module

@@ -154,7 +154,6 @@ Namespace DatumBusin
             If cSortFD IsNot Nothing AndAlso cSortFD.Trim <> "" Then
                 Dim nPo As Integer = cSortFD.LastIndexOf("_")
                 If nPo > 0 AndAlso (cSortFD.Substring(nPo + 1).ToUpper = "DESC" OrElse cSortFD.Substring(nPo + 1).ToUpper = "DES") Then
-
                     cOrder = cSortFD.Substring(0, nPo) & " DESC"
                 ElseIf nPo > 0 AndAlso cSortFD.Substring(nPo + 1).ToUpper = "ASC" Then
                     cOrder = cSortFD.Substring(0, nPo)

@@ -29,7 +29,6 @@ Public Module modSortField
             oSort.cColName = cFirst.Substring(0, cFirst.Length - 4)
             oSort.nSortDirection = ListSortDirection.Descending
         ElseIf cFirst.EndsWith("_ASC", StringComparison.OrdinalIgnoreCase) Then
-
             oSort.cColName = cFirst.Substring(0, cFirst.Length - 4)
         Else
             oSort.cColName = cFirst

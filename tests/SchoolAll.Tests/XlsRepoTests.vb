@@ -181,6 +181,24 @@ Public Class XlsRepoTests
         Assert.Equal({"2", "1"}, z_BjCol(aRows, "≥160分人数"))
     End Sub
 
+    '多科汇总表的汇总科目（经 forHzkm）为语文、英语，英语没有成绩：总分只是语文（只剩一个科目，不连接）
+    <Fact>
+    Public Sub SummaryTable_OneSubjectLeftNeedsNoJoin()
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 1, 0,
+            Sub(oForm)
+                z_OnDialog(Of forHzkm)(oForm,
+                    Sub(oDlg)
+                        Dim oList As CheckedListBox = z_Ctrl(Of CheckedListBox)(oDlg, "CheckedListBox1")
+                        For k As Integer = 0 To oList.Items.Count - 1
+                            oList.SetItemChecked(k, oList.Items(k).ToString = "语文" OrElse oList.Items(k).ToString = "英语")
+                        Next
+                        z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
+                    End Sub)
+                z_Ctrl(Of Button)(oForm, "butKmSele2").PerformClick()
+            End Sub)
+        Assert.Equal({"90", "85", "70", "90"}, z_Col(aRows, "总分", ""))
+    End Sub
+
     '总分的分数段为各科分数段之和；有一科未设置分数段时没有
     <Fact>
     Public Sub ScoreBands_TotalBandsAreSumsOfSubjectBands()
