@@ -552,7 +552,7 @@ Partial Public Class forXlsRepo_xs
         Dim oRowV4 As Data.DataRowView = Me.z_GetWj1dRowV( _
             CType(CombYbmc3, ComboBox).SelectedIndex, zo_Wj1dView3)
         aColumnsNo = Me.z_GetZdmcArr_sel(za_SxZdmc_tmp3)
-        aSxZdmc = Me.z_GetSxZdmc3(zo_Wj1bView1, aColumnsNo, za_Ksbh3)
+        aSxZdmc = Me.z_GetSxZdmc3(zo_Wj1bView3, aColumnsNo, za_Ksbh3)
 		Dim cWjfl, cSheet As String
 		'显示等待信息窗口
         dllEvrerel_cj.modNoWaitMess.ShowMess("正在进行数据统计 ... ", zo_WaitMess)

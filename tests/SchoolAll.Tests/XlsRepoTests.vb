@@ -18,7 +18,8 @@ Public Class XlsRepoTests
         F.Ui(Sub() z_AddScores())
     End Sub
 
-    '考试 XR1：语文(101)、数学(102) 的满分与分数段 (403)；4 个学生，一班 X01、X02，二班 X03、X04；英语只有一个 0 分
+    '考试 XR1：语文(101)、数学(102) 的满分与分数段 (403)；4 个学生，一班 X01、X02，二班 X03、X04；英语只有一个 0 分；
+    '考试 XR2 只有语文
     Private Sub z_AddScores()
         If zl_Added Then Exit Sub
         zl_Added = True
@@ -32,6 +33,11 @@ Public Class XlsRepoTests
             Next
             F.AddRecords(2, If(k = 0, "101", "102"), aRec.ToArray)
         Next
+        F.AddRecords(2, "101", {"WJ1_C81", "X01", "WJ1_C82", "张一", "wjfl", "01", "WJ1_C83", "XR2", "WJ1_I81", 70},      '第二次考试 XR2 的语文
+                     {"WJ1_C81", "X02", "WJ1_C82", "李二", "wjfl", "01", "WJ1_C83", "XR2", "WJ1_I81", 95},
+                     {"WJ1_C81", "X03", "WJ1_C82", "王三", "wjfl", "02", "WJ1_C83", "XR2", "WJ1_I81", 80},
+                     {"WJ1_C81", "X04", "WJ1_C82", "赵四", "wjfl", "02", "WJ1_C83", "XR2", "WJ1_I81", 90})
+        F.AddRecords(2, "403", {"WJ1_C83", "XR2", "WJ1_C84", "语文", "WJ1_I81", 100})
         F.AddRecords(2, "103", {"WJ1_C81", "X01", "WJ1_C82", "张一", "wjfl", "01", "WJ1_C83", zc_Ksbh, "WJ1_I81", 0})     '英语：缺考
     End Sub
 
@@ -53,8 +59,9 @@ Public Class XlsRepoTests
     End Sub
 
     '报表窗体 oForm（同主界面的菜单）：显示；学生成绩表在 Shown 之后选择班级菜单的第 nClass 项（0 为全年级）。
-    '页面 nTab：经 forKeyFdGrid 选择考试 XR1，执行 aSet，再‘输出’到临时文件，关闭窗体；返回各行各单元格的文字
-    Private Function z_Report(ByVal oForm As Form, ByVal nTab As Integer, ByVal nClass As Integer, ByVal aSet As Action(Of Form)) As List(Of String())
+    '页面 nTab：经 forKeyFdGrid 选择考试 XR1（或 aKsbh），执行 aSet，再‘输出’到临时文件，关闭窗体；返回各行各单元格的文字
+    Private Function z_Report(ByVal oForm As Form, ByVal nTab As Integer, ByVal nClass As Integer, ByVal aSet As Action(Of Form),
+                              Optional ByVal aKsbh() As String = Nothing) As List(Of String())
         Dim cOutFile As String = Path.Combine(F.cDataPath, "OutPut", "Xls" & Path.GetRandomFileName() & ".xls")
         Try
             F.Ui(Sub() oForm.Show())
@@ -66,7 +73,9 @@ Public Class XlsRepoTests
                          Sub(oDlg)
                              Dim oGrid As DataGridView = z_Ctrl(Of DataGridView)(oDlg, "DataGridView1")
                              oGrid.ClearSelection()
-                             oGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(0).Value.ToString.Trim = zc_Ksbh).Selected = True
+                             For Each oRow As DataGridViewRow In oGrid.Rows
+                                 oRow.Selected = Array.IndexOf(If(aKsbh, {zc_Ksbh}), oRow.Cells(0).Value.ToString.Trim) >= 0
+                             Next
                              z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
                          End Sub)
                      z_Ctrl(Of Button)(oForm, "butKsbhSele" & (nTab + 1).ToString).PerformClick()
@@ -197,6 +206,15 @@ Public Class XlsRepoTests
                 z_Ctrl(Of Button)(oForm, "butKmSele2").PerformClick()
             End Sub)
         Assert.Equal({"90", "85", "70", "90"}, z_Col(aRows, "总分", ""))
+    End Sub
+
+    '考试排名变化表（语文，XR2 与 XR1，班级排名）：变化 = 所选第一次考试的名次 − 最后一次的名次
+    <Fact>
+    Public Sub RankChange_IsFirstRankMinusLastRank()
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 2, 0, Nothing, {"XR1", "XR2"})
+        Assert.Equal({"XR2", "XR1"}, {aRows(3)(3), aRows(3)(4)})          '考试的次序同 forKeyFdGrid（考试编号降序）
+        Assert.Equal({"2", "1", "2", "1"}, z_Col(aRows, "XR2", ""))      'X01 .. X04 的班级名次
+        Assert.Equal({"1", "-1", "0", "0"}, z_Col(aRows, "排名变化", ""))
     End Sub
 
     '总分的分数段为各科分数段之和；有一科未设置分数段时没有
