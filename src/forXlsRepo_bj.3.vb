@@ -481,6 +481,7 @@ Partial Public Class forXlsRepo_bj
         Dim xh3 As Integer = xh2 - 1
         cValue = " "
         For i As Integer = 0 To aHzkmcBmc.Length - 1
+            If xh3 <= Asc("a"c) Then Exit For      '只剩一个科目时没有连接条件
             Dim cbmc As String = aHzkmcBmc(i)
             If cKsWhere1 = "" OrElse cKsWhere1.IndexOf(cbmc & ",", StringComparison.CurrentCultureIgnoreCase) < 0 Then
                 xh2 -= 1
@@ -509,7 +510,7 @@ Partial Public Class forXlsRepo_bj
             Dim cKm1 As String
             ' A subject must be selected in comKskm1, because SelectedIndex is used directly as
             ' the index.
-            cKm1 = za_Km_Bmc(comKskm1.SelectedIndex)
+            cKm1 = za_KmBmc1(comKskm1.SelectedIndex)
             Dim cKsbh1 As String
             cKsbh1 = Me.texKsbhSele1.Text.Trim
             nFsdjVal1 = z_GetFsdjArr1(zo_Wj8RowV, cKm1, cKsbh1)

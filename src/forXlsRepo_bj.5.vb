@@ -66,7 +66,7 @@ Partial Public Class forXlsRepo_bj
         oNewRow.Item("ybgs") = cCreaV
 
         cBjwdwZhtjv = zc_Bmc_bj
-        cUnique = UniqueStr()
+        cUnique = oNewRow.Item("uniquekey").Trim
         ' The row is inserted with an empty ybgs, and the text is written by the parameterised
         ' update below, so line breaks and quotes in it are not spliced into the SQL. Only the
         ' name has its quotes doubled here.
@@ -217,7 +217,7 @@ Partial Public Class forXlsRepo_bj
         '分析结果：已对数据排序；
         '暂不处理“其它含分数段的情况”；
         '20080128,不再进行合班处理；
-        Dim cHzkmBmh As String = za_Km_Bmc(Me.comKskm1.SelectedIndex)
+        Dim cHzkmBmh As String = za_KmBmc1(Me.comKskm1.SelectedIndex)
         Dim cKsbh As String = Me.texKsbhSele1.Text
         Dim i As Integer, nNew As Integer
 

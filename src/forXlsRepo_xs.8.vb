@@ -471,6 +471,7 @@ Partial Public Class forXlsRepo_xs
 		nChdBj2 = nChdBj1 - 1
 		cComma = " "
         For i = 0 To Me.za_HzkmBmc3.Length - 1
+            If nChdBj2 <= Asc("a") Then Exit For      '只剩一个科目时没有连接条件
             If cNotSele = "" OrElse cNotSele.IndexOf(za_HzkmBmc3(i) & ",", StringComparison.CurrentCultureIgnoreCase) < 0 Then
                 nChdBj1 = nChdBj1 - 1
                 nChdBj2 = nChdBj2 - 1
@@ -551,7 +552,7 @@ Partial Public Class forXlsRepo_xs
         Dim oRowV4 As Data.DataRowView = Me.z_GetWj1dRowV( _
             CType(CombYbmc3, ComboBox).SelectedIndex, zo_Wj1dView3)
         aColumnsNo = Me.z_GetZdmcArr_sel(za_SxZdmc_tmp3)
-        aSxZdmc = Me.z_GetSxZdmc3(zo_Wj1bView1, aColumnsNo, za_Ksbh3)
+        aSxZdmc = Me.z_GetSxZdmc3(zo_Wj1bView3, aColumnsNo, za_Ksbh3)
 		Dim cWjfl, cSheet As String
 		'显示等待信息窗口
         dllEvrerel_cj.modNoWaitMess.ShowMess("正在进行数据统计 ... ", zo_WaitMess)

@@ -1,0 +1,262 @@
+Imports System.IO
+Imports Xunit
+Imports NPOI.HSSF.UserModel
+Imports NPOI.SS.UserModel
+Imports dllEvrerel_cj
+Imports dllEvrerel_cj2
+Imports SchoolAll
+
+'成绩报表（学生成绩统计表、班级成绩统计表）：学生考试成绩库 (2) 中考试 XR1 的成绩，输出 .xls 后用 NPOI 读回
+<Collection("App")>
+Public Class XlsRepoTests
+    Private ReadOnly F As AppFixture
+    Private Const zc_Ksbh As String = "XR1"
+    Private Shared zl_Added As Boolean
+
+    Public Sub New(ByVal oFixture As AppFixture)
+        F = oFixture
+        F.Ui(Sub() z_AddScores())
+    End Sub
+
+    '考试 XR1：语文(101)、数学(102) 的满分与分数段 (403)；4 个学生，一班 X01、X02，二班 X03、X04；英语只有一个 0 分；
+    '考试 XR2 只有语文
+    Private Sub z_AddScores()
+        If zl_Added Then Exit Sub
+        zl_Added = True
+        F.AddRecords(2, "403", {"WJ1_C83", zc_Ksbh, "WJ1_C84", "语文", "WJ1_I81", 100, "WJ1_I03", 90, "WJ1_I04", 80, "WJ1_I05", 70, "WJ1_I06", 60},
+                     {"WJ1_C83", zc_Ksbh, "WJ1_C84", "数学", "WJ1_I81", 100, "WJ1_I03", 85, "WJ1_I04", 75, "WJ1_I05", 65, "WJ1_I06", 55})
+        Dim aXs(,) As Object = {{"X01", "张一", "01", 90, 80}, {"X02", "李二", "01", 85, 85}, {"X03", "王三", "02", 70, 95}, {"X04", "赵四", "02", 90, 60}}
+        For k As Integer = 0 To 1
+            Dim aRec As New List(Of Object())
+            For i As Integer = 0 To 3
+                aRec.Add({"WJ1_C81", aXs(i, 0), "WJ1_C82", aXs(i, 1), "wjfl", aXs(i, 2), "WJ1_C83", zc_Ksbh, "WJ1_I81", aXs(i, 3 + k)})
+            Next
+            F.AddRecords(2, If(k = 0, "101", "102"), aRec.ToArray)
+        Next
+        F.AddRecords(2, "101", {"WJ1_C81", "X01", "WJ1_C82", "张一", "wjfl", "01", "WJ1_C83", "XR2", "WJ1_I81", 70},      '第二次考试 XR2 的语文
+                     {"WJ1_C81", "X02", "WJ1_C82", "李二", "wjfl", "01", "WJ1_C83", "XR2", "WJ1_I81", 95},
+                     {"WJ1_C81", "X03", "WJ1_C82", "王三", "wjfl", "02", "WJ1_C83", "XR2", "WJ1_I81", 80},
+                     {"WJ1_C81", "X04", "WJ1_C82", "赵四", "wjfl", "02", "WJ1_C83", "XR2", "WJ1_I81", 90})
+        F.AddRecords(2, "403", {"WJ1_C83", "XR2", "WJ1_C84", "语文", "WJ1_I81", 100})
+        F.AddRecords(2, "103", {"WJ1_C81", "X01", "WJ1_C82", "张一", "wjfl", "01", "WJ1_C83", zc_Ksbh, "WJ1_I81", 0})     '英语：缺考
+    End Sub
+
+    Private Function z_Ctrl(Of T As Control)(ByVal oForm As Form, ByVal cName As String) As T
+        Return CType(oForm.Controls.Find(cName, True)(0), T)
+    End Function
+
+    '在 oOwner 打开的模式对话框 T 中执行 a（对话框的消息循环中执行）
+    Private Sub z_OnDialog(Of T As Form)(ByVal oOwner As Control, ByVal a As Action(Of T))
+        oOwner.BeginInvoke(New MethodInvoker(
+            Sub()
+                Dim oDlg As T = Application.OpenForms.OfType(Of T).FirstOrDefault
+                If oDlg Is Nothing Then
+                    z_OnDialog(oOwner, a)
+                Else
+                    a(oDlg)
+                End If
+            End Sub))
+    End Sub
+
+    '报表窗体 oForm（同主界面的菜单）：显示；学生成绩表在 Shown 之后选择班级菜单的第 nClass 项（0 为全年级）。
+    '页面 nTab：经 forKeyFdGrid 选择考试 XR1（或 aKsbh），执行 aSet，再‘输出’到临时文件，关闭窗体；返回各行各单元格的文字
+    Private Function z_Report(ByVal oForm As Form, ByVal nTab As Integer, ByVal nClass As Integer, ByVal aSet As Action(Of Form),
+                              Optional ByVal aKsbh() As String = Nothing) As List(Of String())
+        Dim cOutFile As String = Path.Combine(F.cDataPath, "OutPut", "Xls" & Path.GetRandomFileName() & ".xls")
+        Try
+            F.Ui(Sub() oForm.Show())
+            F.Ui(Sub()
+                     If TypeOf oForm Is forXlsRepo_xs Then z_Ctrl(Of cjCombCMStrip)(oForm, "CjCombCMStrip1").CjComboBox1.SelectedIndex = nClass
+                     z_Ctrl(Of TabControl)(oForm, "CjTabCtrl1").SelectedIndex = nTab
+                     z_Ctrl(Of cjFileBrowser)(oForm, "CjFileBrowser1").texFile.Text = cOutFile
+                     z_OnDialog(Of forKeyFdGrid)(oForm,
+                         Sub(oDlg)
+                             Dim oGrid As DataGridView = z_Ctrl(Of DataGridView)(oDlg, "DataGridView1")
+                             oGrid.ClearSelection()
+                             For Each oRow As DataGridViewRow In oGrid.Rows
+                                 oRow.Selected = Array.IndexOf(If(aKsbh, {zc_Ksbh}), oRow.Cells(0).Value.ToString.Trim) >= 0
+                             Next
+                             z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
+                         End Sub)
+                     z_Ctrl(Of Button)(oForm, "butKsbhSele" & (nTab + 1).ToString).PerformClick()
+                     If aSet IsNot Nothing Then aSet(oForm)
+                     z_Ctrl(Of Button)(oForm, "butOutput").PerformClick()
+                 End Sub)
+        Finally
+            F.Ui(Sub() oForm.Close())
+        End Try
+        Assert.True(File.Exists(cOutFile), "没有输出 " & cOutFile)
+        Dim lisRows As New List(Of String())
+        Using oStream As New FileStream(cOutFile, FileMode.Open, FileAccess.Read)
+            Dim oSheet As ISheet = New HSSFWorkbook(oStream).GetSheetAt(0)
+            Dim oFormat As New DataFormatter
+            For r As Integer = 0 To oSheet.LastRowNum
+                Dim oRow As IRow = oSheet.GetRow(r)
+                If oRow Is Nothing Then lisRows.Add(New String() {}) : Continue For
+                lisRows.Add(Enumerable.Range(0, Math.Max(0, CInt(oRow.LastCellNum))).Select(
+                            Function(c) If(oRow.GetCell(c) Is Nothing, "", oFormat.FormatCellValue(oRow.GetCell(c)))).ToArray)
+            Next
+        End Using
+        Return lisRows
+    End Function
+
+    '在 forItemsSele 中只选 aItems 各项（-1 为末项；按钮 cButton 打开它）
+    Private Sub z_TickItems(ByVal oForm As Form, ByVal cButton As String, ByVal ParamArray aItems() As Integer)
+        z_OnDialog(Of forItemsSele)(oForm,
+            Sub(oDlg)
+                Dim oList As CheckedListBox = z_Ctrl(Of CheckedListBox)(oDlg, "CheckedListBox1")
+                For k As Integer = 0 To oList.Items.Count - 1
+                    oList.SetItemChecked(k, Array.IndexOf(aItems, k) >= 0 OrElse (k = oList.Items.Count - 1 AndAlso Array.IndexOf(aItems, -1) >= 0))
+                Next
+                z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
+            End Sub)
+        z_Ctrl(Of Button)(oForm, cButton).PerformClick()
+    End Sub
+
+    '班级成绩表中一班、二班两行名为 cHead 的列的值
+    Private Function z_BjCol(ByVal aRows As List(Of String()), ByVal cHead As String) As String()
+        Dim nCol As Integer = Array.IndexOf(aRows(3), cHead)
+        Return {"一班", "二班"}.Select(Function(c) aRows.First(Function(r) r.Length > 0 AndAlso r(0) = c)(nCol)).ToArray
+    End Function
+
+    '第 4 行（抬头）中名为 cHead 的列：各学生（按学号）的值，cTjmc 不空时为学生之后名为 cTjmc 的统计行（姓名列）的值
+    Private Function z_Col(ByVal aRows As List(Of String()), ByVal cHead As String, ByVal cTjmc As String) As String()
+        Dim aHead() As String = aRows(3)
+        Dim nCol As Integer = Array.IndexOf(aHead, cHead), nXh As Integer = Array.IndexOf(aHead, "学号"), nXm As Integer = Array.IndexOf(aHead, "姓名")
+        Assert.True(nCol >= 0, "没有列 " & cHead & "：" & String.Join(",", aHead))
+        Dim oResult As New SortedDictionary(Of String, String), cXh As String = ""
+        For r As Integer = 4 To aRows.Count - 1
+            If aRows(r).Length <= nCol Then Continue For
+            If aRows(r)(nXh).StartsWith("X") Then
+                cXh = aRows(r)(nXh)
+                If cTjmc = "" Then oResult(cXh) = aRows(r)(nCol)
+            ElseIf cTjmc <> "" AndAlso aRows(r)(nXm) = cTjmc AndAlso cXh <> "" Then
+                oResult(cXh) = aRows(r)(nCol)
+            End If
+        Next
+        Return oResult.Values.ToArray
+    End Function
+
+    '学生成绩统计表‘多科考试汇总表’：全年级的总分及年级排名（同分同名次）
+    <Fact>
+    Public Sub StudentReport_SummaryTableHoldsTotalsAndRanks()
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 1, 0, Nothing)
+        Assert.Equal({"170", "170", "165", "150"}, z_Col(aRows, "总分", ""))      'X01 .. X04
+        Assert.Equal({"1", "1", "3", "4"}, z_Col(aRows, "总分", "年级排名"))
+        Assert.Equal({"1", "1", "1", "2"}, z_Col(aRows, "总分", "班级排名"))
+    End Sub
+
+    '班级成绩统计表‘单科考试成绩表’（语文）：各班的平均分与分数段人数
+    <Fact>
+    Public Sub ClassReport_SingleSubjectHoldsAveragesAndBands()
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_bj), 0, 0,
+            Sub(oForm)
+                z_Ctrl(Of ComboBox)(oForm, "comKskm1").SelectedIndex = 0
+                z_Ctrl(Of ComboBox)(oForm, "comTjSele1").SelectedIndex = 1     '人数
+            End Sub)
+        Assert.Equal({"87", "80"}, z_BjCol(aRows, "平均分"))      '(90 + 85) / 2，取整
+        Assert.Equal({"1", "1"}, z_BjCol(aRows, "优人数"))        '>= 90
+        Assert.Equal({"1", "0"}, z_BjCol(aRows, "良人数"))        '80 - 89
+        Assert.Equal({"0", "1"}, z_BjCol(aRows, "中人数"))        '70 - 79
+    End Sub
+
+    '单科成绩表（语文，全年级，统计项为列）：同分同名次，其后的名次跳过
+    <Fact>
+    Public Sub StudentRanks_TiesShareRankAndNextRankSkips()
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 0, 0, Nothing)
+        Assert.Equal({"90", "85", "70", "90"}, z_Col(aRows, "成绩", ""))
+        Assert.Equal({"1", "3", "4", "1"}, z_Col(aRows, "年级排名", ""))
+    End Sub
+
+    '单科成绩表只输出一班、只统计年级排名与年级最高：仍按全年级计算（赵四 90 分在二班）
+    <Fact>
+    Public Sub StudentRanks_OneClassIsRankedWithinTheGrade()
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 0, 1,     '一班
+                                                  Sub(oForm) z_TickItems(oForm, "butTjSele1", 1, 5))
+        Assert.Equal({"1", "3"}, z_Col(aRows, "年级排名", ""))      'X01、X02
+        Assert.Equal({"90", "90"}, z_Col(aRows, "年级最高", ""))
+    End Sub
+
+    '班级成绩统计表‘多科考试汇总表’：英语 (103) 只有 0 分，不计入总分；统计项只选 ≥N3分（N3 = 160）的人数
+    <Fact>
+    Public Sub ClassTotals_SubjectWithoutScoresIsLeftOut()
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_bj), 1, 0,
+            Sub(oForm)
+                z_Ctrl(Of ComboBox)(oForm, "comTjSele2").SelectedIndex = 1     '人数
+                z_Ctrl(Of NumericUpDown)(oForm, "numN3_2").Value = 160
+                z_TickItems(oForm, "butTjSele2", -1)                         '末项 ≥N3分
+            End Sub)
+        Assert.Equal({"170", "157"}, z_BjCol(aRows, "平均分"))
+        Assert.Equal({"2", "1"}, z_BjCol(aRows, "≥160分人数"))
+    End Sub
+
+    '多科汇总表的汇总科目（经 forHzkm）为语文、英语，英语没有成绩：总分只是语文（只剩一个科目，不连接）
+    <Fact>
+    Public Sub SummaryTable_OneSubjectLeftNeedsNoJoin()
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 1, 0,
+            Sub(oForm)
+                z_OnDialog(Of forHzkm)(oForm,
+                    Sub(oDlg)
+                        Dim oList As CheckedListBox = z_Ctrl(Of CheckedListBox)(oDlg, "CheckedListBox1")
+                        For k As Integer = 0 To oList.Items.Count - 1
+                            oList.SetItemChecked(k, oList.Items(k).ToString = "语文" OrElse oList.Items(k).ToString = "英语")
+                        Next
+                        z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
+                    End Sub)
+                z_Ctrl(Of Button)(oForm, "butKmSele2").PerformClick()
+            End Sub)
+        Assert.Equal({"90", "85", "70", "90"}, z_Col(aRows, "总分", ""))
+    End Sub
+
+    '考试排名变化表（语文，XR2 与 XR1，班级排名）：变化 = 所选第一次考试的名次 − 最后一次的名次
+    <Fact>
+    Public Sub RankChange_IsFirstRankMinusLastRank()
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 2, 0, Nothing, {"XR1", "XR2"})
+        Assert.Equal({"XR2", "XR1"}, {aRows(3)(3), aRows(3)(4)})          '考试的次序同 forKeyFdGrid（考试编号降序）
+        Assert.Equal({"2", "1", "2", "1"}, z_Col(aRows, "XR2", ""))      'X01 .. X04 的班级名次
+        Assert.Equal({"1", "-1", "0", "0"}, z_Col(aRows, "排名变化", ""))
+    End Sub
+
+    '总分的分数段为各科分数段之和；有一科未设置分数段时没有
+    <Fact>
+    Public Sub ScoreBands_TotalBandsAreSumsOfSubjectBands()
+        Dim aResult()() As Integer = F.Ui(Function() New Integer()() {
+            modXlsRepo.z_GetFsdjArr2(F.Wj8RowV(2), zc_Ksbh, {"101", "102"}),
+            modXlsRepo.z_GetFsdjArr2(F.Wj8RowV(2), zc_Ksbh, {"101", "102", "103"})})
+        Assert.Equal({175, 155, 135, 115}, aResult(0))
+        Assert.Null(aResult(1))
+    End Sub
+
+    '用户设计的样板（第 1 行自定义）：输出时保留第 1 行、第 4 行为抬头并每 2 行重复；上传到信息库的附件文件夹并记入修改记录
+    <Fact>
+    Public Sub Template_DesignedRowIsKeptAndUploaded()
+        Dim cYb As String = Path.Combine(F.cDataPath, "Temp", "Yb" & Path.GetRandomFileName() & ".xls")
+        Dim cOut As String = Path.ChangeExtension(cYb, ".out.xls")
+        Directory.CreateDirectory(Path.GetDirectoryName(cYb))
+        Dim tStart As Date = Now.AddSeconds(-2)
+        Dim oBook As New HSSFWorkbook
+        oBook.CreateSheet().CreateRow(0).CreateCell(0).SetCellValue("第一中学")
+        Using oStream As New FileStream(cYb, FileMode.Create)
+            oBook.Write(oStream)
+        End Using
+        Dim oTable As New DataTable
+        oTable.Columns.Add("WJ1_C82") : oTable.Columns.Add("WJ1_I81", GetType(Integer))
+        oTable.Rows.Add("张一", 90) : oTable.Rows.Add("李二", 85) : oTable.Rows.Add("王三", 70)
+        Dim aResult() As Object = F.Ui(Function() New Object() {
+            modOutExcel.z_OutputExcel({{"姓名", "WJ1_C82", "20"}, {"成绩", "WJ1_I81", "4"}}, cYb, "", cOut, Nothing, oTable.DefaultView, True, 2, "报表"),
+            claDatumBusi.YbwjUpLoad(F.Wj8RowV(2), "ks9", "Yb9.xls", cYb, tStart),
+            claDatumBusi.GetXmTbScalar(F.Wj8RowV(2), "Select Count(*) From XxkModiLog Where CommStr_m Like '%Ljwj_ks9%Yb9.xls'")})
+        Assert.Equal(1, CInt(aResult(0)))
+        Dim aRows As New List(Of String)
+        Using oStream As New FileStream(cOut, FileMode.Open, FileAccess.Read)
+            Dim oSheet As ISheet = New HSSFWorkbook(oStream).GetSheetAt(0)
+            For r As Integer = 0 To oSheet.LastRowNum
+                aRows.Add(If(oSheet.GetRow(r) Is Nothing OrElse oSheet.GetRow(r).GetCell(0) Is Nothing, "", oSheet.GetRow(r).GetCell(0).ToString))
+            Next
+        End Using
+        Assert.Equal({"第一中学", "报表", "", "姓名", "张一", "李二", "姓名", "王三"}, aRows)
+        Assert.Equal("", CStr(aResult(1)))
+        Assert.True(File.Exists(Path.Combine(F.cDataPath, "学生考试成绩库", "Slwl_fj", "Ljwj_ks9", "Yb9.xls")))
+        Assert.Equal(1, CInt(aResult(2)))
+    End Sub
+End Class
