@@ -29,7 +29,7 @@ Namespace DatumBusin
 #Region "数据"
         ''' <summary>检索 (cSql 为空时取整个表); 结果为 DataSet 的第一个表 (名为 cTbName); 出错返回 Nothing</summary>
         Public Function DatumDealAcce_ds(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal cSql As String, ByVal cTbName As String) As DataSet
-            If IsWeb Then Throw New NotImplementedException()
+            If IsWeb Then Return z_Web("DatumDealAcce_ds", cXxkMM, cConnPara, cSql, cTbName)
             Using oConn As DbConnection = z_Conn(cConnPara)
                 Dim oTable As DataTable = DatumDea_.z_GetTable(oConn, cSql, cTbName)
                 If oTable Is Nothing Then Return Nothing
@@ -41,7 +41,7 @@ Namespace DatumBusin
 
         ''' <summary>每条 Select 一个表, 表名为命令中 From 后的表名; 出错的命令不产生表</summary>
         Public Function GetDataSet(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal arrSql() As String, ByVal nFlag As Integer) As DataSet
-            If IsWeb Then Throw New NotImplementedException()
+            If IsWeb Then Return z_Web("GetDataSet", cXxkMM, cConnPara, arrSql, nFlag)
             Dim oDs As New DataSet
             Using oConn As DbConnection = z_Conn(cConnPara)
                 For Each cSql As String In arrSql
@@ -66,7 +66,7 @@ Namespace DatumBusin
         ''' 项目数据集: nFlag 2 = 表 Wj6; 3 = 表 Wj5 (不含 cNoBmc 中的项目, 如 "'998','999'"); 4 = 同 3 (含子项目)
         ''' </summary>
         Public Function GetXmDataSet(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal cNoBmc As String, ByVal nFlag As Integer) As DataSet
-            If IsWeb Then Throw New NotImplementedException()
+            If IsWeb Then Return z_Web("GetXmDataSet", cXxkMM, cConnPara, cNoBmc, nFlag)
             If nFlag = 2 Then Return DatumDealAcce_ds(cXxkMM, cConnPara, "Select * From Wj6", "Wj6")
             '3/4: Wj5 各行加上当前用户的用户组对该数据表的权限 (YhzFwqx; 没有时按用户组取缺省权限)
             Dim cSql As String = "Select a.*, b.XmQx_i, b.WjdjAllow_i, b.UniqueKey, b.Zdfw_i, b.Zdfw_m, b.Fjgl_i, b.Flfw_i, b.Flfw_m" _
@@ -147,7 +147,7 @@ Namespace DatumBusin
         Public Function GetWj1DataSet(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal cWj1Name As String _
                                       , ByVal cFieldList As String, ByVal cWhere As String, ByVal cSortFD As String _
                                       , ByVal nStartNu As Integer, ByVal nRecCount As Integer) As DataSet
-            If IsWeb Then Throw New NotImplementedException()
+            If IsWeb Then Return z_Web("GetWj1DataSet", cXxkMM, cConnPara, cWj1Name, cFieldList, cWhere, cSortFD, nStartNu, nRecCount)
             If cFieldList Is Nothing OrElse cFieldList.Trim = "" Then cFieldList = "*"
             If cWhere Is Nothing OrElse cWhere.Trim = "" Then cWhere = "1=1"
             Dim cOrder As String = "rqsj"
@@ -180,7 +180,7 @@ Namespace DatumBusin
         ''' 单项操作 (由 nDetail 决定): 标量、修改数据 (返回行数, -1001 为失败)、记录数、建表、附件文件操作 ("" 为成功) 等
         ''' </summary>
         Public Function DatumDealOper(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal cPara As String, ByVal nDetail As DatumOperDetail) As Object
-            If IsWeb Then Throw New NotImplementedException()
+            If IsWeb Then Return z_Web("DatumDealOper", cXxkMM, cConnPara, cPara, nDetail)
             Select Case nDetail
                 Case DatumOperDetail.GetScalar
                     Using oConn As DbConnection = z_Conn(cConnPara)
@@ -211,6 +211,10 @@ Namespace DatumBusin
                         z_Wj5RowQx(oTable.Rows(0), cGroupId)
                         Return CType(CInt(oTable.Rows(0)("XmQx_i")), XmAccessQx)
                     End Using
+                Case DatumOperDetail.查询, DatumOperDetail.GetAllFilenames
+                    '文件夹 cPara 中 (含子文件夹) 全部文件的相对路径, 回车换行分隔; 没有时为 ""
+                    Dim aRela() As String = modFileSystem.GetRelaFiles(cPara)
+                    Return If(aRela Is Nothing, "", String.Join(vbCrLf, aRela))
                 Case DatumOperDetail.Delete_File_21, DatumOperDetail.Delete_FileFolder_22 _
                      , DatumOperDetail.RenameFile, DatumOperDetail.ChangeItemKey
                     Return z_FileOper(cPara, nDetail)
@@ -248,7 +252,7 @@ Namespace DatumBusin
         ''' <summary>执行带一个 ? 参数的命令; 返回行数, -1001 为失败</summary>
         Public Function DatumDealPara(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal cSql As String _
                                       , ByVal cPara1 As String, ByRef nReadValue As Integer) As Integer
-            If IsWeb Then Throw New NotImplementedException()
+            If IsWeb Then Return z_Web("DatumDealPara", cXxkMM, cConnPara, cSql, cPara1)
             Using oConn As DbConnection = z_Conn(cConnPara)
                 Return DatumDea_.z_ExeNonQuery(oConn, cSql, New Object() {cPara1})
             End Using
@@ -256,10 +260,12 @@ Namespace DatumBusin
 
         ''' <summary>在一个事务中执行多个命令; "" 为成功</summary>
         Public Function DatumOpera2(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal arrSql() As String, ByVal nDetail As DatumOperDetail) As String
-            If IsWeb Then Throw New NotImplementedException()
+            If IsWeb Then Return z_Web("DatumOpera2", cXxkMM, cConnPara, arrSql, nDetail)
             Select Case nDetail
                 Case DatumOperDetail.PackDownFj, DatumOperDetail.PackDownLjwjJ
-                    Throw New NotImplementedException()
+                    '此时 cXxkMM 为数据表的 bmc, arrSql 为各记录的 rqsj: 打包其附件文件夹
+                    Dim cLjwj As String = Path.Combine(Path.GetDirectoryName(cConnPara), "Slwl_fj", "Ljwj_" & cXxkMM)
+                    Return z_PackDown(cConnPara, arrSql.Select(Function(c) Path.Combine(cLjwj, c)).ToArray, arrSql, True)
                 Case DatumOperDetail.Maintain_AllFjFileTime_42
                     Return z_FjFileTime(arrSql)
             End Select
@@ -292,10 +298,10 @@ Namespace DatumBusin
         ''' </summary>
         Public Function DatumOpera3(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal arrSql() As String _
                                     , ByVal arrPara() As String, ByVal nDetail As DatumOperDetail) As String
-            If IsWeb Then Throw New NotImplementedException()
+            If IsWeb Then Return z_Web("DatumOpera3", cXxkMM, cConnPara, arrSql, arrPara, nDetail)
             Select Case nDetail
                 Case DatumOperDetail.PackDownFj, DatumOperDetail.PackDownLjwjJ
-                    Throw New NotImplementedException()
+                    Return z_PackDown(cConnPara, arrSql, arrPara, nDetail = DatumOperDetail.PackDownLjwjJ)
                 Case DatumOperDetail.datum_select_
                     Dim aResu(arrSql.Length - 1) As String
                     Using oConn As DbConnection = z_Conn(cConnPara)
@@ -311,53 +317,132 @@ Namespace DatumBusin
             End Using
         End Function
 
+        ''' <summary>
+        ''' 打包下载: aSour 为文件 (lFolder = False) 或文件夹 (其中全部文件), aRela 为包中相应的相对名;
+        ''' 包在信息库文件夹的 Temp 中, 返回其路径; 出错时为 Nothing
+        ''' </summary>
+        Private Function z_PackDown(ByVal cConnPara As String, ByVal aSour() As String, ByVal aRela() As String, ByVal lFolder As Boolean) As String
+            Dim lisFile As New List(Of String), lisRela As New List(Of String)
+            For i As Integer = 0 To aSour.Length - 1
+                If lFolder Then
+                    Dim aChild() As String = modFileSystem.GetRelaFiles(aSour(i))
+                    If aChild Is Nothing Then Continue For
+                    For Each cChild As String In aChild
+                        lisFile.Add(Path.Combine(aSour(i), cChild.Replace("\"c, Path.DirectorySeparatorChar)))
+                        lisRela.Add(aRela(i) & "\" & cChild)
+                    Next
+                ElseIf File.Exists(aSour(i)) Then
+                    lisFile.Add(aSour(i)) : lisRela.Add(aRela(i))
+                End If
+            Next
+            Dim cPack As String = Path.Combine(Path.GetDirectoryName(cConnPara), "Temp", Path.GetRandomFileName & ".evrerel")
+            Dim cErr As String = ""
+            If modCompress.Compress(cPack, lisFile.ToArray, lisRela.ToArray, cErr) < 0 Then Return Nothing
+            Return cPack
+        End Function
+
         ''' <summary>两个信息库 (同一服务器) 之间复制或移动附件</summary>
         Public Function DatumFjToFj(ByVal cXxkMM1 As String, ByVal cConnPara1 As String, ByVal cSource As String _
                                     , ByVal cXxkMM2 As String, ByVal cConnPara2 As String, ByVal cTarget As String _
                                     , ByVal nDetail As DatumOperDetail) As String
-            Throw New NotImplementedException()
+            If IsWeb Then Return z_Web("DatumFjToFj", cXxkMM1, cConnPara1, cSource, cXxkMM2, cConnPara2, cTarget, nDetail)
+            Return modFileSystem.FileSysOperation(cSource, cTarget, nDetail, False)
         End Function
 #End Region
 
 #Region "服务器"
         ''' <summary>服务器上的操作 (删除打包文件、同步回传 ...)</summary>
         Public Function ServerOper(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal arrPara() As String, ByVal nDetail As DatumOperDetail) As Object
-            Throw New NotImplementedException()
+            If IsWeb Then Return z_Web("ServerOper", cXxkMM, cConnPara, arrPara, nDetail)
+            '删除 (21): arrPara 中的各文件; 其余 (同步回传等) 本地没有要做的, 返回 0
+            If nDetail = DatumOperDetail.删除 Then Return modFileSystem.FileSysOperation(If(arrPara Is Nothing OrElse arrPara.Length = 0, "", arrPara(0)))
+            Return 0
         End Function
 
         ''' <summary>服务器参数; 本地库的服务器时间为本机时间, 识别码为本机识别码 (未注册); Web 库连接不上时返回 Nothing</summary>
         Public Function ServerPara(ByVal enServerPara As Enums.ServerPara, ByVal cPara1 As String) As Object
-            If IsWeb Then Return z_WebCall("ServerPara", "enServerPara=" & CInt(enServerPara).ToString & "&cPara1=" & Uri.EscapeDataString(If(cPara1, "")))
+            If IsWeb Then Return z_Web("ServerPara", enServerPara, cPara1)
             Select Case enServerPara
                 Case Enums.ServerPara.NetTime, Enums.ServerPara.Regi_Time
                     Return Now.ToString("yyyy-MM-dd HH:mm:ss")
                 Case Enums.ServerPara.Regi_Sbm
                     Return claZchm.GetZCHM1() & "~,~False"
                 Case Else
-                    Throw New NotImplementedException()
+                    Return Nothing      '其余参数只有信息库网站才有
             End Select
         End Function
 
-        ''' <summary>调用 WebDatumDeal.asmx 的方法 cMethod (HTTP POST, 表单参数 cForm); 结果为返回的 XML 的文字, 连接不上或出错时为 Nothing</summary>
-        Private Function z_WebCall(ByVal cMethod As String, ByVal cForm As String) As String
+        ''' <summary>
+        ''' 调用 WebDatumDeal.asmx 的方法 cMethod (HTTP POST 到 "地址/方法名"): 参数依次为表单字段 p0, p1 ...
+        ''' (数组为 pN.n = 个数及 pN.0, pN.1 ...; Nothing 不发送). 返回 &lt;r t="类型"&gt;值&lt;/r&gt; (见 WebValue);
+        ''' 连接不上或出错时为 Nothing
+        ''' </summary>
+        Private Function z_Web(ByVal cMethod As String, ByVal ParamArray aArg() As Object) As Object
             Try
+                Dim oForm As New Text.StringBuilder
+                For i As Integer = 0 To aArg.Length - 1
+                    If aArg(i) Is Nothing Then Continue For
+                    If TypeOf aArg(i) Is String() Then
+                        Dim aStr() As String = CType(aArg(i), String())
+                        z_FormAdd(oForm, "p" & i & ".n", aStr.Length.ToString)
+                        For j As Integer = 0 To aStr.Length - 1
+                            If aStr(j) IsNot Nothing Then z_FormAdd(oForm, "p" & i & "." & j, aStr(j))
+                        Next
+                    Else
+                        z_FormAdd(oForm, "p" & i, If(TypeOf aArg(i) Is [Enum], CInt(aArg(i)).ToString, aArg(i).ToString))
+                    End If
+                Next
                 Dim oRequest As Net.HttpWebRequest = CType(Net.WebRequest.Create(zc_UrlDatumFile & "/" & cMethod), Net.HttpWebRequest)
                 oRequest.Method = "POST"
                 oRequest.ContentType = "application/x-www-form-urlencoded"
                 oRequest.Timeout = 120000    '默认 120 秒
-                Dim aBody() As Byte = System.Text.Encoding.UTF8.GetBytes(cForm)
+                Dim aBody() As Byte = Text.Encoding.UTF8.GetBytes(oForm.ToString)
                 Using oStream As Stream = oRequest.GetRequestStream()
                     oStream.Write(aBody, 0, aBody.Length)
                 End Using
-                Dim oXml As New Xml.XmlDocument
+                Dim oXml As New Xml.XmlDocument With {.PreserveWhitespace = True}
                 Using oResponse As Net.WebResponse = oRequest.GetResponse()
                     oXml.Load(oResponse.GetResponseStream())
                 End Using
-                If oXml.DocumentElement.GetAttribute("nil", "http://www.w3.org/2001/XMLSchema-instance") = "true" Then Return Nothing
-                Return oXml.DocumentElement.InnerText
+                Return WebValue(oXml.DocumentElement)
             Catch ex As Exception
                 Return Nothing
             End Try
+        End Function
+
+        Private Shared Sub z_FormAdd(ByVal oForm As Text.StringBuilder, ByVal cName As String, ByVal cValue As String)
+            If oForm.Length > 0 Then oForm.Append("&")
+            oForm.Append(cName).Append("=").Append(Uri.EscapeDataString(cValue))
+        End Sub
+
+        ''' <summary>Web 方法的结果写为 &lt;r t="DataSet 或 TypeCode 名"&gt;, Nothing 为 &lt;r nil="1"/&gt; (回车换行写为字符实体)</summary>
+        Public Shared Sub WriteWebValue(ByVal oStream As Stream, ByVal oValue As Object)
+            Dim oSet As New Xml.XmlWriterSettings With {.NewLineHandling = Xml.NewLineHandling.Entitize, .Encoding = New Text.UTF8Encoding(False)}
+            Using oWriter As Xml.XmlWriter = Xml.XmlWriter.Create(oStream, oSet)
+                oWriter.WriteStartElement("r")
+                If oValue Is Nothing OrElse oValue Is DBNull.Value Then
+                    oWriter.WriteAttributeString("nil", "1")
+                ElseIf TypeOf oValue Is DataSet Then
+                    oWriter.WriteAttributeString("t", "DataSet")
+                    CType(oValue, DataSet).WriteXml(oWriter, XmlWriteMode.WriteSchema)
+                Else
+                    If TypeOf oValue Is [Enum] Then oValue = CInt(oValue)
+                    oWriter.WriteAttributeString("t", Type.GetTypeCode(oValue.GetType).ToString)
+                    oWriter.WriteString(Convert.ToString(oValue, Globalization.CultureInfo.InvariantCulture))
+                End If
+                oWriter.WriteEndElement()
+            End Using
+        End Sub
+
+        Private Shared Function WebValue(ByVal oElem As Xml.XmlElement) As Object
+            If oElem.GetAttribute("nil") = "1" Then Return Nothing
+            Dim cTypeName As String = oElem.GetAttribute("t")
+            If cTypeName = "DataSet" Then
+                Dim oDs As New DataSet
+                oDs.ReadXml(New Xml.XmlNodeReader(oElem.FirstChild), XmlReadMode.ReadSchema)
+                Return oDs
+            End If
+            Return Convert.ChangeType(oElem.InnerText, CType([Enum].Parse(GetType(TypeCode), cTypeName), TypeCode), Globalization.CultureInfo.InvariantCulture)
         End Function
 #End Region
     End Class
