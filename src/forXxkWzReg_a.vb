@@ -380,7 +380,7 @@ Public Class forXxkWzReg_a
         If System.IO.File.Exists(cDowFil) Then
             System.IO.File.Delete(cDowFil)
         End If
-        My.Computer.Network.DownloadFile(cWebFile, cDowFil, "", "", True, 500, True)
+        My.Computer.Network.DownloadFile(cWebFile, cDowFil, "", "", False, 500, True)
         If Not System.IO.File.Exists(cDowFil) Then
             Return
         End If

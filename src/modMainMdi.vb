@@ -37,6 +37,7 @@ Public Module modMainMdi
             End If
             Dim cJlFile As String = cPath & "\JL.sdf"
             If Not IO.File.Exists(cJlFile) Then z_CreaSdf(cJlFile, New String() {shaDefaultPath & "\JL.sql"})
+            IO.Directory.CreateDirectory(cPath & "\Temp")      '下载、打包等的临时文件夹
             '数据集内的缺省信息库（wj8.xxklj 为 "<Sjjlj>\样板名"）
             Dim oWj8Table As DataTable = DatumDea_s.GetTable(cJlFile, "Select xxklj From wj8", "wj8")
             If oWj8Table IsNot Nothing Then

@@ -204,9 +204,10 @@ Module modDatumServer
                         If aUser IsNot Nothing Then Return "用户名‘" & aPara(0) & "’已被注册！"
                     Else
                         If aUser Is Nothing OrElse aPara.Length < 2 Then Return "没有用户‘" & aPara(0) & "’！"
-                        Dim cOld As String = dllCommon_cj.namStrings.GetFgfLeft(aPara(1), "~,~")
-                        If aUser(1) <> cOld Then Return "原密码有误！"
-                        aPara(1) = dllCommon_cj.namStrings.GetFgfRight(aPara(1), "~,~")
+                        '密码一项为 "原密码~,~新密码" (改密码时) 或密码
+                        Dim aMm() As String = Split(aPara(1), "~,~")
+                        If aUser(1) <> aMm(0) Then Return "原密码有误！"
+                        aPara(1) = aMm(aMm.Length - 1)
                     End If
                     Dim cFile As String = z_UsersFile(cBase)
                     Dim aLines As List(Of String) = If(File.Exists(cFile), File.ReadAllLines(cFile).ToList, New List(Of String))
