@@ -18,12 +18,25 @@ Public Module modUpdate
         Catch ex As Exception
             Exit Sub
         End Try
-        If cLink Is Nothing OrElse cLink.Trim = "" Then Exit Sub
+        If cLink Is Nothing OrElse Not z_IsNewer(cLink, Application.ProductVersion) Then Exit Sub
         My.Forms.MainMdiForm.Invoke(New Action(Of String)(AddressOf z_DownUpdate), cLink.Trim)
     End Sub
 
+    ''' <summary>更新文件链接中的版本：文件名中的 "数字.数字[.数字[.数字]]"（如 SchoolAll_1.0.0.2.exe）；没有时为 Nothing</summary>
+    Public Function z_LinkVersion(ByVal cLink As String) As Version
+        Dim oMatch As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(IO.Path.GetFileName(cLink.Trim), "\d+(\.\d+){1,3}")
+        If Not oMatch.Success Then Return Nothing
+        Return New Version(oMatch.Value)
+    End Function
+
+    ''' <summary>更新链接 cLink 的版本是否比版本 cVersion（如运行的 Application.ProductVersion）新</summary>
+    Public Function z_IsNewer(ByVal cLink As String, ByVal cVersion As String) As Boolean
+        Dim oVersion As Version = z_LinkVersion(cLink)
+        Return oVersion IsNot Nothing AndAlso oVersion > New Version(cVersion)
+    End Function
+
     '提示并下载、运行更新文件（主界面的线程）
-    Private Sub z_DownUpdate(ByVal cLink As String)
+    Public Sub z_DownUpdate(ByVal cLink As String)
         If MessageBox.Show("有新版本的‘" & claPubuni2.MainCaption & "’，现在下载并更新吗？", "软件更新", _
                            MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
         Dim cTarget As String = modGlobal.shaDataConllPath & "\Temp\" & IO.Path.GetFileName(cLink)

@@ -96,8 +96,12 @@ Public Class WebTests
         z_WaitLink()
     End Sub
 
-    '在界面线程中执行 a, 其间弹出的消息框 (模式) 由计时器关闭; 返回各消息框的文字
     Private Function z_CloseMsgBoxes(ByVal a As Action) As List(Of String)
+        Return z_CloseMsgBoxes(F, a)
+    End Function
+
+    '在界面线程中执行 a, 其间弹出的消息框 (模式) 由计时器关闭; 返回各消息框的 "标题: 文字"
+    Friend Shared Function z_CloseMsgBoxes(ByVal F As AppFixture, ByVal a As Action) As List(Of String)
         Dim lisText As New List(Of String)
         F.Ui(Sub()
                  Dim oTimer As New Timer With {.Interval = 200}
