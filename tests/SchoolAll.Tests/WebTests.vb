@@ -29,7 +29,9 @@ Public Class DatumServerFixture
         Dim oStart As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DatumServer.exe") & """ " & nPort & " """ & cFolder & """")
         oStart.UseShellExecute = False : oStart.RedirectStandardOutput = True
         zo_Process = Process.Start(oStart)
-        zo_Process.StandardOutput.ReadLine()      '开始监听后输出一行
+        zo_Process.StandardOutput.ReadLine()      '开始监听后输出一行; 其后的输出读掉 (管道满时服务器会停住)
+        Dim oOut As StreamReader = zo_Process.StandardOutput
+        Threading.Tasks.Task.Run(Sub() oOut.ReadToEnd())
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
