@@ -355,7 +355,11 @@ Namespace DatumBusin
         Public Function ServerOper(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal arrPara() As String, ByVal nDetail As DatumOperDetail) As Object
             If IsWeb Then Return z_Web("ServerOper", cXxkMM, cConnPara, arrPara, nDetail)
             '删除 (21): arrPara 中的各文件; 其余 (同步回传等) 本地没有要做的, 返回 0
-            If nDetail = DatumOperDetail.删除 Then Return modFileSystem.FileSysOperation(If(arrPara Is Nothing OrElse arrPara.Length = 0, "", arrPara(0)))
+            If nDetail = DatumOperDetail.删除 AndAlso arrPara IsNot Nothing Then
+                For Each cFile As String In arrPara
+                    modFileSystem.FileSysOperation(cFile)
+                Next
+            End If
             Return 0
         End Function
 

@@ -197,7 +197,15 @@ Public Class WebTests
             cErr = F.Ui(Function() claDatumBusi.LjwjJtoLocal(F.Wj8RowV(nXxkbh), "002", F.a002(0), Path.Combine(cLocal, "down")))
             Assert.Equal("", cErr)
             Assert.Equal("第一题 答案", File.ReadAllText(Path.Combine(cLocal, "down", "题.txt")))
+            '打包下载 (服务器打包、下载后解开, 再删去服务器上的包)
+            cErr = F.Ui(Function() claDatumBusi.z_DownloadLjwjJ_arr(F.Wj8RowV(nXxkbh), {modBmc_Xmml.BmcToLjwjPath("", "002") & "\" & F.a002(0)}, Path.Combine(cLocal, "pack")))
+            Assert.Equal("", cErr)
+            Assert.Equal("第一题 答案", File.ReadAllText(Path.Combine(cLocal, "pack", "Slwl_fj", "Ljwj_002", F.a002(0), "题.txt")))
+            Assert.Empty(Directory.GetFiles(Path.Combine(S.cFolder, "tk", "Temp")))
         Finally
+            F.Ui(Sub()
+                     For Each oForm As forThreadMdi In Application.OpenForms.OfType(Of forThreadMdi).ToArray : oForm.Close() : Next
+                 End Sub)
             Directory.Delete(cLocal, True)
         End Try
     End Sub
