@@ -38,6 +38,7 @@ Public Module modMainMdi
             Dim cJlFile As String = cPath & "\JL.sdf"
             If Not IO.File.Exists(cJlFile) Then z_CreaSdf(cJlFile, New String() {shaDefaultPath & "\JL.sql"})
             IO.Directory.CreateDirectory(cPath & "\Temp")      '下载、打包等的临时文件夹
+            If Not IO.File.Exists(cPath & "\XxkWz.txt") AndAlso IO.File.Exists(shaDefaultPath & "\XxkWz.txt") Then IO.File.Copy(shaDefaultPath & "\XxkWz.txt", cPath & "\XxkWz.txt")   '信息库网站列表
             '数据集内的缺省信息库（wj8.xxklj 为 "<Sjjlj>\样板名"）
             Dim oWj8Table As DataTable = DatumDea_s.GetTable(cJlFile, "Select xxklj From wj8", "wj8")
             If oWj8Table IsNot Nothing Then
