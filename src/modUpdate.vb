@@ -19,7 +19,10 @@ Public Module modUpdate
             Exit Sub
         End Try
         If cLink Is Nothing OrElse Not z_IsNewer(cLink, Application.ProductVersion) Then Exit Sub
-        My.Forms.MainMdiForm.Invoke(New Action(Of String)(AddressOf z_DownUpdate), cLink.Trim)
+        '主界面（My.Forms 的缺省实例按线程各有一个，故从打开的窗口中找）
+        Dim oMain As MainMdiForm = Application.OpenForms.OfType(Of MainMdiForm)().FirstOrDefault()
+        If oMain Is Nothing Then Exit Sub
+        oMain.Invoke(New Action(Of String)(AddressOf z_DownUpdate), cLink.Trim)
     End Sub
 
     ''' <summary>更新文件链接中的版本：文件名中的 "数字.数字[.数字[.数字]]"（如 SchoolAll_1.0.0.2.exe）；没有时为 Nothing</summary>
@@ -44,7 +47,7 @@ Public Module modUpdate
         If cErr IsNot Nothing AndAlso cErr <> "" Then
             MessageBox.Show("下载更新文件有误：" & vbCrLf & cErr, "软件更新")
         Else
-            Process.Start(cTarget)
+            dllEvrerel_cj2.modOpenFile.OpenFileID(cTarget)    '运行更新文件
         End If
     End Sub
 End Module
