@@ -78,6 +78,24 @@ Public Class RegisterUpdateTests
         Assert.Contains("现在下载并更新吗", aResult(1))
     End Sub
 
+    '启动后的后台检查 (MainMdiForm 启动的 z_AutoUpdate 线程): 有新版本时在主界面上提示
+    <Fact>
+    Public Sub UpdateCheck_BackgroundThreadOffersNewer()
+        Dim cInfo As String = Path.Combine(S.cFolder, "GaoZhong", "EvrerelUpdate_new", "Update.txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(cInfo))
+        Dim oRun As Version = GetType(forCheckUpdate).Assembly.GetName().Version
+        File.WriteAllText(cInfo, "SchoolAll_" & New Version(oRun.Major + 1, 0).ToString & ".exe")
+        Dim aMess As List(Of String) = WebTests.z_CloseMsgBoxes(F,
+            Sub()
+                Dim oThread As New Threading.Thread(AddressOf modUpdate.z_AutoUpdate)
+                oThread.Start()
+                While oThread.IsAlive
+                    Application.DoEvents() : Threading.Thread.Sleep(50)
+                End While
+            End Sub)
+        Assert.Contains("软件更新: 有新版本", Assert.Single(aMess))
+    End Sub
+
     <Fact>
     Public Sub UpdateCheck_ServerUnreachable()
         File.WriteAllText("LiheUpdatePath.ini", "http://127.0.0.1:1/GaoZhong:")
