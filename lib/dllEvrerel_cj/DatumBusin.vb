@@ -161,19 +161,74 @@ Namespace DatumBusin
                     cOrder = cSortFD
                 End If
             End If
+            Dim cFrom As String = cWj1Name
+            If cWj1Name.Equals("wj1_001", StringComparison.OrdinalIgnoreCase) Then
+                '组合检索: 各数据表中满足条件的记录合在一起 (cWhere 为 GetHbjsCount 的条件文字)
+                Dim oWhere As Dictionary(Of String, String) = z_HbjsWhere(cXxkMM, cConnPara, cWhere)
+                If oWhere Is Nothing OrElse oWhere.Count = 0 Then Return Nothing
+                cFrom = "(" & String.Join(" UNION ALL ", oWhere.Select(Function(o) "Select " & cFieldList & " From " & o.Key & " Where " & o.Value)) & ") AS hbjs"
+                cWhere = "1=1"
+            End If
             Dim cSql As String
             If nRecCount <= 0 Then
-                cSql = "Select " & cFieldList & " From " & cWj1Name & " Where " & cWhere & " Order By " & cOrder
+                cSql = "Select " & cFieldList & " From " & cFrom & " Where " & cWhere & " Order By " & cOrder
             Else
-                cSql = DatumDea_.GetWj1SqlComm_00(DatumDea_.z_GetDaType(cXxkMM), cWj1Name, cFieldList, cWhere, cOrder _
+                cSql = DatumDea_.GetWj1SqlComm_00(DatumDea_.z_GetDaType(cXxkMM), cFrom, cFieldList, cWhere, cOrder _
                                                   , nStartNu, nStartNu + nRecCount - 1)
             End If
             Return DatumDealAcce_ds(cXxkMM, cConnPara, cSql, cWj1Name)
         End Function
 
-        ''' <summary>组合检索的记录数; -1 表示出错</summary>
+        ''' <summary>组合检索 (数据表 001) 的记录数; -1 表示出错</summary>
         Public Function GetHbjsCount(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal cWhere As String) As Integer
-            Throw New NotImplementedException()
+            If IsWeb Then
+                Dim oVal As Object = z_Web("GetHbjsCount", cXxkMM, cConnPara, cWhere)
+                Return If(oVal Is Nothing, -1, CInt(oVal))
+            End If
+            Dim oWhere As Dictionary(Of String, String) = z_HbjsWhere(cXxkMM, cConnPara, cWhere)
+            If oWhere Is Nothing Then Return -1
+            Dim nCount As Integer = 0
+            Using oConn As DbConnection = z_Conn(cConnPara)
+                For Each oItem As KeyValuePair(Of String, String) In oWhere
+                    Dim oVal As Object = DatumDea_.z_ExeScalar(oConn, "Select Count(*) From " & oItem.Key & " Where " & oItem.Value)
+                    If oVal Is Nothing Then Return -1
+                    nCount += CInt(oVal)
+                Next
+            End Using
+            Return nCount
+        End Function
+
+        ''' <summary>
+        ''' 组合检索的各数据表 (wj1_bmc) 及其 Where 条件: 当前用户可访问的、代码小于 900 的数据表 (001 除外)。
+        ''' cWher_jh 为条件文字: 第一行为类别, 其后每行一个条件 "jstj~,~jszd~,~jsgx~,~jsnr1~,~jsnr2";
+        ''' 一行 "~,~" 之后的条件为各数据表的子项目 (wj5.bmc_c) 的条件 (见 DataBase.GetWhere_sql、GetWhere_sql_c)
+        ''' </summary>
+        Private Function z_HbjsWhere(ByVal cXxkMM As String, ByVal cConnPara As String, ByVal cWher_jh As String) As Dictionary(Of String, String)
+            Dim aLine() As String = Split(If(cWher_jh, ""), vbCrLf)
+            Dim aCondi() As DataTable = {New DataTable, New DataTable}
+            For Each oTable As DataTable In aCondi
+                For Each cCol As String In New String() {"jstj", "jszd", "jsgx", "jsnr1", "jsnr2"}
+                    oTable.Columns.Add(cCol)
+                Next
+            Next
+            Dim nPart As Integer = 0
+            For i As Integer = 1 To aLine.Length - 1
+                If aLine(i) = "~,~" Then nPart = 1 : Continue For
+                Dim aItem() As String = Split(aLine(i), "~,~")
+                If aItem.Length = 5 Then aCondi(nPart).Rows.Add(aItem)
+            Next
+            Dim oWj5 As DataSet = GetXmDataSet(cXxkMM, cConnPara, "'001'", 3)
+            If oWj5 Is Nothing Then Return Nothing
+            Dim oWhere As New Dictionary(Of String, String)
+            For Each oRow As DataRow In oWj5.Tables(0).Rows
+                Dim cBmc As String = oRow("bmc").ToString.Trim
+                If Val(cBmc) >= 900 OrElse Val(oRow("XmQx_i").ToString) <= 0 Then Continue For
+                Dim cWhere As String = DataBase.GetWhere_sql(Nothing, cBmc, aLine(0), oRow("Flfw_m").ToString, aCondi(0).DefaultView)
+                Dim cWhere_c As String = DataBase.GetWhere_sql_c(Nothing, oRow("bmc_c").ToString, aCondi(1).DefaultView, cBmc)
+                If cWhere_c <> "" Then cWhere &= " AND " & cWhere_c
+                oWhere.Add("wj1_" & cBmc, cWhere)
+            Next
+            Return oWhere
         End Function
 
         ''' <summary>
@@ -186,14 +241,14 @@ Namespace DatumBusin
                     Using oConn As DbConnection = z_Conn(cConnPara)
                         Return DatumDea_.z_ExeScalar(oConn, cPara)
                     End Using
-                Case DatumOperDetail.GetRowCount
+                Case DatumOperDetail.GetRowCount, DatumOperDetail.GetIniFolderRecord
                     Using oConn As DbConnection = z_Conn(cConnPara)
                         Dim oVal As Object = DatumDea_.z_ExeScalar(oConn, cPara)
                         If oVal Is Nothing Then Return -1
                         Return CInt(oVal)
                     End Using
                 Case DatumOperDetail.datum_change_, DatumOperDetail.datum_change_hfzt_, DatumOperDetail.datum_changeNoBack_ _
-                     , DatumOperDetail.NoShowMess, DatumOperDetail.SaaCreateTable
+                     , DatumOperDetail.NoShowMess, DatumOperDetail.SaaCreateTable, DatumOperDetail.UpWJinfor
                     Using oConn As DbConnection = z_Conn(cConnPara)
                         Return DatumDea_.z_ExeNonQuery(oConn, cPara, Nothing)
                     End Using
@@ -222,8 +277,17 @@ Namespace DatumBusin
                     Return z_CopyXmTb(cConnPara, Split(cPara, "~,~"))
                 Case DatumOperDetail.ClearXxkStru
                     Return z_ClearXxkStru(cXxkMM, cConnPara)
+                Case DatumOperDetail.Maintain_AllFjFileTime_42
+                    Return z_FjFileTime(New String() {cPara})
+                Case DatumOperDetail.Manage_YhCodeChangeMm
+                    '当前用户 (cXxkMM) 的密码改为 cPara; 返回改动的行数
+                    Dim cUser As String = "", cPwd As String = ""
+                    DatumDea_.z_SplitXxkMm(cXxkMM, cUser, cPwd)
+                    Using oConn As DbConnection = z_Conn(cConnPara)
+                        Return DatumDea_.z_ExeNonQuery(oConn, "Update YhCode Set AccessMm=? Where Yhname=? AND AccessMm=?", New Object() {cPara, cUser, cPwd})
+                    End Using
                 Case Else
-                    Throw New NotImplementedException()
+                    Return -1001    '没有这种操作: 同修改数据的失败
             End Select
         End Function
 

@@ -148,11 +148,14 @@ Module modDatumServer
                 Return oBusin.GetXmDataSet(cXxkMM, cConn, S(F, 2), N(F, 3))
             Case "GetWj1DataSet"
                 Return oBusin.GetWj1DataSet(cXxkMM, cConn, S(F, 2), S(F, 3), S(F, 4), S(F, 5), N(F, 6), N(F, 7))
+            Case "GetHbjsCount"
+                Return oBusin.GetHbjsCount(cXxkMM, cConn, S(F, 2))
             Case "DatumDealOper"
                 Dim nDetail As DatumOperDetail = CType(N(F, 3), DatumOperDetail)
                 Dim cPara As String = S(F, 2)
                 Select Case nDetail
-                    Case DatumOperDetail.查询, DatumOperDetail.GetAllFilenames, DatumOperDetail.Delete_File_21, DatumOperDetail.Delete_FileFolder_22
+                    Case DatumOperDetail.查询, DatumOperDetail.GetAllFilenames, DatumOperDetail.Delete_File_21, DatumOperDetail.Delete_FileFolder_22 _
+                         , DatumOperDetail.Maintain_AllFjFileTime_42
                         cPara = z_Local(cBase, cPara)
                     Case DatumOperDetail.RenameFile, DatumOperDetail.ChangeItemKey
                         cPara = z_Local(cBase, dllCommon_cj.namStrings.GetFgfLeft(cPara, "~,~")) & "~,~" & dllCommon_cj.namStrings.GetFgfRight(cPara, "~,~")
