@@ -241,14 +241,14 @@ Namespace DatumBusin
                     Using oConn As DbConnection = z_Conn(cConnPara)
                         Return DatumDea_.z_ExeScalar(oConn, cPara)
                     End Using
-                Case DatumOperDetail.GetRowCount, DatumOperDetail.GetIniFolderRecord
+                Case DatumOperDetail.GetRowCount
                     Using oConn As DbConnection = z_Conn(cConnPara)
                         Dim oVal As Object = DatumDea_.z_ExeScalar(oConn, cPara)
                         If oVal Is Nothing Then Return -1
                         Return CInt(oVal)
                     End Using
                 Case DatumOperDetail.datum_change_, DatumOperDetail.datum_change_hfzt_, DatumOperDetail.datum_changeNoBack_ _
-                     , DatumOperDetail.NoShowMess, DatumOperDetail.SaaCreateTable, DatumOperDetail.UpWJinfor
+                     , DatumOperDetail.NoShowMess, DatumOperDetail.SaaCreateTable
                     Using oConn As DbConnection = z_Conn(cConnPara)
                         Return DatumDea_.z_ExeNonQuery(oConn, cPara, Nothing)
                     End Using
@@ -277,15 +277,6 @@ Namespace DatumBusin
                     Return z_CopyXmTb(cConnPara, Split(cPara, "~,~"))
                 Case DatumOperDetail.ClearXxkStru
                     Return z_ClearXxkStru(cXxkMM, cConnPara)
-                Case DatumOperDetail.Maintain_AllFjFileTime_42
-                    Return z_FjFileTime(New String() {cPara})
-                Case DatumOperDetail.Manage_YhCodeChangeMm
-                    '当前用户 (cXxkMM) 的密码改为 cPara; 返回改动的行数
-                    Dim cUser As String = "", cPwd As String = ""
-                    DatumDea_.z_SplitXxkMm(cXxkMM, cUser, cPwd)
-                    Using oConn As DbConnection = z_Conn(cConnPara)
-                        Return DatumDea_.z_ExeNonQuery(oConn, "Update YhCode Set AccessMm=? Where Yhname=? AND AccessMm=?", New Object() {cPara, cUser, cPwd})
-                    End Using
                 Case Else
                     Return -1001    '没有这种操作: 同修改数据的失败
             End Select

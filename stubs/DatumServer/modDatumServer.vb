@@ -154,8 +154,7 @@ Module modDatumServer
                 Dim nDetail As DatumOperDetail = CType(N(F, 3), DatumOperDetail)
                 Dim cPara As String = S(F, 2)
                 Select Case nDetail
-                    Case DatumOperDetail.查询, DatumOperDetail.GetAllFilenames, DatumOperDetail.Delete_File_21, DatumOperDetail.Delete_FileFolder_22 _
-                         , DatumOperDetail.Maintain_AllFjFileTime_42
+                    Case DatumOperDetail.查询, DatumOperDetail.GetAllFilenames, DatumOperDetail.Delete_File_21, DatumOperDetail.Delete_FileFolder_22
                         cPara = z_Local(cBase, cPara)
                     Case DatumOperDetail.RenameFile, DatumOperDetail.ChangeItemKey
                         cPara = z_Local(cBase, dllCommon_cj.namStrings.GetFgfLeft(cPara, "~,~")) & "~,~" & dllCommon_cj.namStrings.GetFgfRight(cPara, "~,~")
