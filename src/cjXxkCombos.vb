@@ -69,7 +69,19 @@ Public Class cjXxkFlCombo
         modFileManager.z_ChecAutoConn(nXxkbh)
         Xxk_Fl_CMStrip = shaXxkFlCMStrip
         zl_Loading = True
-        CjComboBox1.Items.Clear() : za_XxkBmc.Clear()
+        Dim nSele As Integer = z_FillXxkBmc(CjComboBox1, za_XxkBmc, nXxkbh, cBmc, "")
+        CjComboBox1.SelectedIndex = nSele
+        z_SetXm(nSele, cWjfl)
+        zl_Loading = False
+        nXxkbh = zn_Xxkbh : cBmc = zc_Bmc : cWjfl = zc_Wjfl
+    End Sub
+
+    ''' <summary>
+    ''' 在 oCombo 中列出已连接信息库中可查询的数据表（“信息库／数据表”，不列 cNoBmc 中的表编码，逗号结尾），aXxkBmc 为各项的 {xxkbh, bmc}；
+    ''' 返回应选中的项：信息库 nXxkbh 的 cBmc，不可用时其第一个数据表，再不然第一项（无项时 -1）
+    ''' </summary>
+    Friend Shared Function z_FillXxkBmc(ByVal oCombo As ComboBox, ByVal aXxkBmc As List(Of Object()), ByVal nXxkbh As Integer, ByVal cBmc As String, ByVal cNoBmc As String) As Integer
+        oCombo.Items.Clear() : aXxkBmc.Clear()
         Dim nSele As Integer = -1, nFirst As Integer = -1
         If dllEvrerel_cj2.modGloba2.shaWJ8_v IsNot Nothing Then
             For Each oWj8RowV As DataRowView In dllEvrerel_cj2.modGloba2.shaWJ8_v
@@ -77,22 +89,20 @@ Public Class cjXxkFlCombo
                 Dim oStrip As claXmFlCMStrip = modXxkCMStripAcce.GetXmFlCMStrip(nBh)
                 If oStrip Is Nothing OrElse oStrip.zo_Wj5View Is Nothing Then Continue For
                 For Each oWj5RowV As DataRowView In oStrip.zo_Wj5View
-                    If CInt(oWj5RowV("XmQx_i")) < dllEvrerel_cj.Enums.XmAccessQx.QueryRt Then Continue For
                     Dim cB As String = oWj5RowV("bmc").ToString.Trim
-                    za_XxkBmc.Add(New Object() {nBh, cB})
-                    CjComboBox1.Items.Add(oWj8RowV("xxkmc").ToString.Trim & "／" & oWj5RowV("bxm").ToString.Trim)
-                    If nBh = nXxkbh AndAlso nFirst < 0 Then nFirst = za_XxkBmc.Count - 1
-                    If nBh = nXxkbh AndAlso cB = If(cBmc, "").Trim Then nSele = za_XxkBmc.Count - 1
+                    If ("," & If(cNoBmc, "")).IndexOf("," & cB & ",") >= 0 Then Continue For
+                    If CInt(oWj5RowV("XmQx_i")) < dllEvrerel_cj.Enums.XmAccessQx.QueryRt Then Continue For
+                    aXxkBmc.Add(New Object() {nBh, cB})
+                    oCombo.Items.Add(oWj8RowV("xxkmc").ToString.Trim & "／" & oWj5RowV("bxm").ToString.Trim)
+                    If nBh = nXxkbh AndAlso nFirst < 0 Then nFirst = aXxkBmc.Count - 1
+                    If nBh = nXxkbh AndAlso cB = If(cBmc, "").Trim Then nSele = aXxkBmc.Count - 1
                 Next
             Next
         End If
         If nSele < 0 Then nSele = nFirst
-        If nSele < 0 AndAlso za_XxkBmc.Count > 0 Then nSele = 0
-        CjComboBox1.SelectedIndex = nSele
-        z_SetXm(nSele, cWjfl)
-        zl_Loading = False
-        nXxkbh = zn_Xxkbh : cBmc = zc_Bmc : cWjfl = zc_Wjfl
-    End Sub
+        If nSele < 0 AndAlso aXxkBmc.Count > 0 Then nSele = 0
+        Return nSele
+    End Function
 
     '选中 CjComboBox1 的第 nIndex 项：设置信息库、数据表，列出其类别并选中 cWjfl
     Private Sub z_SetXm(ByVal nIndex As Integer, ByVal cWjfl As String)
@@ -229,27 +239,7 @@ Public Class cjXxkXmCombo
     ''' </summary>
     Public Sub z_Load2(ByVal nXxkbh As Integer, ByVal cBmc As String, ByVal nFlag As Integer, ByVal cNoBmc As String)
         zl_Loading = True
-        CjComboBox1.Items.Clear() : za_XxkBmc.Clear()
-        Dim nSele As Integer = -1, nFirst As Integer = -1
-        If shaWJ8_v IsNot Nothing Then
-            For Each oWj8RowV As DataRowView In shaWJ8_v
-                Dim nBh As Integer = CInt(oWj8RowV("xxkbh"))
-                Dim oStrip As claXmFlCMStrip = modXxkCMStripAcce.GetXmFlCMStrip(nBh)
-                If oStrip Is Nothing OrElse oStrip.zo_Wj5View Is Nothing Then Continue For
-                For Each oWj5RowV As DataRowView In oStrip.zo_Wj5View
-                    Dim cB As String = oWj5RowV("bmc").ToString.Trim
-                    If ("," & If(cNoBmc, "")).IndexOf("," & cB & ",") >= 0 Then Continue For
-                    If CInt(oWj5RowV("XmQx_i")) < dllEvrerel_cj.Enums.XmAccessQx.QueryRt Then Continue For
-                    za_XxkBmc.Add(New Object() {nBh, cB})
-                    CjComboBox1.Items.Add(oWj8RowV("xxkmc").ToString.Trim & "／" & oWj5RowV("bxm").ToString.Trim)
-                    If nBh = nXxkbh AndAlso nFirst < 0 Then nFirst = za_XxkBmc.Count - 1
-                    If nBh = nXxkbh AndAlso cB = If(cBmc, "").Trim Then nSele = za_XxkBmc.Count - 1
-                Next
-            Next
-        End If
-        If nSele < 0 Then nSele = nFirst
-        If nSele < 0 AndAlso za_XxkBmc.Count > 0 Then nSele = 0
-        CjComboBox1.SelectedIndex = nSele
+        CjComboBox1.SelectedIndex = cjXxkFlCombo.z_FillXxkBmc(CjComboBox1, za_XxkBmc, nXxkbh, cBmc, cNoBmc)
         zl_Loading = False
         z_Deliver()
     End Sub
