@@ -148,4 +148,18 @@ Public Class WordInputTests
         Assert.Empty(z_Records())
         Assert.True(File.Exists(Path.Combine(zc_Dir, "卷四.doc")))
     End Sub
+    '单一题文件：每个文件为一题；没有答案的文件不导入（计为无答案）
+    <Fact>
+    Public Sub Import_SingleQuestionFiles_SkipsFileWithoutAnswer()
+        z_Paper("题甲.doc", "1．月亮绕什么转？", "[答案：地球]")
+        z_Paper("题乙.doc", "2．没有答案的题？")
+        Dim lisMess As List(Of String) = z_Import(Sub(oForm)
+                                                      z_Ctrl(Of RadioButton)(oForm, "radType_ti").Checked = True
+                                                      z_Ctrl(Of Button)(oForm, "butColor1").BackColor = Color.Red
+                                                  End Sub)
+        Assert.Contains("无答案试题数量 1", lisMess(0))
+        Dim lisRec As List(Of String()) = z_Records()
+        Assert.Equal(1, lisRec.Count)
+        Assert.Equal({"月亮绕什么转？", "答案：地球"}, lisRec(0).Take(2))
+    End Sub
 End Class
