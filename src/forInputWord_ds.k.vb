@@ -47,9 +47,10 @@ Partial Public Class forWordInput
 
         z_CtrlsBuju_bc()
 
-        ' When z_GetIntPara returns False, the help window opens automatically on load.
+        ' When z_GetIntPara returns False, the help window opens automatically on load. It opens
+        ' once the dialog runs: Mono disables every window already open when ShowDialog starts.
         If forWordInpu_xd.z_GetIntPara = False Then
-            butHelp_Click(New Object, New System.EventArgs())
+            BeginInvoke(New EventHandler(AddressOf butHelp_Click), New Object, New System.EventArgs())
         End If
     End Sub
     Private Sub forWordInput_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
