@@ -153,7 +153,7 @@ Public Class Find
     Public Property Forward As Boolean = True
     Public Property Wrap As Integer                  '1 (wdFindContinue)：到文档末尾后从头接着找
     Public Property Format As Boolean
-    Public MatchCase, MatchWholeWord, MatchByte, MatchWildcards, MatchSoundsLike, MatchAllWordForms As Boolean  '不区分
+    Public MatchCase, MatchWholeWord, MatchByte, MatchWildcards, MatchSoundsLike, MatchAllWordForms As Boolean  '只记下，查找时不用
     Public ReadOnly Property Font As New FindFont
 
     Friend Sub New(ByVal oRange As Range)
