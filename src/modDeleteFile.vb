@@ -16,7 +16,8 @@ Public Module modDeleteFile
     Public Function z_DeleteFile(ByVal oManager As forFileMana_, ByVal oSeleView As DataView, ByVal lDelete As Boolean) As String
         Dim aRqsj() As String = z_GetRqsjArr(oSeleView), cErr As String
         If lDelete Then
-            cErr = claDatumBusi.Wj1DelFromTb(oManager.Wj8RowV, oSeleView, oManager.zo_WaitMess)
+            'Wj1DelFromTb 删除所给视图的表中的全部记录：只交给它选中记录的副本
+            cErr = claDatumBusi.Wj1DelFromTb(oManager.Wj8RowV, oSeleView.ToTable.DefaultView, oManager.zo_WaitMess)
         Else
             Dim cSql As String = "Update wj1_" & oManager.wj5RowV("bmc").ToString.Trim & " Set wjfl='zzzzzz' Where rqsj= ?"
             Dim aSql(aRqsj.Length - 1) As String

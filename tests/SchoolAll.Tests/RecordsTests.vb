@@ -142,7 +142,7 @@ Public Class RecordsTests
         F.Ui(Sub()
                  Try
                      Dim aRqsj() As String = F.AddRecords(1, "002", {"WJ1_C01", "Delete me", "wjfl", cWjfl, "filenames", "a.txt"},
-                                                         {"WJ1_C01", "Keep me", "wjfl", cWjfl})
+                                                         {"WJ1_C01", "Keep me", "wjfl", cWjfl}, {"WJ1_C01", "Keep me too", "wjfl", "zzzzzz"})
                      Dim cFolder As String = claDatumBusi.GetLjwjJ(F.Wj8RowV(1), "002", aRqsj(0))
                      Directory.CreateDirectory(cFolder)
                      File.WriteAllText(Path.Combine(cFolder, "a.txt"), "x")
@@ -163,8 +163,8 @@ Public Class RecordsTests
                      oForm.butConfirm.PerformClick()
                      Assert.Null(z_DbRow(aRqsj(0)))
                      Assert.False(Directory.Exists(cFolder))
-                     Assert.Equal(0, oManager.wj1View.Count)
-                     Assert.NotNull(z_DbRow(aRqsj(1)))
+                     Assert.Equal({aRqsj(2)}, oManager.wj1View.Cast(Of DataRowView).Select(Function(o) o("rqsj").ToString).ToArray)
+                     Assert.NotNull(z_DbRow(aRqsj(1))) : Assert.NotNull(z_DbRow(aRqsj(2)))
                  Finally
                      z_Clear()
                  End Try
