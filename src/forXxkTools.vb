@@ -106,6 +106,10 @@ Public Class forXxkTools
             Dim cSxmc As String = InputBox("字段名称：", "添加字段").Trim
             If cSxmc = "" Then Exit Sub
             Dim ofWj1bEdit As New forWj1bEdit_b(cSxmc, "WJ1_C", oWj1bView)
+            '字段标识：预选第一个未用的 WJ1_Cnn（只有前缀时，确定不添加）
+            Dim nZd As Integer = 1
+            Do While nZd < 90 AndAlso oWj1bView.Table.Select("sx_zd='WJ1_C" & nZd.ToString("00") & "'").Length > 0 : nZd += 1 : Loop
+            AddHandler ofWj1bEdit.Load, Sub() ofWj1bEdit.CjComboBox1.SelectedIndex = nZd - 1
             If ofWj1bEdit.ShowDialog() <> DialogResult.OK Then Exit Sub
             Dim cErr As String = z_AddZd(oWj8RowV, cBmc, cSxmc, ofWj1bEdit.zc_zdmc)
             If cErr <> "" Then MessageBox.Show(cErr, "提示")
