@@ -126,6 +126,7 @@ Public Class Document
     End Function
     Friend Sub z_Select(ByVal nStart As Integer, ByVal nEnd As Integer)
         nStart = Math.Max(0, Math.Min(nStart, zo_Rtb.TextLength))
+        zo_Rtb.Select(nStart, 0)    'Mono 的 Select 沿用上一次选中的长度，从空行开始选时可能选不上（删不去空段落的段落标记）
         zo_Rtb.Select(nStart, Math.Max(0, Math.Min(nEnd, zo_Rtb.TextLength) - nStart))
     End Sub
     Friend Sub z_Replace(ByVal nStart As Integer, ByVal nEnd As Integer, ByVal cText As String)

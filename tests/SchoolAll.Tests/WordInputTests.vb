@@ -110,6 +110,17 @@ Public Class WordInputTests
         Assert.Equal({"二加三等于几？", "答案：5"}, lisRec(1).Take(2))
         Assert.Equal({"三乘三等于几？", "答案：9"}, lisRec(2).Take(2))
     End Sub
+    '题文件末尾有空段落（题后空行、下一大题的标题前）：删除末尾空段落（z_DeleEmptyPara_End）要能删去段落标记，导入才能结束
+    <Fact>
+    Public Sub Import_QuestionsEndingInEmptyParagraphs_Completes()
+        z_Paper("卷五.doc", "一、选择题（每小题3分）", "1．What is 1+1?  A. 1  B. 2 [B]", "", "", "二、填空题（每小题5分）", "2．A week has ______ days. [7]", "", "")
+        Dim lisMess As List(Of String) = z_Import(Sub(oForm)
+                                                      z_Ctrl(Of ComboBox)(oForm, "comDaPosition").SelectedIndex = 0
+                                                      z_Ctrl(Of Button)(oForm, "butColor1").BackColor = Color.Red
+                                                  End Sub)
+        Assert.Contains("导入试题数量 2", lisMess(0))
+        Assert.Equal({"What is 1+1?  A. 1  B. 2", "B", "What is 1+1?  A. 1  B. 2", "3"}, z_Records()(0).Take(4))
+    End Sub
     '答案以标识字符‘【答案】’开始，至本题末尾；组合题（2-3）各小题的答案前加 [n]，分值为各小题分值之和
     <Fact>
     Public Sub Import_AnswersByKeyCharacters_GroupScoreFromHeading()
