@@ -322,13 +322,13 @@ Public Class Selection
         zn_End = nAt + cText.Length
     End Sub
 
-    '在插入点插入文件（RTF 保留格式），插入点移到所插内容之后
+    '在插入点插入整个文件（RTF 保留格式，连同文件最后的段落标记），插入点移到所插内容之后
     Public Sub InsertFile(ByVal FileName As String)
         Dim cHead As String = IO.File.ReadAllText(FileName, System.Text.Encoding.Default)
         Dim nAt As Integer = Math.Min(zn_Start, z_Doc.zo_Rtb.TextLength - 1), nLen As Integer = z_Doc.zo_Rtb.TextLength
         z_Doc.z_Replace(nAt, zn_End, "")
         If cHead.StartsWith("{\rtf") Then
-            nLen = z_RtfInsert(z_Doc.zo_Rtb, nAt, cHead, True)
+            nLen = z_RtfInsert(z_Doc.zo_Rtb, nAt, cHead, False)
         Else
             z_Doc.z_Replace(nAt, nAt, cHead)
             nLen = z_Doc.zo_Rtb.TextLength - nLen

@@ -178,6 +178,27 @@ Public Class WordTestTests
         Assert.Equal({aTi(0) & "|" & cBt & "|1", aTi(1) & "|" & cBt & "|2"}, aResult(5))
         Assert.Equal("2", aResult(7).ToString)
     End Sub
+    '一大题中的各题各占一段（插入的题文件连同其最后的段落标记）
+    <Fact>
+    Public Sub NewPaper_EachQuestionOnItsOwnLine()
+        Dim cText As String = F.Ui(
+            Function()
+                z_AddQuestions({"单选题", "题甲", 3}, {"单选题", "题丙", 4})
+                Dim oForm As forWordTest = z_OpenAndSearch()
+                z_Ctrl(Of Button)(oForm, "butOutAll").PerformClick()
+                z_Ctrl(Of TabControl)(oForm, "CjTabCtrl1").SelectedIndex = 1
+                z_Ctrl(Of cjCombTex_zf)(oForm, "WJ1_C01").CjTextBox1.Text = cBt
+                Dim oTimer As Timer = z_OnMessages(New List(Of String), DialogResult.Yes)
+                z_Ctrl(Of Button)(oForm, "butNewSave").PerformClick()
+                oTimer.Dispose()
+                Dim oPaper As DataTable = claDatumBusi.GetXxkTable("wj1_002", F.Wj8RowV(1), "Select * From wj1_002 Where WJ1_C01='" & cBt & "'")
+                Dim cDir As String = Path.Combine(modBmc_Xmml.BmcToLjwjPath(F.Wj8RowV(1)("xxklj").ToString.Trim, "002"), oPaper.Rows(0)("rqsj").ToString.Trim)
+                Return New claExtractTex().ExtractTex(Path.Combine(cDir, cBt & ".doc"))
+            End Function)
+        Dim aLines() As String = cText.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Contains("1．（3 分） 题甲", aLines)
+        Assert.Contains("2．（4 分） 题丙", aLines)
+    End Sub
     '‘输出统计’：输出栏中试题的数量、分数合计（forOutTj 的说明放在 texOutTj 中）
     <Fact>
     Public Sub OutTj_CountsAndSumsScoresOfOutputList()
