@@ -322,18 +322,19 @@ Public Class Selection
         zn_End = nAt + cText.Length
     End Sub
 
-    '在插入点插入整个文件（RTF 保留格式，连同文件最后的段落标记），插入点移到所插内容之后
+    '在插入点插入整个文件（RTF 保留格式），连同文件的结束段落标记；插入点移到所插内容之后
     Public Sub InsertFile(ByVal FileName As String)
         Dim cHead As String = IO.File.ReadAllText(FileName, System.Text.Encoding.Default)
         Dim nAt As Integer = Math.Min(zn_Start, z_Doc.zo_Rtb.TextLength - 1), nLen As Integer = z_Doc.zo_Rtb.TextLength
         z_Doc.z_Replace(nAt, zn_End, "")
         If cHead.StartsWith("{\rtf") Then
-            nLen = z_RtfInsert(z_Doc.zo_Rtb, nAt, cHead, False)
+            nLen = z_RtfInsert(z_Doc.zo_Rtb, nAt, cHead, True)
         Else
             z_Doc.z_Replace(nAt, nAt, cHead)
             nLen = z_Doc.zo_Rtb.TextLength - nLen
         End If
-        z_Set(z_Doc, nAt + nLen, nAt + nLen)
+        z_Doc.z_Replace(nAt + nLen, nAt + nLen, vbLf)
+        z_Set(z_Doc, nAt + nLen + 1, nAt + nLen + 1)
     End Sub
 
     '删除选中的内容；没有选中时删除其后的 Count 个字符

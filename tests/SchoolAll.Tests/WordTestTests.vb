@@ -38,13 +38,13 @@ Public Class WordTestTests
         If Directory.Exists(zc_Files) Then Directory.Delete(zc_Files, True)
     End Sub
 
-    '一个 RTF 文档（Word 文件以 RTF 存放；汉字写为 \uN?）
+    '一个 RTF 文档（Word 文件以 RTF 存放；汉字写为 \uN?）；答案.doc 如导入所存的：红色，末尾没有 \par
     Private Function z_Doc(ByVal cName As String, ByVal cText As String) As String
         Dim cDir As String = Path.Combine(zc_Files, Path.GetRandomFileName())
         Directory.CreateDirectory(cDir)
-        Dim cFile As String = Path.Combine(cDir, cName)
-        File.WriteAllText(cFile, "{\rtf1\ansi\deff0{\fonttbl{\f0 SimSun;}}\f0 " &
-                          String.Concat(cText.Select(Function(c) If(AscW(c) < &H80, c.ToString, "\u" & AscW(c).ToString & "?"))) & "\par}")
+        Dim cFile As String = Path.Combine(cDir, cName), lDa As Boolean = cName = "答案.doc"
+        File.WriteAllText(cFile, "{\rtf1\ansi\deff0{\fonttbl{\f0 SimSun;}}{\colortbl ;\red255\green0\blue0;}\f0 " & If(lDa, "\cf1 ", "") &
+                          String.Concat(cText.Select(Function(c) If(AscW(c) < &H80, c.ToString, "\u" & AscW(c).ToString & "?"))) & If(lDa, "}", "\par}"))
         Return cFile
     End Function
 
@@ -178,10 +178,10 @@ Public Class WordTestTests
         Assert.Equal({aTi(0) & "|" & cBt & "|1", aTi(1) & "|" & cBt & "|2"}, aResult(5))
         Assert.Equal("2", aResult(7).ToString)
     End Sub
-    '一大题中的各题各占一段（插入的题文件连同其最后的段落标记）
+    '试卷及答案卷中，一大题的各题各占一段（插入的题文件连同其结束段落标记）
     <Fact>
     Public Sub NewPaper_EachQuestionOnItsOwnLine()
-        Dim cText As String = F.Ui(
+        Dim aText() As String = F.Ui(
             Function()
                 z_AddQuestions({"单选题", "题甲", 3}, {"单选题", "题丙", 4})
                 Dim oForm As forWordTest = z_OpenAndSearch()
@@ -193,11 +193,15 @@ Public Class WordTestTests
                 oTimer.Dispose()
                 Dim oPaper As DataTable = claDatumBusi.GetXxkTable("wj1_002", F.Wj8RowV(1), "Select * From wj1_002 Where WJ1_C01='" & cBt & "'")
                 Dim cDir As String = Path.Combine(modBmc_Xmml.BmcToLjwjPath(F.Wj8RowV(1)("xxklj").ToString.Trim, "002"), oPaper.Rows(0)("rqsj").ToString.Trim)
-                Return New claExtractTex().ExtractTex(Path.Combine(cDir, cBt & ".doc"))
+                Dim cDa As String = Path.Combine(cDir, cBt & "_答案.doc")
+                Return {New claExtractTex().ExtractTex(Path.Combine(cDir, cBt & ".doc")), New claExtractTex().ExtractTex(cDa)}
             End Function)
-        Dim aLines() As String = cText.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-        Assert.Contains("1．（3 分） 题甲", aLines)
-        Assert.Contains("2．（4 分） 题丙", aLines)
+        Dim aPaper() As String = aText(0).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Contains("1．（3 分） 题甲", aPaper)
+        Assert.Contains("2．（4 分） 题丙", aPaper)
+        Dim aAnswer() As String = aText(1).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Contains("1．（3 分） 答：题甲", aAnswer)
+        Assert.Contains("2．（4 分） 答：题丙", aAnswer)
     End Sub
     '‘输出统计’：输出栏中试题的数量、分数合计（forOutTj 的说明放在 texOutTj 中）
     <Fact>
