@@ -320,6 +320,11 @@ Public Class Selection
         Dim nAt As Integer = Math.Min(zn_End, z_Doc.zo_Rtb.TextLength - 1)
         z_Doc.z_Replace(nAt, nAt, cText)
         zn_End = nAt + cText.Length
+        '段落开头的文字不沿用上一段末尾的颜色（Mono 的 RichTextBox 沿用，Word 不）
+        If nAt = 0 OrElse z_Doc.zo_Rtb.Text(nAt - 1) = vbLf Then
+            Dim oTyped As New Range(z_Doc, nAt, zn_End)
+            oTyped.Font.Color = -16777216
+        End If
     End Sub
 
     '在插入点插入整个文件（RTF 保留格式），连同文件的结束段落标记；插入点移到所插内容之后

@@ -194,7 +194,7 @@ Public Class WordTestTests
                 Dim oPaper As DataTable = claDatumBusi.GetXxkTable("wj1_002", F.Wj8RowV(1), "Select * From wj1_002 Where WJ1_C01='" & cBt & "'")
                 Dim cDir As String = Path.Combine(modBmc_Xmml.BmcToLjwjPath(F.Wj8RowV(1)("xxklj").ToString.Trim, "002"), oPaper.Rows(0)("rqsj").ToString.Trim)
                 Dim cDa As String = Path.Combine(cDir, cBt & "_答案.doc")
-                Return {New claExtractTex().ExtractTex(Path.Combine(cDir, cBt & ".doc")), New claExtractTex().ExtractTex(cDa)}
+                Return {New claExtractTex().ExtractTex(Path.Combine(cDir, cBt & ".doc")), New claExtractTex().ExtractTex(cDa), File.ReadAllText(cDa)}
             End Function)
         Dim aPaper() As String = aText(0).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Contains("1．（3 分） 题甲", aPaper)
@@ -202,6 +202,7 @@ Public Class WordTestTests
         Dim aAnswer() As String = aText(1).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Contains("1．（3 分） 答：题甲", aAnswer)
         Assert.Contains("2．（4 分） 答：题丙", aAnswer)
+        Assert.DoesNotContain("\b\cf", aText(2))       '题号、标题（加粗）不是答案的红色
     End Sub
     '‘输出统计’：输出栏中试题的数量、分数合计（forOutTj 的说明放在 texOutTj 中）
     <Fact>
