@@ -167,6 +167,10 @@ Partial Public Class claDatumBusi
         GetLjwjJ = cLjwjJ
     End Function
 
+    Shared Sub New()
+        modAppData.zo_LjwjJ_url = AddressOf GetLjwjJ_url     '附件预览 (modAppData.z_GetPreviewFile) 下载 Web 信息库的附件
+    End Sub
+
     Public Shared Function GetLjwjJ_url(ByVal oWj8RowV As DataRowView, ByVal cBmc1 As String, ByVal cRqsj1 As String) As String
         Dim cUrl1 As String
         Dim cLjwjJ As String

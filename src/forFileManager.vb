@@ -287,7 +287,8 @@ Public Class forFileManager
     End Sub
 
     Private Sub CjWj1Grid1_CurrentCellChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CjWj1Grid1.CurrentCellChanged
-        If zc_Wj1cRqsj <> "" AndAlso z_CurWj1Row() IsNot Nothing AndAlso z_CurWj1Row()("rqsj").ToString.Trim = zc_Wj1cRqsj Then Exit Sub
+        '附件列表仍是当前记录的（zc_Wj1cRqsj 为最后读过附件文本的记录）时不重新显示
+        If zc_Wj1cRqsj <> "" AndAlso zo_FjTextView.lisFj.Items.Count > 0 AndAlso z_CurWj1Row() IsNot Nothing AndAlso z_CurWj1Row()("rqsj").ToString.Trim = zc_Wj1cRqsj Then Exit Sub
         z_FjTextShow()
     End Sub
 

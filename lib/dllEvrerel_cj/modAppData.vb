@@ -3,6 +3,9 @@ Imports System.IO
 
 Public Module modAppData
 
+    ''' <summary>Web 信息库中记录的附件文件夹的网址 (wj8 行, bmc, rqsj): 程序的 claDatumBusi.GetLjwjJ_url, 与其他 Web 操作同一地址</summary>
+    Public zo_LjwjJ_url As Func(Of DataRowView, String, String, String)
+
     ''' <summary>记录附件 cFjName 的本地预览文件 (Web 信息库时先下载; dLm 为附件的修改时间, 用于判断缓存是否过期)</summary>
     Public Function z_GetPreviewFile(ByVal oWj8RowV As DataRowView, ByVal oWaitMess As Label, ByVal oWj1Row As DataRow, _
                                      ByVal cFjName As String, ByVal dLm As Date) As String
@@ -17,7 +20,7 @@ Public Module modAppData
             Dim cFjPath As String = z_XxkPath(cXxklj) & "\Slwl_fj\Ljwj_" & oWj1Row("bmc").ToString.Trim & "\" & cRqsj & "\" & cFjName
             If modEvrerelJudge.IsWebPath(cXxklj) Then
                 Using oClient As New Net.WebClient
-                    oClient.DownloadFile(cFjPath.Replace("\", "/"), cPreview)
+                    oClient.DownloadFile((zo_LjwjJ_url(oWj8RowV, oWj1Row("bmc").ToString.Trim, cRqsj) & "/" & cFjName).Replace("\", "/"), cPreview)
                 End Using
             Else
                 If Not File.Exists(cFjPath) Then Return ""
@@ -77,14 +80,9 @@ Public Module modAppData
         Return cText
     End Function
 
-    '信息库文件夹: 本地为 "文件夹:子路径" 或文件夹; Web 为网址 (去掉末尾的 .asmx 文件名), 网址后的 ":子路径" 以 "/" 相接
+    '本地信息库的文件夹: "文件夹:子路径" 或文件夹
     Private Function z_XxkPath(ByVal cXxklj As String) As String
         Dim nPo As Integer = cXxklj.LastIndexOf(":")
-        If modEvrerelJudge.IsWebPath(cXxklj) Then
-            If cXxklj.EndsWith(".asmx", StringComparison.OrdinalIgnoreCase) Then Return cXxklj.Substring(0, cXxklj.LastIndexOf("/"))
-            If nPo > cXxklj.IndexOf("/", 8) AndAlso cXxklj.IndexOf("/", 8) > 0 Then Return cXxklj.Substring(0, nPo).Trim & "/" & cXxklj.Substring(nPo + 1).Trim
-            Return cXxklj.TrimEnd("/"c)
-        End If
         If nPo > 3 Then Return cXxklj.Substring(0, nPo).Trim & "\" & cXxklj.Substring(nPo + 1).Trim
         Return cXxklj
     End Function

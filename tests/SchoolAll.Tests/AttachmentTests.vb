@@ -114,6 +114,36 @@ Public Class AttachmentTests
         Assert.Equal("二", File.ReadAllText(Path.Combine(cTarget, aRows(1)("rqsj").ToString, "y.txt")))
     End Sub
 
+    '数据管理器的附件预览：回到记录 A（其间经过没有附件的 B）、打开附件清空预览后点同一记录的另一格，都重新显示 A 的附件
+    <Fact>
+    Public Sub Preview_ManagerShowsRecordAgainOnReturn()
+        Dim aResult() As String = F.Ui(
+            Function()
+                Dim cA As String = z_FilesIn(z_Folder("alpha.txt", "甲文"), "08r")(0)("rqsj").ToString
+                Dim cB As String = F.AddRecords(2, "403", {"wjfl", "08r"})(0)
+                Dim nOld As Integer = claPubuni2.CurXxkbh, cOldBmc As String = claPubuni2.CurBmc, cOldFl As String = claPubuni2.Curwjfl
+                claPubuni2.CurXxkbh = 2 : claPubuni2.CurBmc = "403" : claPubuni2.Curwjfl = "08r"
+                modGlobal.shaSearUnique = "--NO"
+                modMainMdi.OpenWjglq()
+                claPubuni2.CurXxkbh = nOld : claPubuni2.CurBmc = cOldBmc : claPubuni2.Curwjfl = cOldFl
+                Dim oMana As forFileMana_ = forFileMana_.zo_FileMana_cur
+                Dim oGrid As DataGridView = CType(oMana.Controls.Find("CjWj1Grid1", True)(0), DataGridView)
+                Dim aCols() As Integer = oGrid.Columns.Cast(Of DataGridViewColumn).Where(Function(o) o.Visible).Select(Function(o) o.Index).ToArray
+                Dim z_Row As Func(Of String, Integer) = Function(c) oGrid.Rows.Cast(Of DataGridViewRow).First(Function(o) CType(o.DataBoundItem, DataRowView)("rqsj").ToString.Trim = c).Index
+                Dim aText As New List(Of String)
+                For Each cRqsj As String In {cA, cB, cA}
+                    oGrid.CurrentCell = oGrid.Rows(z_Row(cRqsj)).Cells(aCols(0))
+                Next
+                aText.Add(oMana.zo_FjTextView.texFj.Text)
+                oMana.zo_FjTextView.z_FjWindowClea2()     '同 claDatumBusi.OpenLjwj
+                oGrid.CurrentCell = oGrid.Rows(z_Row(cA)).Cells(aCols(1))
+                aText.Add(oMana.zo_FjTextView.texFj.Text)
+                oMana.Close()
+                Return aText.ToArray
+            End Function)
+        Assert.Equal({"甲文", "甲文"}, aResult)
+    End Sub
+
     '附件预览：Word 文档（RTF）的文字经 RichTextBox 取出，并记入附件文本表；预览文件为附件的副本
     <Fact>
     Public Sub Preview_RtfAttachmentGivesPlainTextAndPreviewCopy()

@@ -194,6 +194,11 @@ Public Class WebTests
             Dim cErr As String = F.Ui(Function() claDatumBusi.AddFileToLjwj(F.Wj8RowV(nXxkbh), "002", F.a002(0), "题.txt", Path.Combine(cLocal, "src.txt")))
             Assert.Equal("", cErr)
             Assert.Equal("第一题 答案", File.ReadAllText(Path.Combine(S.cFolder, "tk", "Slwl_fj", "Ljwj_002", F.a002(0), "题.txt")))
+            '附件预览 (数据管理器、组卷) 从网站下载附件
+            Dim oWj1c As New DataTable
+            oWj1c.Columns.Add("rqsj_1c") : oWj1c.Columns.Add("wjmc_1c") : oWj1c.Columns.Add("wbnr_1c")
+            Assert.Equal("第一题 答案", F.Ui(Function() modAppData.z_GetFjText(F.Wj8RowV(nXxkbh), Nothing, claDatumBusi.GetXxkTable("wj1_002", F.Wj8RowV(nXxkbh),
+                                                "Select * From wj1_002").Select("rqsj='" & F.a002(0) & "'")(0), oWj1c, "题.txt")))
             cErr = F.Ui(Function() claDatumBusi.LjwjJtoLocal(F.Wj8RowV(nXxkbh), "002", F.a002(0), Path.Combine(cLocal, "down")))
             Assert.Equal("", cErr)
             Assert.Equal("第一题 答案", File.ReadAllText(Path.Combine(cLocal, "down", "题.txt")))
