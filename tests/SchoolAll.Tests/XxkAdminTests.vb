@@ -66,6 +66,31 @@ Public Class XxkAdminTests
         Assert.Equal({"向导新库|<Sjjlj>\向导新库", "向导新库", "002,997,998"}, aResult)
     End Sub
 
+    '数据管理器由信息库的数据表菜单打开后，该菜单仍开着；向导建库后重建信息库菜单（z_ShowXxkNew），它再绘制时不出错
+    '（出错时 Mono 调用 Application.Exit，弹出退出提示）
+    <Fact>
+    Public Sub Wizard_RelinkWithLibraryMenuOpenPaintsWithoutError()
+        Dim oStrip As ToolStripDropDown = F.Ui(Function()
+                                                   Dim oLabel As Control = F.oMain.Controls.Find("MFormXxkList_1", True)(0)
+                                                   Dim o As ToolStripDropDown = modXxkCMStripAcce.GetXmFlCMStrip(CInt(modGloba2.shaWJ8_v(0)("xxkbh")))
+                                                   o.Show(oLabel, New Point(0, oLabel.Height))
+                                                   Return o
+                                               End Function)
+        z_ShowXxkNew()
+        Dim lisErr As New List(Of String)
+        F.Ui(Sub()
+                 Dim h As New Threading.ThreadExceptionEventHandler(Sub(s, e) lisErr.Add(e.Exception.Message))
+                 AddHandler Application.ThreadException, h
+                 Try
+                     oStrip.Refresh()
+                 Finally
+                     RemoveHandler Application.ThreadException, h
+                     oStrip.Close()
+                 End Try
+             End Sub)
+        Assert.Empty(lisErr)
+    End Sub
+
     <Fact>
     Public Sub Wizard_RefusesPathThatAlreadyHoldsALibrary()
         Dim cMess As String = Nothing
