@@ -107,6 +107,8 @@ Public Class forXxkWzReg_a
             Return
         End If
 
+        '表格中的勾选先留在该行的编辑中（表格换行时才结束），按类别筛选换过的视图中的也是：读表前结束各行的编辑
+        For Each oRow As DataRow In zo_Wj8Table.Rows : oRow.EndEdit() : Next
         If z_Page2Check() = False Then
             Return
         End If

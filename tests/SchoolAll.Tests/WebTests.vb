@@ -157,6 +157,24 @@ Public Class WebTests
         Assert.Equal(1, CInt(claDatumBusi.GetJlScalar("Select Count(*) From wj8 Where xxklj='" & S.cUrl & ":tk'")))
     End Sub
 
+    '在‘信息库设置’页按类别筛选时所勾选的信息库也登记到 wj8
+    <Fact>
+    Public Sub SiteLibraryList_TickUnderCategoryFilterSaved()
+        z_Regi("qian", "pw5")
+        Dim aInfo() As String = dllCommon_cj.namArrays.StrToArr(modXxkWzRegi.z_ServPara(S.cUrl, Enums.ServerPara.cLogin, "qian" & vbCrLf & "pw5"), True)
+        z_CloseMsgBoxes(Sub()
+                            Dim oForm As New forXxkWzReg_a(Enums.ServerPara.cUpdate, "本机网站", S.cUrl, aInfo)
+                            oForm.Show()
+                            CType(oForm.Controls.Find("comXxkFl", True)(0), ComboBox).SelectedIndex = 1
+                            Dim oGrid As DataGridView = CType(oForm.Controls.Find("DataGridView1", True)(0), DataGridView)
+                            oGrid.Rows(0).Cells("Tmp_Check").Value = True     '同点击：勾选进入该行的编辑，表格没有换行
+                            oForm.butConfirm.PerformClick()
+                            oForm.Dispose()
+                        End Sub)
+        z_WaitLink()
+        Assert.Equal(1, CInt(claDatumBusi.GetJlScalar("Select Count(*) From wj8 Where xxklj='" & S.cUrl & ":tk' AND YhName='qian'")))
+    End Sub
+
     <Fact>
     Public Sub WebLibrary_OpensInManagerAndTakesNewRecord()
         Dim nXxkbh As Integer = z_AddWebRow("zhao", "pw3")
