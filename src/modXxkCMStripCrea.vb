@@ -118,6 +118,8 @@ Public Module modXxkCMStripCrea
             dllEvrerel_cj2.claPubuni2.Curwjfl = ""
         End If
         dllEvrerel_cj.modGlobal.shaSearUnique = "--NO"
+        '数据表项有类别子菜单，单击它时菜单不自己关上；开着的菜单（其所属项不在显示的菜单中）在 Mono 中于移动窗口等时出错
+        If oItem.HasDropDownItems AndAlso TypeOf oItem.Owner Is ToolStripDropDown Then CType(oItem.Owner, ToolStripDropDown).Close()
         OpenWjglq()
     End Sub
 

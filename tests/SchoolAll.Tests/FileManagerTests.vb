@@ -47,16 +47,21 @@ Public Class FileManagerTests
         Dim aResult() As Object = F.Ui(
             Function()
                 If forFileMana_.zo_FileMana_cur IsNot Nothing Then forFileMana_.zo_FileMana_cur.Close()
-                '信息库‘试题库’的数据表菜单中的‘试题’（同点击主界面上的信息库名称后选择）
+                '点击主界面上的信息库名称‘试题库’，在其数据表菜单中选择‘试题’
                 Dim oXxkItem As ToolStripMenuItem = CType(modXxkCMStripCrea.shaXxkFlCMStrip.Items(0), ToolStripMenuItem)
+                Dim oLabel As Control = F.oMain.Controls.Find("MFormXxkList_1", True)(0)
+                oXxkItem.DropDown.Show(oLabel, New Point(0, oLabel.Height))
                 oXxkItem.DropDown.Items("002").PerformClick()
                 Dim oMana As forFileMana_ = forFileMana_.zo_FileMana_cur
                 Dim oGrid As DataGridView = CType(oMana.Controls.Find("CjWj1Grid1", True)(0), DataGridView)
-                Return New Object() {z_Rqsj(oMana.wj1View), oGrid.Rows.Count, z_MainMenu.Items("TMDeal").Enabled}
+                Dim lMenuOpen As Boolean = oXxkItem.DropDown.Visible
+                oXxkItem.DropDown.Close()
+                Return New Object() {z_Rqsj(oMana.wj1View), oGrid.Rows.Count, z_MainMenu.Items("TMDeal").Enabled, lMenuOpen}
             End Function)
         Assert.Equal(z_Sort(F.a002), aResult(0))
         Assert.Equal(3, aResult(1))
         Assert.True(CBool(aResult(2)))
+        Assert.False(CBool(aResult(3)))     '菜单关上（开着时，移动主界面等系统命令在 Mono 中出错并弹出退出提示）
     End Sub
 
     <Fact>
