@@ -6,6 +6,7 @@
 '   CREATE TABLE / ALTER TABLE ADD 的类型: int IDENTITY -> INTEGER PRIMARY KEY AUTOINCREMENT,
 '   文本列加 COLLATE NOCASE (SQL CE 默认不分大小写), CLUSTERED/NONCLUSTERED/ROWGUIDCOL 去掉.
 '   与日期列比较/赋值的日期常量 -> 'yyyy-MM-dd HH:mm:ss';  INFORMATION_SCHEMA.COLUMNS -> sqlite_master/pragma_table_info 子查询;
+'   ORDER BY 列 (与选择列表中的 x.列 同名) -> ORDER BY x.列;
 '   LEN, SUBSTRING, STUFF 由 modSqliteFunc 注册为 SQLite 函数.
 Imports System.Text
 
@@ -84,6 +85,7 @@ Namespace System.Data.SqlServerCe
 
             TranslateOnChain(aTok)
             TranslateTop(aTok)
+            TranslateOrderBy(aTok)
             TranslateOffset(aTok)
             TranslatePlus(aTok, oIsTextCol, oIsTextPara)
             TranslateAvg(aTok, oIsTextCol)
@@ -241,6 +243,58 @@ Namespace System.Data.SqlServerCe
                 Next
                 aTok.Insert(PrevTok(aTok, nStop) + 1, New SqlTok(TokKind.Space, " LIMIT " & sb.ToString()))
             End While
+        End Sub
+
+        ' ---- ORDER BY 中不带前缀的列名: SQL CE 先按选择列表解析, SQLite 按各表 (联接时 ambiguous column name);
+        '      与选择列表中无别名的 x.列 同名时写成 x.列 (复合查询不译) ----
+        Private Sub TranslateOrderBy(ByVal aTok As List(Of SqlTok))
+            For i As Integer = 0 To aTok.Count - 1
+                Dim b As Integer = NextTok(aTok, i)
+                If Not IsWord(aTok(i), "ORDER") OrElse b < 0 OrElse Not IsWord(aTok(b), "BY") Then Continue For
+                ' 同层往前: 该 SELECT 与其 FROM
+                Dim nDepth As Integer = 0, s As Integer = -1, f As Integer = -1
+                For m As Integer = i - 1 To 0 Step -1
+                    If aTok(m).Kind = TokKind.Op AndAlso aTok(m).Text = ")" Then nDepth += 1
+                    If aTok(m).Kind = TokKind.Op AndAlso aTok(m).Text = "(" Then nDepth -= 1
+                    If nDepth < 0 OrElse (nDepth = 0 AndAlso (IsWord(aTok(m), "UNION") OrElse IsWord(aTok(m), "EXCEPT") OrElse IsWord(aTok(m), "INTERSECT"))) Then Exit For
+                    If nDepth = 0 AndAlso IsWord(aTok(m), "FROM") Then f = m
+                    If nDepth = 0 AndAlso IsWord(aTok(m), "SELECT") Then s = m : Exit For
+                Next
+                If s < 0 OrElse f < 0 Then Continue For
+                ' 选择列表中只是 x.列 的项: 列名 -> x.列
+                Dim oQual As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+                Dim aItem As New List(Of SqlTok)
+                nDepth = 0
+                For m As Integer = s + 1 To f
+                    Dim t As SqlTok = aTok(m)
+                    If t.Kind = TokKind.Op AndAlso t.Text = "(" Then nDepth += 1
+                    If t.Kind = TokKind.Op AndAlso t.Text = ")" Then nDepth -= 1
+                    If m = f OrElse (nDepth = 0 AndAlso t.Text = ",") Then
+                        If aItem.Count = 3 AndAlso aItem(1).Text = "." AndAlso aItem(2).Kind <> TokKind.Op AndAlso Not oQual.ContainsKey(UnQuote(aItem(2).Text)) Then
+                            oQual.Add(UnQuote(aItem(2).Text), aItem(0).Text & "." & aItem(2).Text)
+                        End If
+                        aItem.Clear()
+                    ElseIf t.Kind <> TokKind.Space Then
+                        aItem.Add(t)
+                    End If
+                Next
+                ' 各排序项的开头
+                Dim lStart As Boolean = True
+                nDepth = 0
+                For m As Integer = b + 1 To aTok.Count - 1
+                    Dim t As SqlTok = aTok(m)
+                    If t.Kind = TokKind.Space Then Continue For
+                    If t.Kind = TokKind.Op AndAlso t.Text = "(" Then nDepth += 1
+                    If t.Kind = TokKind.Op AndAlso t.Text = ")" Then nDepth -= 1
+                    If nDepth < 0 OrElse t.Text = ";" OrElse IsWord(t, "OFFSET") Then Exit For
+                    If nDepth = 0 AndAlso t.Text = "," Then lStart = True : Continue For
+                    If lStart AndAlso (t.Kind = TokKind.Word OrElse t.Kind = TokKind.QuotedId) Then
+                        Dim r As Integer = NextTok(aTok, m)
+                        If (r < 0 OrElse (aTok(r).Text <> "." AndAlso aTok(r).Text <> "(")) AndAlso oQual.ContainsKey(UnQuote(t.Text)) Then t.Text = oQual(UnQuote(t.Text))
+                    End If
+                    lStart = False
+                Next
+            Next
         End Sub
 
         ' ---- INFORMATION_SCHEMA.COLUMNS -> 由 sqlite_master 与 pragma_table_info 得出的子查询 (名字不分大小写) ----

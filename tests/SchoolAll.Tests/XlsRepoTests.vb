@@ -259,4 +259,12 @@ Public Class XlsRepoTests
         Assert.True(File.Exists(Path.Combine(F.cDataPath, "学生考试成绩库", "Slwl_fj", "Ljwj_ks9", "Yb9.xls")))
         Assert.Equal(1, CInt(aResult(2)))
     End Sub
+
+    '排名表（第 3 页）的考试科目为‘总分’（各科表联接，Order By WJ1_C81）：写出总分的班级名次
+    <Fact>
+    Public Sub RankingTab_TotalIsRanked()
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 2, 0,
+            Sub(oForm) z_Ctrl(Of ComboBox)(oForm, "comKskm3").SelectedIndex = z_Ctrl(Of ComboBox)(oForm, "comKskm3").Items.Count - 1)
+        Assert.Equal({"1", "1", "1", "2"}, z_Col(aRows, "XR1", ""))      '170、170 | 165、150
+    End Sub
 End Class
