@@ -20,7 +20,7 @@ Public Class forKeyFdGrid
         Dim oWj8RowV As DataRowView = claDatumBusi.GetWj8RowV(shaWJ8_v, zn_Xxkbh)
         Dim cSql As String = "Select Distinct " & String.Join(", ", za_MustFd) & " From Wj1_" & zc_Bmc
         If zc_Where <> "" Then cSql = cSql & " Where " & zc_Where
-        cSql = cSql & " Order By " & za_MustFd(0) & " Desc"
+        cSql = cSql & " Order By " & za_MustFd(0)      '考试编号升序: 报表以所选的第一个为首次考试
         Dim oTable As DataTable = claDatumBusi.GetXxkTable("KeyFd", oWj8RowV, cSql)
         DataGridView1.MultiSelect = (zn_Mode = 5)
         DataGridView1.DataSource = oTable

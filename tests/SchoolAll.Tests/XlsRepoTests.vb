@@ -208,13 +208,16 @@ Public Class XlsRepoTests
         Assert.Equal({"90", "85", "70", "90"}, z_Col(aRows, "总分", ""))
     End Sub
 
-    '考试排名变化表（语文，XR2 与 XR1，班级排名）：变化 = 所选第一次考试的名次 − 最后一次的名次
+    '考试排名变化表（语文，XR1 与 XR2）：变化 = 首次考试的名次 − 末次的名次，名次下降为负；学生（班级名次）与班级
     <Fact>
-    Public Sub RankChange_IsFirstRankMinusLastRank()
+    Public Sub RankChange_DropIsNegative()
         Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 2, 0, Nothing, {"XR1", "XR2"})
-        Assert.Equal({"XR2", "XR1"}, {aRows(3)(3), aRows(3)(4)})          '考试的次序同 forKeyFdGrid（考试编号降序）
+        Assert.Equal({"XR1", "XR2"}, {aRows(3)(3), aRows(3)(4)})          '考试编号升序
         Assert.Equal({"2", "1", "2", "1"}, z_Col(aRows, "XR2", ""))      'X01 .. X04 的班级名次
-        Assert.Equal({"1", "-1", "0", "0"}, z_Col(aRows, "排名变化", ""))
+        Assert.Equal({"-1", "1", "0", "0"}, z_Col(aRows, "排名变化", ""))
+        aRows = z_Report(F.Ui(Function() New forXlsRepo_bj), 2, 0, Nothing, {"XR1", "XR2"})
+        Assert.Equal({"二班", "1"}, {aRows(4)(0), aRows(4)(3)})          '平均分 80 → 85：第 2 → 第 1，排在前
+        Assert.Equal({"一班", "-1"}, {aRows(5)(0), aRows(5)(3)})         '87.5 → 82.5：第 1 → 第 2
     End Sub
 
     '总分的分数段为各科分数段之和；有一科未设置分数段时没有
