@@ -329,6 +329,7 @@ Partial Public Class claDatumBusi
         cSourceFile = BmcToLjwjPath(oStruXxkLj.cXxkPath, cBmc) & "\" & cYbName
 
         If oStruXxkLj.cUrlDatumFile.Length = 0 Then   ' 本地信息库
+            If Not System.IO.File.Exists(cSourceFile) Then Return cErr     '新样板尚未设计，没有样板文件可下载
             cErr = FileSysOperation(cSourceFile, cTargetFile, DatumOperDetail.OpenSourceFile_use, True)
         Else            '远程信息库
             cErr = z_DownFile(oWj8RowV, cSourceFile, cTargetFile, True)

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports Xunit
 Imports NPOI.HSSF.UserModel
 Imports NPOI.SS.UserModel
@@ -12,6 +13,7 @@ Public Class XlsRepoTests
     Private ReadOnly F As AppFixture
     Private Const zc_Ksbh As String = "XR1"
     Private Shared zl_Added As Boolean
+    Private ReadOnly za_Mess As New List(Of String)      'z_Report 中弹出的提示框：标题与文字（按 Yes 或 OK 关闭）
 
     Public Sub New(ByVal oFixture As AppFixture)
         F = oFixture
@@ -45,17 +47,17 @@ Public Class XlsRepoTests
         Return CType(oForm.Controls.Find(cName, True)(0), T)
     End Function
 
-    '在 oOwner 打开的模式对话框 T 中执行 a（对话框的消息循环中执行）
-    Private Sub z_OnDialog(Of T As Form)(ByVal oOwner As Control, ByVal a As Action(Of T))
-        oOwner.BeginInvoke(New MethodInvoker(
+    '模式对话框 T 显示后在其中执行 a（以计时器等待，提示框的计时器仍可运行）
+    Private Sub z_OnDialog(Of T As Form)(ByVal a As Action(Of T))
+        Dim oTimer As New Timer With {.Interval = 50}
+        AddHandler oTimer.Tick,
             Sub()
-                Dim oDlg As T = Application.OpenForms.OfType(Of T).FirstOrDefault
-                If oDlg Is Nothing Then
-                    z_OnDialog(oOwner, a)
-                Else
-                    a(oDlg)
-                End If
-            End Sub))
+                Dim oDlg As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(o) o.Visible)
+                If oDlg Is Nothing Then Exit Sub
+                oTimer.Dispose()
+                a(oDlg)
+            End Sub
+        oTimer.Start()
     End Sub
 
     '报表窗体 oForm（同主界面的菜单）：显示；学生成绩表在 Shown 之后选择班级菜单的第 nClass 项（0 为全年级）。
@@ -63,14 +65,24 @@ Public Class XlsRepoTests
     Private Function z_Report(ByVal oForm As Form, ByVal nTab As Integer, ByVal nClass As Integer, ByVal aSet As Action(Of Form),
                               Optional ByVal aKsbh() As String = Nothing) As List(Of String())
         Dim cOutFile As String = Path.Combine(F.cDataPath, "OutPut", "Xls" & Path.GetRandomFileName() & ".xls")
+        Dim oTimer As Timer = F.Ui(Function() New Timer With {.Interval = 50})
+        AddHandler oTimer.Tick,
+            Sub()
+                For Each oMess As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o.GetType.Name = "MessageBoxForm" AndAlso o.Visible).ToArray
+                    Dim nFlags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+                    za_Mess.Add(oMess.Text & "：" & CStr(oMess.GetType.GetField("msgbox_text", nFlags).GetValue(oMess)))
+                    CType(oMess.GetType.GetField("buttons", nFlags).GetValue(oMess), Button()).First(
+                        Function(o) o IsNot Nothing AndAlso (o.Text = "Yes" OrElse o.Text = "OK")).PerformClick()
+                Next
+            End Sub
         Try
+            F.Ui(Sub() oTimer.Start())
             F.Ui(Sub() oForm.Show())
             F.Ui(Sub()
                      If TypeOf oForm Is forXlsRepo_xs Then z_Ctrl(Of cjCombCMStrip)(oForm, "CjCombCMStrip1").CjComboBox1.SelectedIndex = nClass
                      z_Ctrl(Of TabControl)(oForm, "CjTabCtrl1").SelectedIndex = nTab
                      z_Ctrl(Of cjFileBrowser)(oForm, "CjFileBrowser1").texFile.Text = cOutFile
-                     z_OnDialog(Of forKeyFdGrid)(oForm,
-                         Sub(oDlg)
+                     z_OnDialog(Of forKeyFdGrid)(Sub(oDlg)
                              Dim oGrid As DataGridView = z_Ctrl(Of DataGridView)(oDlg, "DataGridView1")
                              oGrid.ClearSelection()
                              For Each oRow As DataGridViewRow In oGrid.Rows
@@ -83,7 +95,10 @@ Public Class XlsRepoTests
                      z_Ctrl(Of Button)(oForm, "butOutput").PerformClick()
                  End Sub)
         Finally
-            F.Ui(Sub() oForm.Close())
+            F.Ui(Sub()
+                     oForm.Close()
+                     oTimer.Dispose()
+                 End Sub)
         End Try
         Assert.True(File.Exists(cOutFile), "没有输出 " & cOutFile)
         Dim lisRows As New List(Of String())
@@ -102,8 +117,7 @@ Public Class XlsRepoTests
 
     '在 forItemsSele 中只选 aItems 各项（-1 为末项；按钮 cButton 打开它）
     Private Sub z_TickItems(ByVal oForm As Form, ByVal cButton As String, ByVal ParamArray aItems() As Integer)
-        z_OnDialog(Of forItemsSele)(oForm,
-            Sub(oDlg)
+        z_OnDialog(Of forItemsSele)(Sub(oDlg)
                 Dim oList As CheckedListBox = z_Ctrl(Of CheckedListBox)(oDlg, "CheckedListBox1")
                 For k As Integer = 0 To oList.Items.Count - 1
                     oList.SetItemChecked(k, Array.IndexOf(aItems, k) >= 0 OrElse (k = oList.Items.Count - 1 AndAlso Array.IndexOf(aItems, -1) >= 0))
@@ -195,8 +209,7 @@ Public Class XlsRepoTests
     Public Sub SummaryTable_OneSubjectLeftNeedsNoJoin()
         Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 1, 0,
             Sub(oForm)
-                z_OnDialog(Of forHzkm)(oForm,
-                    Sub(oDlg)
+                z_OnDialog(Of forHzkm)(Sub(oDlg)
                         Dim oList As CheckedListBox = z_Ctrl(Of CheckedListBox)(oDlg, "CheckedListBox1")
                         For k As Integer = 0 To oList.Items.Count - 1
                             oList.SetItemChecked(k, oList.Items(k).ToString = "语文" OrElse oList.Items(k).ToString = "英语")
@@ -269,5 +282,23 @@ Public Class XlsRepoTests
         Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 2, 0,
             Sub(oForm) z_Ctrl(Of ComboBox)(oForm, "comKskm3").SelectedIndex = z_Ctrl(Of ComboBox)(oForm, "comKskm3").Items.Count - 1)
         Assert.Equal({"1", "1", "1", "2"}, z_Col(aRows, "XR1", ""))      '170、170 | 165、150
+    End Sub
+
+    '班级成绩表：添加为新样板（尚未设计，信息库中没有样板文件）后输出，没有出错的提示框
+    <Fact>
+    Public Sub Template_NewUndesignedOutputsWithoutError()
+        Try
+            z_Report(F.Ui(Function() New forXlsRepo_bj), 0, 0,
+                Sub(oForm)
+                    z_OnDialog(Of forCommText)(Sub(oDlg)
+                                                   oDlg.CjTextBox1.Text = "新样板"
+                                                   z_Ctrl(Of Button)(oDlg, "butConfirm").PerformClick()
+                                               End Sub)
+                    oForm.GetType.GetMethod("z_YbFileSet", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, {4})    '样板菜单‘添加为新样板’
+                End Sub)
+        Finally
+            F.Ui(Sub() claDatumBusi.ChangeTable(F.Wj8RowV(2), "Delete From wj1d Where ybmc = ?", "新样板"))
+        End Try
+        Assert.Equal({"提示：将当前设置（科目、输出项、包含班级 ...）添加为新样板？"}, za_Mess)
     End Sub
 End Class
