@@ -118,8 +118,9 @@ Public Module modXxkCMStripCrea
             dllEvrerel_cj2.claPubuni2.Curwjfl = ""
         End If
         dllEvrerel_cj.modGlobal.shaSearUnique = "--NO"
-        '数据表项有类别子菜单，单击它时菜单不自己关上；开着的菜单（其所属项不在显示的菜单中）在 Mono 中于移动窗口等时出错
-        If oItem.HasDropDownItems AndAlso TypeOf oItem.Owner Is ToolStripDropDown Then CType(oItem.Owner, ToolStripDropDown).Close()
+        '关上数据表菜单（数据表项有类别子菜单，单击数据表项或类别项时它不自己关上；开着的菜单在 Mono 中于移动窗口等时出错）
+        Dim oXmStrip As ToolStrip = If(oItem.Owner Is oFlStrip AndAlso oFlStrip.OwnerItem IsNot Nothing, oFlStrip.OwnerItem.Owner, oItem.Owner)
+        If TypeOf oXmStrip Is ToolStripDropDown Then CType(oXmStrip, ToolStripDropDown).Close()
         OpenWjglq()
     End Sub
 

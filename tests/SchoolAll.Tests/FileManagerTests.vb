@@ -56,12 +56,22 @@ Public Class FileManagerTests
                 Dim oGrid As DataGridView = CType(oMana.Controls.Find("CjWj1Grid1", True)(0), DataGridView)
                 Dim lMenuOpen As Boolean = oXxkItem.DropDown.Visible
                 oXxkItem.DropDown.Close()
-                Return New Object() {z_Rqsj(oMana.wj1View), oGrid.Rows.Count, z_MainMenu.Items("TMDeal").Enabled, lMenuOpen}
+                Dim aFirst() As Object = {z_Rqsj(oMana.wj1View), oGrid.Rows.Count, z_MainMenu.Items("TMDeal").Enabled, lMenuOpen}
+                '再在‘试题’的类别子菜单中选择第一个类别
+                oXxkItem.DropDown.Show(oLabel, New Point(0, oLabel.Height))
+                Dim oXmItem As ToolStripMenuItem = CType(oXxkItem.DropDown.Items("002"), ToolStripMenuItem)
+                oXmItem.ShowDropDown()
+                oXmItem.DropDown.Items(0).PerformClick()
+                Dim lFlMenuOpen As Boolean = oXxkItem.DropDown.Visible OrElse oXmItem.DropDown.Visible
+                oXxkItem.DropDown.Close()
+                Return aFirst.Concat({lFlMenuOpen, claPubuni2.Curwjfl}).ToArray
             End Function)
         Assert.Equal(z_Sort(F.a002), aResult(0))
         Assert.Equal(3, aResult(1))
         Assert.True(CBool(aResult(2)))
         Assert.False(CBool(aResult(3)))     '菜单关上（开着时，移动主界面等系统命令在 Mono 中出错并弹出退出提示）
+        Assert.False(CBool(aResult(4)))
+        Assert.NotEqual("", aResult(5))     '按类别打开
     End Sub
 
     <Fact>
