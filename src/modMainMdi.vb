@@ -166,7 +166,7 @@ Public Module modMainMdi
                 oPanel.Controls.Remove(oCtrl) : oCtrl.Dispose()
             End If
         Next
-        '开着的数据表菜单（如由它打开了数据管理器）先关上：其菜单项去掉后，Mono 再绘制它时出错
+        '开着的数据表菜单先关上：其菜单项去掉后，Mono 再绘制它时出错
         For Each oItem As ToolStripMenuItem In shaXxkFlCMStrip.Items : oItem.HideDropDown() : Next
         shaXxkFlCMStrip.Items.Clear()
         If modGloba2.shaWJ8_v Is Nothing Then Exit Sub

@@ -119,8 +119,8 @@ Public Module modXxkCMStripCrea
         End If
         dllEvrerel_cj.modGlobal.shaSearUnique = "--NO"
         '关上数据表菜单（数据表项有类别子菜单，单击数据表项或类别项时它不自己关上；开着的菜单在 Mono 中于移动窗口等时出错）
-        Dim oXmStrip As ToolStrip = If(oItem.Owner Is oFlStrip AndAlso oFlStrip.OwnerItem IsNot Nothing, oFlStrip.OwnerItem.Owner, oItem.Owner)
-        If TypeOf oXmStrip Is ToolStripDropDown Then CType(oXmStrip, ToolStripDropDown).Close()
+        Dim oXmStrip As ToolStripDropDown = TryCast(oFlStrip.OwnerItem.Owner, ToolStripDropDown)
+        If oXmStrip IsNot Nothing Then oXmStrip.Close()
         OpenWjglq()
     End Sub
 

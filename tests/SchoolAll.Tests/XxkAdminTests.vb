@@ -66,7 +66,7 @@ Public Class XxkAdminTests
         Assert.Equal({"向导新库|<Sjjlj>\向导新库", "向导新库", "002,997,998"}, aResult)
     End Sub
 
-    '数据管理器由信息库的数据表菜单打开后，该菜单仍开着；向导建库后重建信息库菜单（z_ShowXxkNew），它再绘制时不出错
+    '信息库的数据表菜单开着时，向导建库后重建信息库菜单（z_ShowXxkNew），它再绘制时不出错
     '（出错时 Mono 调用 Application.Exit，弹出退出提示）
     <Fact>
     Public Sub Wizard_RelinkWithLibraryMenuOpenPaintsWithoutError()
