@@ -19,6 +19,7 @@ Public Class MainMdiForm
     ''' a time.
     ''' </summary>
     Public zo_AsyncThread As System.Threading.Thread = Nothing
+    Private Delegate Function AddXmFlLinkDelegate(ByVal oLabel_a As cjLabel_a, ByVal nFlag As Integer) As claXmFlCMStrip
 
     Public Sub New()
         ' This call is required by the designer.
@@ -146,6 +147,7 @@ Public Class MainMdiForm
                 ByVal e As System.EventArgs) Handles Me.Shown
 
         z_Shown()
+        If Me.IsDisposed OrElse Me.Disposing Then Exit Sub
 
         Try
 
@@ -906,9 +908,9 @@ Public Class MainMdiForm
 
                     If nRemind = True Then
                         If z_IsRemindXxk(oRemindTable, oWj8_wv("xxkbh")) = True Then
-                            Call z_AddXmFlLink(oLabel_a, 1)
+                            Me.Invoke(New AddXmFlLinkDelegate(AddressOf z_AddXmFlLink), oLabel_a, 1)
                         Else
-                            Call z_AddXmFlLink(oLabel_a, 0)
+                            Me.Invoke(New AddXmFlLinkDelegate(AddressOf z_AddXmFlLink), oLabel_a, 0)
                         End If
                     End If
                 End If
@@ -917,8 +919,12 @@ Public Class MainMdiForm
 
         ' Re-enabled only after both passes, so the news item and the timer wait until every
         ' library has been tried.
-        zl_AsyncXxkLink = True : M4News.Enabled = True
+        Me.Invoke(New MethodInvoker(AddressOf z_EndXxkLink))
 
+    End Sub
+
+    Private Sub z_EndXxkLink()
+        zl_AsyncXxkLink = True : M4News.Enabled = True
     End Sub
 
     Private Function z_IsRemindXxk(ByVal oSetTable As Data.DataTable, ByVal nXxkbh As Integer) As Boolean
