@@ -94,14 +94,14 @@ Public Class claDatumBus_1
         ' step below changes the form's view.
         oStru1.oTable = oDtView1.ToTable
         oStru1.enMethodName = enuMethod.z_OutputXxk2
+        oStru1.nThreadIndex = z_NewThread(oStru1)
         ' With IsMove, the form's selection view is updated here on the calling thread, after the
-        ' snapshot and before the worker starts.
-        If IsMove Then
+        ' snapshot and once the worker has started.
+        If IsMove AndAlso oStru1.nThreadIndex >= 0 Then
             Dim aRqsj() As String
             aRqsj = modDeleteFile.z_GetRqsjArr(oDtView1)
             oFileManagerForm.DelSeleDtView(aRqsj, False)
         End If
-        oStru1.nThreadIndex = z_NewThread(oStru1)
 
         Return oStru1.nThreadIndex
     End Function
@@ -122,12 +122,12 @@ Public Class claDatumBus_1
         oStru1.lPara2 = IsMove
         oStru1.lPara3 = IsSq
         oStru1.enMethodName = enuMethod.z_OutputEvrerel
-        If IsMove Then
+        oStru1.nThreadIndex = z_NewThread(oStru1)
+        If IsMove AndAlso oStru1.nThreadIndex >= 0 Then
             Dim aRqsj() As String
             aRqsj = modDeleteFile.z_GetRqsjArr(oDtView1)
             oFileManagerForm.DelSeleDtView(aRqsj, False)
         End If
-        oStru1.nThreadIndex = z_NewThread(oStru1)
 
         Return oStru1.nThreadIndex
     End Function
