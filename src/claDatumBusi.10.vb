@@ -112,11 +112,11 @@ Partial Public Class claDatumBusi
                 ConnObj2.Open()
             Catch exOpen As Exception
                 eX = exOpen
-                cLine = "claDatumBusi.BackupMdfSjk --报错！"
+                cLine = "claDatumBusi.BackupMdfSjk --报错！" & vbCrLf & exOpen.Message
 
             End Try
 
-            If arrBackLog(1) = "" Then
+            If cLine = "" AndAlso arrBackLog(1) = "" Then
                 '已在信息库中创建多媒体文件夹，未从模板信息库获取信息库结构及菜单信息
                 cLine = CopyXxkSetTb_s(oWj8RowV, ConnObj2, 1)
             End If
@@ -328,6 +328,8 @@ Partial Public Class claDatumBusi
             oDs = oDtBusiness1.GetWj1DataSet(cXxkMM1, cConnPara_jh1, cTbName1, "*", "1=1", cOrderFields, nRowStart, nRowCount)
             If oDs IsNot Nothing Then
                 tabDatum = oDs.Tables(0)
+            Else
+                tabDatum = Nothing
             End If
 
             If tabDatum Is Nothing Then
@@ -553,6 +555,8 @@ Partial Public Class claDatumBusi
             oDs = oDtBusiness1.GetWj1DataSet(cXxkMM1, cConnPara_jh, cBackWj1, cFields, "1=1", cOrderFields, nRowStart, nRowCount)
             If oDs IsNot Nothing Then
                 tbDatum = oDs.Tables(0)
+            Else
+                tbDatum = Nothing
             End If
             If tbDatum Is Nothing Then
                 cLine = "调用源信息库的" & cBackWj1 & "表有误！"
@@ -824,7 +828,9 @@ Partial Public Class claDatumBusi
 
                                 Else
                                     '从修改操作的where条件中提取要恢复的附件
-
+                                    If Not (bFlagXinjianWj2 AndAlso z_ChecWj2Oper(arrCommand)) Then
+                                        cBackLog2 = DatumExec_Tran(cConnPara_bf, arrCommand)
+                                    End If
                                 End If
 
                             ElseIf bFlagXinjianWj2 AndAlso z_ChecWj2Oper(arrCommand) Then
