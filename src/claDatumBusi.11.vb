@@ -996,6 +996,8 @@ lineFF:
             End If
 
             cTmp = namStrings.GetFgfRight(cTmp, cFgf)
+            If cTmp Is Nothing OrElse Not cTmp.TrimStart.StartsWith(",") Then Exit Do
+            cTmp = namStrings.GetFgfRight(cTmp, cFgf)
         Loop
 
         Return cString
