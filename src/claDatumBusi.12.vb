@@ -204,7 +204,7 @@ Partial Public Class claDatumBusi
             ' batch can hold 34 to 100 rows and can reach 102 commands. Example: rows with both
             ' wjzy and filenames flush after 34 rows.
             If nRowsCount >= nRowsCount_max Then
-                cNote1 = "    复制数据记录 " & (nRowStart_fm + 1).ToString & "～" & (nRowStart_fm + nRowsCount).ToString
+                cNote1 = "    复制数据记录 " & (nRowStart_fm + 1).ToString & "～" & (nRowIndex + 1).ToString
                 forThreadMdi.z_AddNote(cNote1, True)
                 cInfor = z_DatumOpera3FromArr(oDtBusiness, cXxkMM, cConnPara_jh, arrComm, cParaArr, DatumOperDetail.AddFunction, nFlag)
 
@@ -224,7 +224,7 @@ Partial Public Class claDatumBusi
         Next
 
         If arrComm IsNot Nothing AndAlso arrComm.Length > 0 Then
-            cNote1 = "    复制数据记录 " & (nRowStart_fm + 1).ToString & "～" & (nRowStart_fm + nRowsCount).ToString
+            cNote1 = "    复制数据记录 " & (nRowStart_fm + 1).ToString & "～" & (nRowIndex + 1).ToString
             forThreadMdi.z_AddNote(cNote1, True)
             cInfor = z_DatumOpera3FromArr(oDtBusiness, cXxkMM, cConnPara_jh, arrComm, cParaArr, DatumOperDetail.AddFunction, nFlag)
         End If
@@ -591,7 +591,7 @@ Partial Public Class claDatumBusi
                     cFjwjlj_fm = modBmc_Xmml.BmcToLjwjPath(cXxklj_loca, cBmc1) & "\" & cFjwjmc
                     cInfor = modFileSystem.FileSysOperation(cFjwjlj_fm, cTempPath & "\" & cFjwjmc _
                                                                         , DatumOperDetail.CopyFile, True)
-                    If cInfor.Length > 0 Then Exit For
+                    If cInfor.Length > 0 Then cNote = cInfor : Exit For
                 End If
 
                 If cSelInTable1 = "" Then
