@@ -30,7 +30,7 @@ Partial Public Class claDatumBusi
         ' filenames is left out of the first update. It is written by a second, parameterised
         ' statement only when the value differs from the original row version. In that case the
         ' result of this second statement replaces the return value.
-        If oRow_sq("filenames") <> oRow_sq("filenames", DataRowVersion.Original) Then
+        If Not Object.Equals(oRow_sq("filenames"), oRow_sq("filenames", DataRowVersion.Original)) Then
             '，为了修改前显示原来的文件名，所以在actXxk1中不更新filenames的Value
             cSqlComm = "Update " & TbName_sq & " Set filenames= ? Where rqsj='" & Replace(cRqsj, "'", "''") & "'"
             UpdateRow_sq = ChangeJlTable(cSqlComm, oRow_sq("filenames").ToString())
