@@ -667,7 +667,22 @@ Partial Public Class claDatumBusi
             arrCommand1, arrCommand1a, enDetail, 1)
 
         If enDetail = DatumOperDetail.datum_change_ Then
-            Call modAutoBackup_s.ChangeTable(oWj8RowV, arrCommand1, arrCommand1a)
+            If cRetStr = "" Then
+                Call modAutoBackup_s.ChangeTable(oWj8RowV, arrCommand1, arrCommand1a)
+            Else
+                Dim aFail() As String = cRetStr.Split(New String() {vbCrLf}, StringSplitOptions.None)
+                Dim lstComm As New System.Collections.Generic.List(Of String)
+                Dim lstCommA As New System.Collections.Generic.List(Of String)
+                For N As Integer = 0 To arrCommand1.Length - 1
+                    If Array.IndexOf(aFail, arrCommand1(N)) < 0 Then
+                        lstComm.Add(arrCommand1(N))
+                        lstCommA.Add(arrCommand1a(N))
+                    End If
+                Next
+                If lstComm.Count > 0 Then
+                    Call modAutoBackup_s.ChangeTable(oWj8RowV, lstComm.ToArray(), lstCommA.ToArray())
+                End If
+            End If
         End If
 
         Return cRetStr
