@@ -15,7 +15,7 @@ Partial Public Class claDatumBusi
     Public Shared Function Wj1Delete_o(ByVal oWj8RowV As DataRowView, ByVal oWj1Table As DataTable, ByVal oWaitMess As System.Windows.Forms.Label) As String
         Dim cErr As String = ""
         If oWj1Table Is Nothing OrElse oWj1Table.Rows.Count <= 0 Then
-            Return 0
+            Return ""
         End If
 
         Dim cTbName As String = ""
@@ -82,7 +82,7 @@ Partial Public Class claDatumBusi
                 asql_num = asql_num + 1
             Else
                 ShowMess("删除记录 " + nDelIndex1.ToString + "～" + cRowIndex.ToString + " ", oWaitMess)
-                nDelIndex1 = cRowIndex
+                nDelIndex1 = cRowIndex + 1
                 cErrDel = ChangeTable(oWj8RowV, arrSql, DatumOperDetail.修改记录)
                 If cErrDel <> "" Then
                     cErr = cErr + vbNewLine + cErrDel
@@ -362,7 +362,7 @@ Partial Public Class claDatumBusi
             ' that is about 50 records.
             If asql_num >= asql_num_j Then
                 ShowMess("删除记录 " + nDelIndex1.ToString + "～" + cRowIndex.ToString + " ", oWaitMess)
-                nDelIndex1 = cRowIndex
+                nDelIndex1 = cRowIndex + 1
                 cErrDel = ChangeTable(oWj8RowV, arrSql, DatumOperDetail.修改记录)
                 If cErrDel = "" Then
                     If Not arrDelFile Is Nothing Then
