@@ -265,8 +265,8 @@ Partial Public Class claDatumBusi
                     ' A second-level manager gets editing only when the WJ1_C99 column exists, is
                     ' non-blank, and differs from the repository's yhname.
                     If oWj1Row.Table.Columns.Contains("WJ1_C99") _
-                        AndAlso oWj1Row("WJ1_C99").trim <> "" _
-                        AndAlso oWj1Row("WJ1_C99").trim <> oWj8RowV("yhname").trim Then
+                        AndAlso oWj1Row("WJ1_C99").ToString.Trim <> "" _
+                        AndAlso oWj1Row("WJ1_C99").ToString.Trim <> oWj8RowV("yhname").ToString.Trim Then
                         lReadonly = False
                     End If
             End Select
@@ -420,7 +420,7 @@ Partial Public Class claDatumBusi
                                             oWj8RowV_2, oStruLjwjJ_2.cBmc, oStruLjwjJ_2.cRqsj)
                     ' A cut is a copy followed by deleting the source, so the source goes only
                     ' after the target and its records exist.
-                    If nDetail = DatumOperDetail.Cut_FileFolder_26 Then FjOperate1(oWj8RowV_1, cLjwjJPath_1, "", DatumOperDetail.Delete_FileFolder_22, hasWj1c)
+                    If nDetail = DatumOperDetail.Cut_FileFolder_26 AndAlso OperLjwjJ.Length = 0 Then FjOperate1(oWj8RowV_1, cLjwjJPath_1, "", DatumOperDetail.Delete_FileFolder_22, hasWj1c)
                 End If
 
             Case Else
