@@ -21,7 +21,7 @@ Partial Public Class claDatumBusi
             Dim cLjwjJ As String = GetLjwjJ(oWj8RowV, cBmc, cRqsj)
             Dim cTargetFile As String = cLjwjJ & "\" & cFileName
             cErr = FileSysOperation(cSourceFile, cTargetFile, DatumOperDetail.OpenSourceFile_use, True)
-            FjOperate(oWj8RowV, cTargetFile, DatumOperDetail.OpenSourceFile_use)
+            If cErr = "" Then FjOperate(oWj8RowV, cTargetFile, DatumOperDetail.OpenSourceFile_use)
 
         Else            '远程信息库
             Dim cLjwjJ As String = GetLjwjJ(oWj8RowV, cBmc, cRqsj)
@@ -200,7 +200,7 @@ Partial Public Class claDatumBusi
                 End If
             End If
 
-            If nDetail = DatumOperDetail.GetWJ4 Then               '只有粘贴笔记文件时，才更新BakFile对象中的数据库文件
+            If nDetail = DatumOperDetail.GetWJ4 AndAlso cErr.Length = 0 Then               '只有粘贴笔记文件时，才更新BakFile对象中的数据库文件
                 FjOperate(oWj8RowV, cSourceF, DatumOperDetail.DeleFj)
             End If
         End If
@@ -510,7 +510,7 @@ Partial Public Class claDatumBusi
                 Dim cErr_part As String = z_DownloadLjwjJ_arr(oWj8RowV, aRelaFjPath, aRqsj, cTargPath)
                 ' A failed batch stops the loop. Batches already sent are not undone.
                 If cErr_part <> "" Then Return cErr_part
-                nSize = 0
+                nSize = modEvrerelFunc.FilenamesToWjcc(cFileNames)
                 aRqsj = Nothing
                 aRelaFjPath = Nothing
                 nCount = 0
