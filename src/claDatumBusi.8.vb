@@ -320,6 +320,7 @@ Partial Public Class claDatumBusi
             End If
             cErr = cDescript & vbCrLf & oDialog.zc_ErrMess
         End If
+        oDialog.Dispose()
 
         Return cErr
     End Function
@@ -354,6 +355,10 @@ Partial Public Class claDatumBusi
             FileSysOperation(cLocalFile, "", DatumOperDetail.删除, True)
         Catch ex As Exception
             cErr = "压缩文件过程有误！" & vbCrLf & cLocalFile & vbCrLf & ex.Message
+        Finally
+            If IO.File.Exists(cLocalFile) Then
+                FileSysOperation(cLocalFile, "", DatumOperDetail.删除, True)
+            End If
         End Try
 
         Return cErr
@@ -368,6 +373,7 @@ Partial Public Class claDatumBusi
     Private Shared Function UpLoadFSplid(ByVal cLocalFile As String, ByVal nBaseLen As Integer, ByVal cTargetPath As String) As String()
 
         Dim aFiles() As String = Nothing
+        Dim oFileStr As FileStream = Nothing
 
         Try
             If Not Directory.Exists(cTargetPath) Then Directory.CreateDirectory(cTargetPath)
@@ -377,7 +383,7 @@ Partial Public Class claDatumBusi
             Dim cLast10 As String = cRandom.Substring(cRandom.Length - 10)
 
             Dim nn As Integer = -1
-            Dim oFileStr As FileStream = New FileStream(cLocalFile, FileMode.Open, FileAccess.Read)
+            oFileStr = New FileStream(cLocalFile, FileMode.Open, FileAccess.Read)
             Dim oBr As BinaryReader = New BinaryReader(oFileStr)
             ' CInt overflows for files over Int32.MaxValue bytes. That exception is also
             ' swallowed.
@@ -405,6 +411,8 @@ Partial Public Class claDatumBusi
 
         Catch ex As Exception
 
+        Finally
+            If oFileStr IsNot Nothing Then oFileStr.Close()
         End Try
 
         Return aFiles
