@@ -495,8 +495,8 @@ Partial Public Class claDatumBusi
         Dim cSearUnique_c As String = ""
         For ni As Integer = 20 To nRtn - 1
             cSearUnique += ",'" + oTable.Rows(ni).Item("uniquekey").Trim + "'"
-            If oTable.Rows(ni).Item("unique_c").Trim <> "" Then
-                cSearUnique_c += ",'" + oTable.Rows(ni).Item("unique_c").Trim + "'"
+            If oTable.Rows(ni).Item("unique_c").ToString.Trim <> "" Then
+                cSearUnique_c += ",'" + oTable.Rows(ni).Item("unique_c").ToString.Trim + "'"
             End If
         Next
         If cSearUnique <> "" Then
