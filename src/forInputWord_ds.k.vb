@@ -218,6 +218,7 @@ Partial Public Class forWordInput
             pic1.BackColor = xd1.picCurColor.BackColor
             ToolTip1.SetToolTip(pic1, xd1.ToolTip1.GetToolTip(xd1.picCurColor))
         End If
+        xd1.Dispose()
 
         panDaColor.Focus()
     End Sub
@@ -257,6 +258,7 @@ Partial Public Class forWordInput
 
         xd1 = New forWordInpu_1
         hx1 = xd1.ShowDialog()
+        xd1.Dispose()
         ' Advanced settings are reloaded only when the dialog is confirmed.
         If hx1 = Windows.Forms.DialogResult.OK Then
             z_GetSuperPara()
