@@ -101,13 +101,13 @@ Public Class forOutTj
             rView.Row.AcceptChanges()
 
             z_ReSetTxmc(cTxmc_old, cTxmc_new)
+            If Not zl_Changed Then zl_Changed = True
         End If
-
-        If Not zl_Changed Then zl_Changed = True
 
     End Sub
 
     Private Sub comPx_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles comPx.SelectedIndexChanged
+        If zo_TbView_grid.Count = 0 Then Exit Sub
         Dim nNewXh As Integer = comPx.SelectedIndex + 1, rView As DataRowView = CType(BindingContext.Item(zo_TbView_grid).Current, DataRowView)
         If rView(conZdmc_Xh) <> nNewXh Then
             z_ReSetXh(rView(conZdmc_Xh), nNewXh)
