@@ -537,6 +537,7 @@ Public Class forSxBatch
 
         Catch ex As Exception
             '  "替换表达式"问题，原因是操作者设置不当
+            Return System.DBNull.Value
         End Try
 
         Return Val1
@@ -672,6 +673,7 @@ Public Class forSxBatch
                     End If
                     If SubstrVal Is Nothing Then
                         MessageBox.Show("‘替换表达式’有误！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        zo_forFileMana.wj1View.Table.RejectChanges()
                         Return 0
                     End If
                     Try
@@ -679,7 +681,7 @@ Public Class forSxBatch
                         Wj1Row("wj1mtime") = thbds_mtime
                     Catch ex As Exception
                         MessageBox.Show("‘替换表达式’有误！，结果值已经超出了字段值的范围。" & vbCrLf & "批处理操作被中断。", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                        zo_forFileMana.wj1View.Table.AcceptChanges()
+                        zo_forFileMana.wj1View.Table.RejectChanges()
                         Return nRowVer
                     End Try
                 End If
@@ -703,7 +705,7 @@ Public Class forSxBatch
                     cTable = "wj1_" & oWj8RowV("xxkbh").ToString
                     ReDim Preserve cRqsjSele_xksx(nSxNum)
                     cRqsjSele_xksx(nSxNum) = "Update " & cTable _
-                        & " Set " & cSetText _
+                        & " Set " & cSetText & If(IsSelXh, z_TransToVfp_2(n_Column, cWjdjVal), "") _
                         & " Where rqsj='" & cRqsjSele & "'"
                 End If
 
@@ -720,6 +722,7 @@ Public Class forSxBatch
                         Me.zo_forFileMana.wj1View.Table.RejectChanges()   ' 取消对wj1Row修改
                         Return 0
                     End If
+                    Me.zo_forFileMana.wj1View.Table.AcceptChanges()   ' 已保存，提交
 
                     cActaNames = Nothing
                     cRqsjSele_xksx = Nothing
@@ -768,6 +771,7 @@ Public Class forSxBatch
             nRowVer = 1
             If arrCommand2 Is Nothing = False AndAlso arrCommand2.Length > 0 Then
                 cErr = claDatumBusi.ChangeJlTable(arrCommand2)
+                If cErr <> "" Then nRowVer = -1
             End If
         Else
             nRowVer = -1
@@ -1121,6 +1125,8 @@ Public Class forSxBatch
                 cMessage = cMessage & "参见记录的‘修改日期’。" & vbCrLf
             End If
             MessageBox.Show(cMessage, "提示", MessageBoxButtons.OK)
+        Else
+            MessageBox.Show("批处理操作有误：" & vbCrLf & cErr, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
         Return nRtn
     End Function
