@@ -203,7 +203,7 @@ Public Class forWj1bEdit_a
 
         ' Only the DataView constructor sets zo_Wj1bView, so the row is written back only in that
         ' mode.
-        If zo_Wj1bView IsNot Nothing Then
+        If zo_Wj1bView IsNot Nothing AndAlso zo_Wj1bRowV IsNot Nothing Then
             Dim cNowItems As String
             cNowItems = z_GetComb1Items()
             If zo_Wj1bRowV("sx_bz") <> cNowItems Then
