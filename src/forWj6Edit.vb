@@ -160,15 +160,15 @@ Public Class forWj6Edit
 
             ' Both sides are trimmed before comparing, so changes in spacing alone are not
             ' counted.
-            If Me.zo_Wj6RowV("zm").Trim <> cZm Then
+            If Me.zo_Wj6RowV("zm").ToString.Trim <> cZm Then
                 Me.zc_Wj6Change += " zm='" & cZm.Replace("'", "''") & "',"
             End If
 
-            If Me.zo_Wj6RowV("xmmc").Trim <> cXmmc Then
+            If Me.zo_Wj6RowV("xmmc").ToString.Trim <> cXmmc Then
                 Me.zc_Wj6Change += " xmmc='" & cXmmc.Replace("'", "''") & "',"
             End If
 
-            If Me.zo_Wj6RowV("wjfl").Trim <> cWjfl Then
+            If Me.zo_Wj6RowV("wjfl").ToString.Trim <> cWjfl Then
                 Me.zc_Wj6Change += " wjfl='" & cWjfl.Replace("'", "''") & "',"
             End If
         End If
@@ -206,6 +206,7 @@ Public Class forWj6Edit
                 Me.texYhName.Text = cUserName
             End If
         End If
+        o1.Dispose()
     End Sub
 
     Private Sub z_XxkFl_mc()
