@@ -82,5 +82,6 @@ Public Class forWjnrQx
                 MessageBox.Show("变更‘文件标识’操作有误！", "提示")
             End If
         End If
+        oForm.Dispose()
     End Sub
 End Class
