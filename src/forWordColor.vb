@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports System.Drawing
 Public Class forWordColor
     ''' <summary>
-    ''' Shows oColor in the preview box. cTipText is the preview's tip only until Load runs.
+    ''' Shows oColor in the preview box. cTipText is the preview's tip; Load keeps it unless it is empty.
     ''' </summary>
     Public Sub New(ByVal oColor As Color, ByVal cTipText As String)
 
@@ -56,9 +56,9 @@ Public Class forWordColor
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub z_Int()
-        ' Load runs after the constructor, so this replaces the tip text given to New with "无".
+        ' Load runs after the constructor, so this gives the preview "无" only when New gave no tip text.
         ' The preview keeps the colour passed in.
-        Me.ToolTip1.SetToolTip(Me.picCurColor, "无")
+        If Me.ToolTip1.GetToolTip(Me.picCurColor) = "" Then Me.ToolTip1.SetToolTip(Me.picCurColor, "无")
         '颜色对象
         Me.Button0.BackColor = Color.Transparent
         ' Button0 is the "none" entry. Picking it gives the preview Color.Transparent, not a real
