@@ -487,6 +487,7 @@ Partial Public Class forWordTest
                 oWj8RowV = claDatumBusi.GetWj8RowV(dllEvrerel_cj2.modGloba2.shaWJ8_v, nXxkbh)
                 za_Txmc = claDatumBus_tk.z_TxmcArr(oWj8RowV)
                 If za_Txmc Is Nothing Then
+                    oForSearFile.Dispose()
                     Return "当前选择的信息库不是‘题库’，故操作无效！"
                 End If
             End If
@@ -494,6 +495,7 @@ Partial Public Class forWordTest
             Me.zo_SCondiView = oForSearFile.zo_SCondiView
             Me.zo_SCondiVie_c = oForSearFile.zo_SCondiVie_c
         Else
+            oForSearFile.Dispose()
             Return cSearMess
         End If
         oForSearFile.Dispose()
@@ -524,7 +526,7 @@ Partial Public Class forWordTest
 
         ' The selection view is created once, from the first result's schema. Later searches must
         ' produce the same columns.
-        If zo_Wj1View2 Is Nothing Then
+        If zo_Wj1View2 Is Nothing AndAlso zo_Wj1View1 IsNot Nothing Then
             z_CreaWj1View(zo_Wj1View1, zo_Wj1View2, CjGridView2)
         End If
 
