@@ -159,7 +159,8 @@ Partial Public Class forWordTest
             loWj1RowV = loGridView1.CurrentRow.DataBoundItem
             ' Opens only when the row has a non-empty file list, using its own bank row when xxkbh
             ' is set.
-            If loWj1RowV("filenames").Length > 0 Then
+            If loWj1RowV("filenames") IsNot System.DBNull.Value AndAlso _
+                loWj1RowV("filenames").Length > 0 Then
                 Dim loWj8RowV As DataRowView
                 loWj8RowV = z_GetXxk_xxkbh(loWj1RowV.Row)
 
@@ -167,6 +168,7 @@ Partial Public Class forWordTest
             End If
         Catch ex As Exception
             OpenLjwj = 0
+            MessageBox.Show(ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Function
 
