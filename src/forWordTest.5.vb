@@ -240,9 +240,9 @@ Partial Public Class forWordTest
         End If
 
         nZdbh = AddProperty(aFiles)
-        ' Only a negative result skips the attachments. When the insert affects no rows,
-        ' AddProperty returns 0 and AddFj still runs.
-        If nZdbh < 0 Then
+        ' A negative or zero result skips the attachments. When the insert affects no rows,
+        ' AddProperty returns 0 and AddFj does not run.
+        If nZdbh <= 0 Then
             Return nZdbh
         Else
             Call AddFj(aFiles)
@@ -267,13 +267,14 @@ Partial Public Class forWordTest
         End If
 
         '取生成wj1文件时间，存入服务器时不更改wj1修改时间
-        cTime = CDate(claDatumBusi.GetServPara(zo_Wj8RowV2("xxklj").ToString.Trim, ServerPara.Wj1TimeServerNow))
+        Dim oServTime As Object = claDatumBusi.GetServPara(zo_Wj8RowV2("xxklj").ToString.Trim, ServerPara.Wj1TimeServerNow)
 
-        If cTime Is Nothing Then
+        If Not IsDate(oServTime) Then
             MessageBox.Show("网络不通！", "提示", _
                              MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return -1
         End If
+        cTime = CDate(oServTime)
         zo_Wj1Row2("wj1mtime") = cTime
 
         ' This must run before the row is copied in Wj1NewRow, so the new record carries the
