@@ -114,8 +114,8 @@ Partial Public Class forWordTest
         For Each oWj1BRowV As DataRowView In oWj1bView_order
             If Not oWj8RowV_list Is Nothing Then
                 ' A change of library number sends the pending statements to the previous
-                ' library before any row of the new one is handled. The pending state is reset
-                ' only when something was pending.
+                ' library before any row of the new one is handled. The pending statements are
+                ' reset only when something was pending; the table and skip state always are.
                 If oWj8RowV_list("xxkbh") <> oWj1BRowV("xxkbh") Then    '表示来自不同的信息库
                     If Not cRqsj_jh = "" Then
                         nSa_index_cs += 1
@@ -123,12 +123,13 @@ Partial Public Class forWordTest
                         ReDim Preserve aSql_czcs(nSa_index_cs)
                         aSql_czcs(nSa_index_cs) = z_Wj1czcs_Sql(cBmc_cs, cRqsj_jh, cZdmc)
                         lEffeRowNum = claDatumBusi.ChangeTable(oWj8RowV_list, aSql_czcs, Enums.DatumOperDetail.Update)
+                        aSql_czcs = Nothing
                         nSa_index_cs = -1
                         cBmc_cs = Nothing
                         cRqsj_jh = ""
-                        cBmc_h = ""
-                        bAddCs = False
                     End If
+                    cBmc_h = ""
+                    bAddCs = False
                 End If
             End If
             If oWj8RowV_list Is Nothing OrElse oWj8RowV_list("xxkbh") <> oWj1BRowV("xxkbh") Then   '考题的信息库号码不同
@@ -184,8 +185,8 @@ Partial Public Class forWordTest
 
             ReDim Preserve aSql_czcs(nSa_index_cs)
             aSql_czcs(nSa_index_cs) = z_Wj1czcs_Sql(cBmc_cs, cRqsj_jh, cZdmc)
+            lEffeRowNum = claDatumBusi.ChangeTable(oWj8RowV_list, aSql_czcs, Enums.DatumOperDetail.Update)
         End If
-        lEffeRowNum = claDatumBusi.ChangeTable(oWj8RowV_list, aSql_czcs, Enums.DatumOperDetail.Update)
         Return lEffeRowNum
 
     End Function
