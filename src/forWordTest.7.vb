@@ -295,14 +295,14 @@ Partial Public Class forWordTest
 		End If
         If Not File.Exists(cYbFile) Then
             MessageBox.Show(cYbFile + vbCrLf + "样板文件不存在！" + vbCrLf, "提示", MessageBoxButtons.OK)
-            Return ""
+            Return cYbFile + vbCrLf + "样板文件不存在！"
         End If
         '====================================
         cMess2 = FileSysOperation(cYbFile, cTargFile, DatumOperDetail.FileSys_Copy, True)
         If cMess2 <> "" Then
             MessageBox.Show("源文件：" + cYbFile + vbCrLf + "  目标：" + cTargFile + vbCrLf + _
             				cMess2 + vbCrLf, "复制文件有误！", MessageBoxButtons.OK)
-            Return ""
+            Return cMess2
         End If
 		'==================================================
 		Dim cMessHead As String
