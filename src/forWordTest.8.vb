@@ -158,7 +158,7 @@ Partial Public Class forWordTest
             Dim wj1Row1() As DataRow
             Dim cFltr1 As String = ""
             For i1 = 0 To arrCtx1.Length - 1
-                cFltr1 = "WJ1_Ctx='" & arrCtx1(i1) & "'"
+                cFltr1 = "WJ1_Ctx='" & arrCtx1(i1).Replace("'", "''") & "'"
                 wj1Row1 = oWj1View.Table.Select(cFltr1)
 
                 If Not (wj1Row1 Is Nothing) AndAlso wj1Row1.Length > 0 Then
@@ -210,7 +210,7 @@ Partial Public Class forWordTest
         ' Copies headings and counts into aBt_sl, column 0 heading and column 1 count.
         If Not (aBt Is Nothing) AndAlso aBt.Length > 0 Then
             Dim bt_i As Integer = aBt.Length
-            ReDim aBt_sl(bt_i, 1)
+            ReDim aBt_sl(bt_i - 1, 1)
             Dim i2 As Integer
             For i2 = 0 To bt_i - 1
                 aBt_sl(i2, 0) = aBt(i2)
