@@ -202,6 +202,7 @@ Partial Public Class forXlsRepo_bj
 
         Dim cBmc As String
 
+        za_Bjkey = Nothing : za_Bjmc = Nothing
         cBmc = modXxkCMStripAcce.FindBmc(1, "001,998,403,", nXxkbh)
         If cBmc <> "" Then
             Dim oWj2View As DataView, oWj2RowV As DataRowView, lnArrLen As Integer
@@ -219,8 +220,7 @@ Partial Public Class forXlsRepo_bj
 
                     lnArrLen += 1
                     ' The key and name arrays grow together, so a class's key and name share the
-                    ' same index. Starting at -1 means the first kept row overwrites slot 0,
-                    ' dropping the earlier list.
+                    ' same index. Starting at -1 means the first kept row goes into slot 0.
                     ReDim Preserve za_Bjkey(lnArrLen)
                     ReDim Preserve za_Bjmc(lnArrLen)
                     za_Bjkey(lnArrLen) = oWj2RowV("wjfl").Trim
