@@ -112,6 +112,7 @@ Partial Public Class forXlsRepo_xs
                 Me.zo_FlCMStrip = Me.z_GetFlCMStrip(oXmFlCMStrip, cBmc)
             End If
         End If
+        oForFlMult.Dispose()
 
     End Sub
     Private Sub z_XxkComboDeleg(ByVal nXxkbh As Integer)
