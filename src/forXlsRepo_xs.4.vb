@@ -430,15 +430,16 @@ Partial Public Class forXlsRepo_xs
     End Function
 
     ''' <summary>
-    ''' Average row. Each ranked column is the sum over the view divided by the row count, rounded
-    ''' to one decimal. For example, 80, 85 and 86 give 251 / 3, shown as 83.7.
+    ''' Average row. Each ranked column is the sum of the rows that have a value divided by their
+    ''' count, rounded to one decimal; with no value the cell stays empty. For example, 80, 85 and
+    ''' 86 give 251 / 3, shown as 83.7.
     ''' </summary>
     Private Function z_GetNewRowAver(ByVal oTable_sou As System.Data.DataTable, _
         ByVal oTbView As System.Data.DataView, ByVal cAverName As String) As System.Data.DataRow
         If oTbView Is Nothing Then Return Nothing
 
         Dim nColumnCount As Integer = oTbView.Table.Columns.Count
-        Dim nRowCount As Integer
+        Dim aRowCount(nColumnCount - 1) As Integer
         Dim oRow_new As System.Data.DataRow
         oRow_new = oTable_sou.NewRow
         Dim cColName As String
@@ -457,18 +458,17 @@ Partial Public Class forXlsRepo_xs
                 cColName = oTbView.Table.Columns(j).ColumnName
                 If cColName.StartsWith("WJ1_I", StringComparison.CurrentCultureIgnoreCase) _
                      AndAlso (GetEnuValue(cColName) = enuAutoValueSx.顺序手工设置值) Then
-                    oRow_new(cColName) += oRowView_yb(cColName)
+                    If oRowView_yb(cColName) IsNot System.DBNull.Value Then oRow_new(cColName) += oRowView_yb(cColName) : aRowCount(j) += 1
                 End If
             Next
         Next
 
-        nRowCount = oTbView.Count
         For j = 0 To nColumnCount - 1
             cColName = oTbView.Table.Columns(j).ColumnName
             If cColName.StartsWith("WJ1_I", StringComparison.CurrentCultureIgnoreCase) _
                  AndAlso (GetEnuValue(cColName) = enuAutoValueSx.顺序手工设置值) Then
                 ' Math.Round rounds a midpoint to the even digit, so an exact 83.25 shows as 83.2.
-                oRow_new(cColName) = Math.Round((oRow_new(cColName) / nRowCount), 1)
+                If aRowCount(j) > 0 Then oRow_new(cColName) = Math.Round((oRow_new(cColName) / aRowCount(j)), 1) Else oRow_new(cColName) = System.DBNull.Value
             End If
         Next
 
@@ -509,7 +509,7 @@ Partial Public Class forXlsRepo_xs
                 cColName = oTbView.Table.Columns(j).ColumnName
                 If cColName.StartsWith("WJ1_I", StringComparison.CurrentCultureIgnoreCase) _
                      AndAlso (GetEnuValue(cColName) = enuAutoValueSx.顺序手工设置值) Then
-                    If oRow_new(cColName) < oRowView_yb(cColName) Then
+                    If oRowView_yb(cColName) IsNot System.DBNull.Value AndAlso oRow_new(cColName) < oRowView_yb(cColName) Then
                         oRow_new(cColName) = oRowView_yb(cColName)
                     End If
                 End If
