@@ -703,6 +703,10 @@ Partial Public Class forXlsRepo_xs
             If lYbNameChange > 0 Then
                 ' The combo text follows the new name only when the database update succeeded.
                 oCombYbmc.Items(nIndex) = sYbmcNew
+            Else
+                oWj1dRowV("ybmc") = sYbmcOld
+                oWj1dRowV.Row.AcceptChanges()
+                Call modFilesOu2.z_YbmcChange(sYbmcOld, sYbmcNew, sYbTmpPath1)
             End If
         End If
 
