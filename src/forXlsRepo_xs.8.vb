@@ -230,6 +230,9 @@ Partial Public Class forXlsRepo_xs
 					Exit For
 				End If
 			Next
+			If bYbm AndAlso Not za_TjSele3(0) AndAlso Not za_TjSele3(1) Then
+				Call z_Minus3(oNewRow, za_Ksbh3.Length, 0)
+			End If
 			' Set after the ranking copy, so the stored class name is the one looked up from this
 			' row's wjfl.
 			If bCFlmc Then
@@ -284,7 +287,7 @@ Partial Public Class forXlsRepo_xs
 		' Query rows come ordered by WJ1_C81, so a change of that value starts a new student row;
 		' rows for one WJ1_C81 that are not adjacent would give a second row.
 		For Each oRow In oTable.Rows
-			If cOldc91 <> oRow.Item("WJ1_C81") Then
+			If cOldc91 <> oRow.Item("WJ1_C81").Trim() Then
 				If Not oNewRow Is Nothing Then
 					' A row is added only when the next student begins; the last one is added
 					' after the loop.
