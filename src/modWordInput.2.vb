@@ -426,6 +426,7 @@ Partial Public Class modWordInput
             End If
 
         Catch ex As Exception
+            zl_WordOk = False
             If oDocument_sou IsNot Nothing Then
                 z_CloseDoc(oDocument_sou, False, Nothing)
             End If
