@@ -351,12 +351,12 @@ Partial Public Class modWordInput
         End Try
         Try
             ' Copy replaces whatever the user had on the clipboard, and Clipboard.GetText needs an
-            ' STA thread; on any failure Nothing is returned and callers skip the paragraph.
+            ' STA thread; on any failure the plain Range text is returned instead.
             oRange.Copy()   '这种方法获取段落文字，对“表格形段落”更适应一些（换行比较规则；但对域的处理不完善！）。
             Return Clipboard.GetText
         Catch ex As Exception
 
-            Return Nothing
+            Return oRange.Text
         End Try
 
     End Function
