@@ -917,6 +917,7 @@ Public Class forSxBatch
             oButton1.BackColor = oColor_Dialog.picCurColor.BackColor
             ToolTip_Model1.SetToolTip(oButton1, oColor_Dialog.ToolTip1.GetToolTip(oColor_Dialog.picCurColor))
         End If
+        oColor_Dialog.Dispose()
 
         Me.panDaColor.Focus()
     End Sub
