@@ -243,6 +243,7 @@ Partial Public Class forWordTest
                 zo_Wj1Row2("wjfl") = CjXxk_FlCombo1.Wjfl
             End If
         End If
+        oFormMult.Dispose()
     End Sub
 
     Private Sub butNewSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butNewSave.Click
@@ -321,9 +322,9 @@ Partial Public Class forWordTest
         '____________________________________________
 
         butConfirm.Enabled = True
-        ' A negative nBtn means nothing was saved, so no rows are added and no usage counters
-        ' change.
-        If nBtn < 0 Then
+        ' A zero or negative nBtn means nothing was saved, so no rows are added and no usage
+        ' counters change.
+        If nBtn <= 0 Then
             Exit Sub
         End If
         ' Only the modes that produce a test paper add rows and count usage. Rows are added
