@@ -639,6 +639,10 @@ Partial Public Class forXlsRepo_bj
         If nGetu > 0 Then
             ' The combo text changes only when the database write reports success.
             oCombYbmc.Items(nIndex) = cYbmc1
+        Else
+            oWj1dRowV("ybmc") = cYbmc0
+            oWj1dRowV.Row.AcceptChanges()
+            Call modFilesOu2.z_YbmcChange(cYbmc0, cYbmc1, cYbTmpDir)
         End If
         Return nGetu
     End Function
