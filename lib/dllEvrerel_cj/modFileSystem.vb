@@ -6,7 +6,7 @@ Public Module modFileSystem
 
     ''' <summary>
     ''' 文件操作; 成功返回 "", 否则返回出错信息 (lShowErr 时并显示).
-    ''' 21 删除文件, 22 删除文件夹, 23 复制文件, 24 复制文件夹 (内容复制到 cTarget), 25 移动文件, 26 移动文件夹,
+    ''' 21 删除文件, 22 删除文件夹, 23 复制文件 (cSource 为文件夹时复制文件夹), 24 复制文件夹 (内容复制到 cTarget), 25 移动文件, 26 移动文件夹,
     ''' 27 文件改名, 28 文件夹改名 (cTarget 只是新名称), 29/30 删除文件/文件夹到回收站, 31 清空文件夹.
     ''' </summary>
     Public Function FileSysOperation(ByVal cSource As String, ByVal cTarget As String, _
@@ -19,6 +19,7 @@ Public Module modFileSystem
                 Case DatumOperDetail.Delete_FileFolder_22
                     If Directory.Exists(cSource) Then z_DeleteDir(cSource)
                 Case DatumOperDetail.Copy_File_23
+                    If Directory.Exists(cSource) Then z_CopyDir(cSource, cTarget) : Exit Select
                     z_MakeParent(cTarget)
                     File.Copy(cSource, cTarget, True)
                 Case DatumOperDetail.Copy_FileFolder_24
