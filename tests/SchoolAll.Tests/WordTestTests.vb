@@ -204,6 +204,25 @@ Public Class WordTestTests
         Assert.Contains("2．（4 分） 答：题丙", aAnswer)
         Assert.DoesNotContain("\b\cf", aText(2))       '题号、标题（加粗）不是答案的红色
     End Sub
+    '题型中有单引号的试题也生成试卷
+    <Fact>
+    Public Sub NewPaper_QuoteInQuestionType()
+        Dim lisMess As New List(Of String)
+        Dim nCount As Integer = F.Ui(
+            Function()
+                z_AddQuestions({"Tom's 单选题", "题甲", 3})
+                Dim oForm As forWordTest = z_OpenAndSearch()
+                z_Ctrl(Of Button)(oForm, "butOutAll").PerformClick()
+                z_Ctrl(Of TabControl)(oForm, "CjTabCtrl1").SelectedIndex = 1
+                z_Ctrl(Of cjCombTex_zf)(oForm, "WJ1_C01").CjTextBox1.Text = cBt
+                Dim oTimer As Timer = z_OnMessages(lisMess, DialogResult.Yes)
+                z_Ctrl(Of Button)(oForm, "butNewSave").PerformClick()
+                oTimer.Dispose()
+                Return claDatumBusi.GetXxkTable("wj1_002", F.Wj8RowV(1), "Select * From wj1_002 Where WJ1_C01='" & cBt & "'").Rows.Count
+            End Function)
+        Assert.Contains("已经完成‘新建’操作", String.Join(";", lisMess))
+        Assert.Equal(1, nCount)
+    End Sub
     '‘输出统计’：输出栏中试题的数量、分数合计（forOutTj 的说明放在 texOutTj 中）
     <Fact>
     Public Sub OutTj_CountsAndSumsScoresOfOutputList()

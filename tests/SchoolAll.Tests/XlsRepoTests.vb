@@ -233,6 +233,14 @@ Public Class XlsRepoTests
         Assert.Equal({"一班", "-1"}, {aRows(5)(0), aRows(5)(3)})         '87.5 → 82.5：第 1 → 第 2
     End Sub
 
+    '考试排名变化表只选‘排名变化’（不排名）：变化 = 末次成绩 − 首次成绩
+    <Fact>
+    Public Sub RankChange_WithoutRankingIsScoreChange()
+        Dim aRows As List(Of String()) = z_Report(F.Ui(Function() New forXlsRepo_xs), 2, 0,
+                                                  Sub(oForm) z_TickItems(oForm, "butTjSele3", 2), {"XR1", "XR2"})
+        Assert.Equal({"-20", "10", "10", "0"}, z_Col(aRows, "排名变化", ""))      '90→70、85→95、70→80、90→90
+    End Sub
+
     '总分的分数段为各科分数段之和；有一科未设置分数段时没有
     <Fact>
     Public Sub ScoreBands_TotalBandsAreSumsOfSubjectBands()
