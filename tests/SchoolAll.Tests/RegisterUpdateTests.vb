@@ -3,7 +3,7 @@ Imports Xunit
 Imports dllEvrerel_cj
 Imports SchoolAll
 
-'软件注册 (J24, 替代品网站总是拒绝) 与检查更新 (J25): 当前文件夹的 LiheUpdatePath.ini 指向替代品网站
+'软件注册 (替代品网站总是拒绝) 与检查更新: 当前文件夹的 LiheUpdatePath.ini 指向替代品网站
 <Collection("App")>
 Public Class RegisterUpdateTests
     Implements IClassFixture(Of DatumServerFixture), IDisposable

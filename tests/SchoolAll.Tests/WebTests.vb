@@ -41,7 +41,7 @@ Public Class DatumServerFixture
     End Sub
 End Class
 
-'在线登录 (J26) 与网络信息库 (J29): 经替代品网站
+'在线登录与网络信息库: 经替代品网站
 <Collection("App")>
 Public Class WebTests
     Implements IClassFixture(Of DatumServerFixture), IDisposable
