@@ -1,4 +1,4 @@
-'forWordInput 缺少的成员（其他部分调用，各部分均未定义）
+'forWordInput: 标识下拉项、补充布局、文字与分值的处理、字段长度检查、清空
 Partial Public Class forWordInput
 
     ''' <summary>题型、每题、答案题号 标识的下拉项；最后一项为“自定义”</summary>

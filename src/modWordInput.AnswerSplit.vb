@@ -1,4 +1,4 @@
-'modWordInput 缺少的成员（其他部分调用，各部分均未定义）
+'modWordInput: 按标识字符或颜色分离答案、删去首尾空段落、标记图片
 Partial Public Class modWordInput
 
     ''' <summary>按答案标识字符 aKeys，从试题文档中分离出答案到答案文档；返回 >0 表示找到答案</summary>
