@@ -128,14 +128,14 @@ Partial Public Class claDatumBusi
 
         ' Any other nDetail does nothing and returns "FjOperate1__No", so a caller testing for ""
         ' sees failure.
-        If (nDetail >= 21 AndAlso nDetail <= 22) OrElse
-           (nDetail >= 27 AndAlso nDetail <= 28) Then   '复制Ljwj文件夹下的wj8<到wj8d>或删除、重命名一个文件(目的是服务器操作)
+        If (nDetail >= DatumOperDetail.Delete_File_21 AndAlso nDetail <= DatumOperDetail.Delete_FileFolder_22) OrElse
+           (nDetail >= DatumOperDetail.RenameFile AndAlso nDetail <= DatumOperDetail.ChangeItemKey) Then   '复制Ljwj文件夹下的wj8<到wj8d>或删除、重命名一个文件(目的是服务器操作)
 
             cXxkMM = z_GetXxkMM(oWj8RowV)                        '获取信息库对象的登录密码
             oDatumBusin = New DatumBusin.DatumBusin(SplitXxkLj(oWj8RowV).cUrlDatumFile)    '信息库登录网站DatumBusin对象
             cConnString = XxkConnPara_jh(oWj8RowV)
 
-            If nDetail >= 21 AndAlso nDetail <= 22 Then
+            If nDetail >= DatumOperDetail.Delete_File_21 AndAlso nDetail <= DatumOperDetail.Delete_FileFolder_22 Then
                 cOperPara = cSourceF
             Else                '含内容中重命名
                 ' For the rename-type values, both paths travel as one string joined by "~,~". The

@@ -723,7 +723,7 @@ Partial Public Class claDatumBusi
         oStruXxkLj = SplitXxkLj(oWj8RowV)
         '复制文件到工程文件夹中
         If oStruXxkLj.cUrlDatumFile.Length = 0 Then
-            nDetail = 23
+            nDetail = DatumOperDetail.Copy_File_23
 
             For i As Integer = 0 To arrFiles.Length - 1
                 cFolder = GetLjwjJ(oWj8RowV, cBmc, arrRqsj(i))

@@ -67,7 +67,7 @@ Partial Public Class claDatumBusi
             cConnPara_jh = XxkConnPara_jh(oWj8RowV)
             oDatBusin = New dllEvrerel_cj.DatumBusin.DatumBusin(oXxklj.cUrlDatumFile)
 
-            cReturn = oDatBusin.DatumOpera2(cMm, cConnPara_jh, arrFolder, 42)
+            cReturn = oDatBusin.DatumOpera2(cMm, cConnPara_jh, arrFolder, Enums.DatumOperDetail.Maintain_AllFjFileTime_42)
             arrFiles = namArrays.StrToArr(cReturn, False)
 
             ' If no files come back, nothing is copied and "" is returned.
@@ -230,7 +230,7 @@ Partial Public Class claDatumBusi
         cMess = vbCrLf & "清理目标信息库的数据库结构 ..."
         forThreadMdi.z_AddNote(cMess, True)
 
-        cRestoreLog = oDatBusin.DatumDealOper(cMm, cConnPara_jh, "", 52)
+        cRestoreLog = oDatBusin.DatumDealOper(cMm, cConnPara_jh, "", Enums.DatumOperDetail.ClearXxkStru)
 
         ' Nothing means no connection or too few rights. A non-empty string is an error text. Only
         ' "" lets the restore go on.
@@ -423,7 +423,7 @@ line_1:
                 tTable_wj1b = dllEvrerel_cj.DatumDea_s.GetTable(tConn_bf, cMyCommand, cTable)
 
                 cMyCommand = dllEvrerel_cj.DataBase.Wj1CreateStr(tTable_wj1b, bmc)
-                iReturn = oDatBusin.DatumDealOper(cMm, cConnPara_jh, cMyCommand, 101)
+                iReturn = oDatBusin.DatumDealOper(cMm, cConnPara_jh, cMyCommand, Enums.DatumOperDetail.SaaCreateTable)
 
                 ' Only -1001 is treated as a failure. Any other return value continues with the
                 ' next step.
@@ -437,7 +437,7 @@ line_1:
 
                 'Wj1c 
                 cMyCommand = dllEvrerel_cj.DataBase.Wj1c_CreateStr(bmc)
-                iReturn = oDatBusin.DatumDealOper(cMm, cConnPara_jh, cMyCommand, 101)
+                iReturn = oDatBusin.DatumDealOper(cMm, cConnPara_jh, cMyCommand, Enums.DatumOperDetail.SaaCreateTable)
 
                 If iReturn = -1001 Then
                     cMess = "新建wj1c数据表有误"
@@ -618,10 +618,10 @@ lineFF:
             If cFjName_new <> "" Then
                 '已知附件路径和文件名，得到完整的file和folder路径
                 cFile = cFolder & "\" & cRqsj & "\" & cFjName_new
-                tstr = FileSysOperation(cFile, "", 21, True)
+                tstr = FileSysOperation(cFile, "", Enums.DatumOperDetail.Delete_File_21, True)
             ElseIf cRqsj = "" Then
                 '删除附件夹
-                tstr = FileSysOperation(cFolder, "", 22, True)
+                tstr = FileSysOperation(cFolder, "", Enums.DatumOperDetail.Delete_FileFolder_22, True)
 
             Else
                 '多个附件
@@ -636,7 +636,7 @@ lineFF:
                     '附件保存的完整路径及名称文件名
                     cFilename1 = cFolder & "\" & arrName(ii)
 
-                    tstr = FileSysOperation(cFilename1, "", 22, True)
+                    tstr = FileSysOperation(cFilename1, "", Enums.DatumOperDetail.Delete_FileFolder_22, True)
 
                 Next
 
@@ -816,7 +816,7 @@ lineFF:
             cFile = cFolder & "\" & cRqsj & "\" & cFjName_old
 
             '重命名附件名
-            tstr = FileSysOperation(cFile, cFjName_new, 27, True)
+            tstr = FileSysOperation(cFile, cFjName_new, Enums.DatumOperDetail.RenameFile, True)
 
 
         Next

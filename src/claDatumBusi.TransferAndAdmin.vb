@@ -563,7 +563,7 @@ Partial Public Class claDatumBusi
         aSql(2) = "Delete From wj1d Where bmc='" & cBmc_sql & "'"
         aSql(3) = "Delete From wj2 Where bmc='" & cBmc_sql & "'"
         aSql(4) = "Delete From YhzFwqx Where bmc='" & cBmc_sql & "'"
-        cErr = ChangeTable(oWj8RowV, aSql, CType(2, DatumOperDetail))
+        cErr = ChangeTable(oWj8RowV, aSql, DatumOperDetail.修改记录)
         ' Tables are dropped only after all row deletes succeed. Drop errors are ignored.
         If cErr = "" Then
             Dim cSql As String

@@ -86,7 +86,7 @@ Public Class forWj1bEdit_b
             Return False
         End If
 
-        If dllEvrerel_cj.modSxAutoValue.GetEnuValue("", zStr1) <> 0 Then
+        If dllEvrerel_cj.modSxAutoValue.GetEnuValue("", zStr1) <> dllEvrerel_cj.modSxAutoValue.enuAutoValueSx.No Then
             Windows.Forms.MessageBox.Show("当前选择的‘字段标识’由本软件专用于自动赋值的字段，需重新选择！", "提示")
             Return False
         End If

@@ -57,7 +57,7 @@ Partial Public Class forWordInput
         Dim nXxkbh2 As Integer = -1, cBmc2 As String = "", cWjfl2 As String = ""
         Dim nColsIdx() As Integer
         CjXxkFlCombo1.z_Load2(nXxkbh2, cBmc2, cWjfl2, 2)
-        nColsIdx = New Integer() {20}
+        nColsIdx = New Integer() {XxkPurpose.GdkSx}
         CjXxkFlCombo1.z_DisEnableSet(nColsIdx)
 
         z_GetSuperPara() '初始化高级设置赋值

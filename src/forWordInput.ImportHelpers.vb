@@ -185,7 +185,7 @@ Lab1:
         Dim cFile1 As String = Path.GetFileName(cFile)
         Dim cFile2 As String = cFPath & "\" & cFolder & "\" & cFile1
 
-        Return FileSysOperation(cFile, cFile2, 25, True)
+        Return FileSysOperation(cFile, cFile2, DatumOperDetail.Cut_File_25, True)
     End Function
 
     Private Sub z_DaPanSet()

@@ -64,7 +64,7 @@ Partial Public Class forWordTest
 
             If cSxmc.StartsWith("WJ1_C", StringComparison.CurrentCultureIgnoreCase) Then
 
-                If GetEnuValue("", cSxmc) = 13 Then
+                If GetEnuValue("", cSxmc) = enuAutoValueSx.WjCrer Then
                     l_Yhname = zo_Wj8RowV2("yhname").Trim
                 ElseIf aBzz Is Nothing OrElse aBzz(0) = "<ZdTreeEdit>" Then
                     l_Yhname = ""
@@ -87,7 +87,7 @@ Partial Public Class forWordTest
 
             ElseIf cSxmc.StartsWith("WJ1_T", StringComparison.CurrentCultureIgnoreCase) Then
 
-                If GetEnuValue("", cSxmc) <> 0 Then
+                If GetEnuValue("", cSxmc) <> enuAutoValueSx.No Then
                     relValue = DateToStr_s(Now)
                 ElseIf aBzz Is Nothing Then
                     ' 1900-01-01 is the empty-date value; z_Changed does not count it as entered
@@ -182,7 +182,7 @@ Partial Public Class forWordTest
             nXmQx = 0
         Else
             nXmQx = zo_Wj5RowV2("XmQx_i")
-            If nXmQx >= 2 Then
+            If nXmQx >= XmAccessQx.XmModi Then
                 bEnable = True
             Else
                 bEnable = False
@@ -400,7 +400,7 @@ Partial Public Class forWordTest
                 Case "WJ1_C"
                     l_byhmc = CType(ZXoComb, cjCombTex_zf).CjLabel1.Text.Trim
                     Select Case GetEnuValue(l_byhmc, cSxmc)
-                        Case 13
+                        Case enuAutoValueSx.WjCrer
                             cZdmc = zo_Wj8RowV2("yhname").Trim
                         Case Else
                             cZdmc = CType(ZXoComb, cjCombTex_zf).CjTextBox1.Text.Trim
@@ -420,10 +420,10 @@ Partial Public Class forWordTest
                     l_byhmc = CType(ZXoComb, cjCombNumer_sz).CjLabel1.Text.Trim
                     Dim relInt As Double
                     Select Case GetEnuValue(l_byhmc, cSxmc)
-                        Case 21 '"文件大小"
+                        Case enuAutoValueSx.tikbh '"文件大小"
                             ' The value is based on the character length of the wjzy text.
                             relInt = z_ByteToKB(zo_Wj1Row2("wjzy").Length)
-                        Case 22   '"排序号"
+                        Case enuAutoValueSx.Zdbh   '"排序号"
                             ' The next sort number is the server maximum for this bmc plus 1, read
                             ' again on each call.
                             relInt = claDatumBusi.GetMaxZdbh(zo_Wj8RowV2, zo_Wj1Row2("bmc").ToString.Trim) + 1
@@ -444,7 +444,7 @@ Partial Public Class forWordTest
                     l_byhmc = CType(ZXoComb, cjCombTPick_rq).CjLabel1.Text.Trim
                     Dim relD As Date
                     Select Case GetEnuValue(l_byhmc, cSxmc)
-                        Case 31 '"更新时间"
+                        Case enuAutoValueSx.Gxrq '"更新时间"
                             relD = Now
                         Case 32 '"修改时间"
                             relD = Now

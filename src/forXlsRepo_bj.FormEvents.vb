@@ -178,7 +178,7 @@ Partial Public Class forXlsRepo_bj
     Private Sub z_IntLoad(ByVal nXxkbh As Integer)
         Call CjXxkCombo1.z_Load(nXxkbh)
 
-        Dim lnArrBh() As Integer = {12}
+        Dim lnArrBh() As Integer = {XxkPurpose.资源库}
         Dim lnRetu As Integer
 
         lnRetu = CjXxkCombo1.z_DisEnableSet(lnArrBh)

@@ -143,7 +143,7 @@ Partial Public Class forXlsRepo_xs
     End Sub
     Private Sub z_IntLoad(ByVal nXxkbh As Integer)
         Me.CjXxkCombo1.z_Load(nXxkbh)
-        Dim aDisSele As Integer() = New Integer() {12}
+        Dim aDisSele As Integer() = New Integer() {dllEvrerel_cj.Enums.XxkPurpose.资源库}
         Dim nTemp As Integer = Me.CjXxkCombo1.z_DisEnableSet(aDisSele)
         If nTemp < 0 Then
             Me.z_EnableSet(False)

@@ -293,7 +293,7 @@ Public Module DatumDea_
     Public Function z_GetDaType(ByVal cXxkMM As String) As SjkTYpe
         Dim aStr() As String = Split(If(cXxkMM, ""), "~,~")
         If aStr.Length > 2 Then Return CType(CInt(Val(aStr(2))), SjkTYpe)
-        Return CType(0, SjkTYpe)
+        Return SjkTYpe.None
     End Function
 
     ''' <summary>用户组 GroupId 对应的信息库权限</summary>
