@@ -648,7 +648,7 @@ Partial Public Class claDatumBusi
             Return cLine
         End If
 
-        arrFilenames = CType(dllCommon_cj.namArrays.StrToArr(cAllLjwj, False), String())
+        arrFilenames = dllCommon_cj.namArrays.StrToArr(cAllLjwj, False)
         If arrFilenames Is Nothing OrElse arrFilenames.Length <= 0 Then
             Return cLine
         End If

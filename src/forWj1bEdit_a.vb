@@ -70,7 +70,7 @@ Public Class forWj1bEdit_a
 
         Dim cCombItems() As String
 
-        cCombItems = CType(dllCommon_cj.namArrays.StrToArr(zo_Wj1bRowV("sx_bz").TrimEnd, True), String())
+        cCombItems = dllCommon_cj.namArrays.StrToArr(zo_Wj1bRowV("sx_bz").TrimEnd, True)
 
         ' A stored list whose first line is "<ZdTreeEdit>" is edited as a check-box tree; anything
         ' else, including an empty list, opens as a drop-down.

@@ -30,7 +30,7 @@ Partial Public Class forWordTest
             nWtype = 1
         End If
 
-        cValue_title = CType(CType(CjPanel1.Controls("WJ1_C01"), cjCombTex_zf).CjTextBox1, TextBox).Text.Trim
+        cValue_title = CType(CjPanel1.Controls("WJ1_C01"), cjCombTex_zf).CjTextBox1.Text.Trim
         If cValue_title = "" Then
             cValue_title = z_GetSjBt(nWtype)
             CType(CjPanel1.Controls("WJ1_C01"), cjCombTex_zf).z_Value(cValue_title)
@@ -239,7 +239,7 @@ Partial Public Class forWordTest
             ' only into the combo text. Nothing is written when the category is unchanged.
             If Not CjXxk_FlCombo1.Wjfl = aWjfl(1) Then     '的第二个值是文件类别的“编码”
                 CjXxk_FlCombo1.Wjfl = aWjfl(1)
-                CType(CjXxk_FlCombo1.CjComboBox2, ComboBox).Items(0) = CjXxk_FlCombo1.z_Combo2Text(aWjfl(0), aWjfl(1))
+                CjXxk_FlCombo1.CjComboBox2.Items(0) = CjXxk_FlCombo1.z_Combo2Text(aWjfl(0), aWjfl(1))
                 zo_Wj1Row2("wjfl") = CjXxk_FlCombo1.Wjfl
             End If
         End If
@@ -433,7 +433,7 @@ Partial Public Class forWordTest
         oResult = oForOutSele.ShowDialog
 
         ' The auto-open choice is saved even when the dialog is cancelled.
-        If CType(oForOutSele.cheAutoOpen, CheckBox).Checked = True Then
+        If oForOutSele.cheAutoOpen.Checked = True Then
             zn_IgnorForm = 0
         Else
             zn_IgnorForm = 1
@@ -446,7 +446,7 @@ Partial Public Class forWordTest
         za_OutSeleSet = oForOutSele.z_GetCtrlVal
         za_Txmc = oForOutSele.za_Txmc.Clone
         oWj2View = oForOutSele.zo_Wj2View
-        zn_SjfwIndex = CType(oForOutSele.comSjfw, ComboBox).SelectedIndex
+        zn_SjfwIndex = oForOutSele.comSjfw.SelectedIndex
         n_New_xxkbh = oForOutSele.zn_xxkbh
         zc_Bmc_jx = oForOutSele.zc_Bmc
         ' zo_Wj8RowV1 is set only on the first selection. Later selections from another
@@ -462,7 +462,7 @@ Partial Public Class forWordTest
             oWj8RowV_out = zo_Wj8RowV1
         End If
         oForOutSele.Dispose()
-        CType(texOutTj, TextBox).Text = ""
+        texOutTj.Text = ""
         oWj1View = z_OutSeleWj1View(oWj8RowV_out, zc_Bmc_jx, zo_Wj1bView_tk, za_OutSeleSet, oWj2View)
         If oWj1View Is Nothing Then
             MessageBox.Show("数据查询有误！，可能是网络不通，或信息库不是‘题库’结构。", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)

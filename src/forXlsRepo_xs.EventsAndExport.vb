@@ -132,7 +132,7 @@ Partial Public Class forXlsRepo_xs
 
     Private Sub z_GetIntPara()
         Dim aTempVal As String() = Nothing
-        aTempVal = CType(dllEvrerel_cj2.claPriPara.z_Get_XlsReport, String())
+        aTempVal = dllEvrerel_cj2.claPriPara.z_Get_XlsReport
         ' An array with fewer than three elements is ignored. A non-numeric first element gives 0.
         If aTempVal IsNot Nothing AndAlso aTempVal.Length >= 3 Then
             Me.zn_IntXxkbh = Val(aTempVal(0))

@@ -147,7 +147,7 @@ Partial Public Class forXlsRepo_xs
 		End If
 		' Single-row output with no statistic item selected skips ranking and goes straight to the
 		' row-count view.
-		If CType(radBtRowOne3, RadioButton).Checked AndAlso _
+		If radBtRowOne3.Checked AndAlso _
 			Array.IndexOf(za_TjSele3, True) < 0 Then
 			Return z_GetXsslView(aSxZdmc, oView)
 		End If
@@ -553,7 +553,7 @@ Partial Public Class forXlsRepo_xs
 		Dim aColumnsNo() As String
 		Dim aSxZdmc(,) As String
         Dim oRowV4 As Data.DataRowView = Me.z_GetWj1dRowV( _
-            CType(CombYbmc3, ComboBox).SelectedIndex, zo_Wj1dView3)
+            CombYbmc3.SelectedIndex, zo_Wj1dView3)
         aColumnsNo = Me.z_GetZdmcArr_sel(za_SxZdmc_tmp3)
         aSxZdmc = Me.z_GetSxZdmc3(zo_Wj1bView3, aColumnsNo, za_Ksbh3)
 		Dim cWjfl, cSheet As String
@@ -575,7 +575,7 @@ Partial Public Class forXlsRepo_xs
 		Else
 			cSheet = "考试排名"
 		End If
-		cSheet = CType(CjCombCMStrip1.CjComboBox1, ComboBox).Text & "——" & CType(comKskm3, ComboBox).Text & "——" & cSheet & "表"
+		cSheet = CjCombCMStrip1.CjComboBox1.Text & "——" & comKskm3.Text & "——" & cSheet & "表"
 
         Return z_OutExcel(oRowV4, oView, aSxZdmc, cSheet, za_TjItems3, za_TjSele3, Me.radBtRowMul3)
 
@@ -586,7 +586,7 @@ Partial Public Class forXlsRepo_xs
 	
 
 	Private Sub CombYbmc3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CombYbmc3.SelectedIndexChanged
-		If CType(CombYbmc3, ComboBox).SelectedIndex < 0 Then
+		If CombYbmc3.SelectedIndex < 0 Then
 			Exit Sub
 		End If
 		If Not CombYbmc3.Enabled Then
@@ -611,13 +611,13 @@ Partial Public Class forXlsRepo_xs
     '功能: 参加科目.index改变为自动判断合计科目
     Private Sub comKskm3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles comKskm3.SelectedIndexChanged
         Dim nIndex As Integer
-        nIndex = CType(comKskm3, ComboBox).SelectedIndex
+        nIndex = comKskm3.SelectedIndex
         If nIndex < 0 Then Exit Sub
         ' The last item is the summed-subjects entry, which needs the subject-selection panel.
-        If nIndex >= CType(comKskm3, ComboBox).Items.Count - 1 Then
-            CType(panKmSele3, Control).Visible = True
+        If nIndex >= comKskm3.Items.Count - 1 Then
+            panKmSele3.Visible = True
         Else
-            CType(panKmSele3, Control).Visible = False
+            panKmSele3.Visible = False
         End If
     End Sub
 
@@ -630,7 +630,7 @@ Partial Public Class forXlsRepo_xs
         ' The subject list is replaced only when the dialog is confirmed.
         If oRes = DialogResult.OK Then
             Me.za_HzkmBmc3 = [oF].z_GetHzkmBmc()
-            CType(Me.texKmSele3, TextBox).Text = Me.z_GetHzkm_jh( _
+            Me.texKmSele3.Text = Me.z_GetHzkm_jh( _
                     Me.za_HzkmBmc3, Me.za_Km_BXm, Me.za_Km_Bmc)
         End If
 

@@ -237,7 +237,7 @@ Partial Public Class modWordInput
                                     Else
                                         cDaPara = "可能原因如下：" & vbCrLf & "    1. " & _
                                                   "可能是本题的答案标识有误（注：答案标识必须在行首，且与题号一致。）" & "； " & vbCrLf & "    2. " & _
-                                                  "上一题的题号是" & cTiXh_pre.ToString & "，请核查该题内容，是否被误拆分成二道题了。"
+                                                  "上一题的题号是" & cTiXh_pre & "，请核查该题内容，是否被误拆分成二道题了。"
                                     End If
                                 Else    '序号空白，可能是因为WORD脚本不合实际要求，导致的错误：如，找到除首题前的第一个被加粗的序号时，被直接当前替换成正常形式的序号了。
                                     ' A single space keeps the text non-empty so the error is

@@ -27,7 +27,7 @@ Public Class mod_NewFile_st
         Dim cTitle As String = Nothing, cTitleA As String
         If oCtrl.Name = "_CtrlNewFile81-82" OrElse oCtrl.Name = "_CtrlNewFile83-84" Then
             With CType(oCtrl, cj2TexBut)
-                cTitleA = CStr(.CjTextBox1.Text).Trim
+                cTitleA = .CjTextBox1.Text.Trim
                 If cTitleA <> "" Then
                     If cTitle Is Nothing Then
                         cTitle = cTitleA
@@ -35,7 +35,7 @@ Public Class mod_NewFile_st
                         cTitle = cTitle & ", " & cTitleA
                     End If
                 End If
-                cTitleA = CStr(.CjTextBox2.Text).Trim
+                cTitleA = .CjTextBox2.Text.Trim
                 If cTitleA <> "" Then
                     If cTitle Is Nothing Then
                         cTitle = cTitleA
@@ -266,7 +266,7 @@ Public Class mod_NewFile_st
             Dim cFlag1 As String, cFlag2 As String, nXxkbh As Integer
             Dim nMulu_chg As Integer
             If nNum = 81 Then
-                nXxkbh = modXxkCMStripAcce.GetXxkbh(CType(aXxkPurpose(0), XxkPurpose))
+                nXxkbh = modXxkCMStripAcce.GetXxkbh(enXxkPurpose)
                 cBmc = modXxkCMStripAcce.FindBmc(1, "001,998,", nXxkbh)
                 cTitle1 = "学生标识"
                 cTitle2 = "学号" : cTitle3 = "姓名" : cFlag1 = "WJ1_C81" : cFlag2 = "WJ1_C82"
@@ -303,13 +303,13 @@ Public Class mod_NewFile_st
             cWj1bCn = New String(1, 1) {} '查，改
             If .Name = "_CtrlNewFile81-82" Then
                 cWj1bCn(0, 0) = "WJ1_C81" : cWj1bCn(1, 0) = "WJ1_C82"
-                cWj1bCn(0, 1) = CType(.CjTextBox1.Text, String).Trim
-                cWj1bCn(1, 1) = CType(.CjTextBox2.Text, String).Trim
+                cWj1bCn(0, 1) = .CjTextBox1.Text.Trim
+                cWj1bCn(1, 1) = .CjTextBox2.Text.Trim
             Else
                 ' The 83-84 control stores only its first box, into WJ1_C83.
                 cWj1bCn = New String(0, 1) {}
                 cWj1bCn(0, 0) = "WJ1_C83"
-                cWj1bCn(0, 1) = CType(.CjTextBox1.Text, String).Trim
+                cWj1bCn(0, 1) = .CjTextBox1.Text.Trim
             End If
 
         End With
