@@ -740,15 +740,12 @@ Partial Public Class claDatumBusi
         Dim cConnPara_l As String
         Dim oXxkLj_l As struXxkLj
         Dim oDatumBusin_l As dllEvrerel_cj.DatumBusin.DatumBusin
-        Dim oDataSet_Wj5 As System.Data.DataSet
 
         cXxkMM_l = z_GetXxkMM(oWj8RowV)
         oXxkLj_l = SplitXxkLj(oWj8RowV)
         cConnPara_l = XxkConnPara_jh(oWj8RowV)
         oDatumBusin_l = New dllEvrerel_cj.DatumBusin.DatumBusin(oXxkLj_l.cUrlDatumFile) '默认  iTimeout = 60*2=120   秒
-        oDataSet_Wj5 = oDatumBusin_l.GetXmDataSet(cXxkMM_l, cConnPara_l, cNoBmc_jh, nFlag)
-
-        Return oDataSet_Wj5
+        Return oDatumBusin_l.GetXmDataSet(cXxkMM_l, cConnPara_l, cNoBmc_jh, nFlag)
 
     End Function
     '16.01.13--当cSqlComma为空时，代表创建 分类目录,cFl_wh4str表示分类目录
@@ -760,13 +757,11 @@ Partial Public Class claDatumBusi
         Dim cXxkMM_l As String
         Dim cConnPara_l As String
         Dim oXxkLj_l As struXxkLj
-        Dim oTable_ll As System.Data.DataTable
 
         cXxkMM_l = z_GetXxkMM(oWj8RowV)
         oXxkLj_l = SplitXxkLj(oWj8RowV)
         cConnPara_l = XxkConnPara_jh(oWj8RowV)
-        oTable_ll = CreaTable(cXxkMM_l, cConnPara_l, oXxkLj_l.cUrlDatumFile, cSqlCommand, TbName)
-        Return oTable_ll
+        Return CreaTable(cXxkMM_l, cConnPara_l, oXxkLj_l.cUrlDatumFile, cSqlCommand, TbName)
 
     End Function
 

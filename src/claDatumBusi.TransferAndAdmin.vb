@@ -700,8 +700,7 @@ Partial Public Class claDatumBusi
     Private Shared Function z_BaseWj8RowView() As DataRowView
         Dim cXxkLjWj As String = shaDefaultPath & "\model_sdf\基本型信息库"
         Dim oWj8Row As DataRow = modXxkEdit.NewWj8Row(-1, "", cXxkLjWj)
-        Dim oWj8Rv As DataRowView = DataBase.NewRowView(oWj8Row)
-        Return oWj8Rv
+        Return DataBase.NewRowView(oWj8Row)
     End Function
 
 End Class

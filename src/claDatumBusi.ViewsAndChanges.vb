@@ -139,9 +139,7 @@ Partial Public Class claDatumBusi
 
     Public Shared Function GetWj5RowV(ByVal oWJ5View As DataView, ByVal cBmc As String) As DataRowView
 
-        Dim oRowV As DataRowView
-        oRowV = GetRowView(oWJ5View, "bmc", cBmc)
-        Return oRowV
+        Return GetRowView(oWJ5View, "bmc", cBmc)
     End Function
 
 

@@ -305,9 +305,7 @@ lblContloop1:
             Return Nothing
         End If
 
-        Dim oWj1View As DataView = z_CreaView12(oWj1Tb)
-
-        Return oWj1View
+        Return z_CreaView12(oWj1Tb)
     End Function
 
     Private Function z_CreaView12(ByVal oWj1Tb1 As DataTable) As DataView
@@ -410,8 +408,7 @@ lblContloop1:
         Dim cWj1TbBm As String = "Wj1_" & cBmc
         Dim cSqlCommV As String = "Select Count(*) From " & cWj1TbBm & _
                                                " Where " & z_GetWhere1(cWjfl, cKsbh)
-        Dim nKsrs As Integer = CInt(claDatumBusi.GetXmTbScalar(zo_Wj8RowV, cSqlCommV))
-        Return nKsrs
+        Return CInt(claDatumBusi.GetXmTbScalar(zo_Wj8RowV, cSqlCommV))
     End Function
     Private Sub z_AddTjData1(ByVal cBmc As String, ByVal cWjfl As String, ByVal cKsbh As String, _
                     ByVal oNewRow As DataRow, ByVal aTjSeleIndex() As Integer)
@@ -515,9 +512,7 @@ lblContloop1:
                                                " Where " & z_GetWhere1(cWjfl, cKsbh) & _
                                                 cWhere
 
-        Dim nPjfz As Integer = CInt(claDatumBusi.GetXmTbScalar(zo_Wj8RowV, cSqlCommV))
-
-        Return nPjfz
+        Return CInt(claDatumBusi.GetXmTbScalar(zo_Wj8RowV, cSqlCommV))
     End Function
 #End Region
 
@@ -736,9 +731,7 @@ lblContloop1:
             Return Nothing
         End If
 
-        Dim oWj1View As DataView = z_CreaView12(oWj1Tb)
-
-        Return oWj1View
+        Return z_CreaView12(oWj1Tb)
     End Function
 
     Private Function z_GetPjz2(ByVal aHzkmcBmc() As String, ByVal cWjfl As String, ByVal cKsbh As String) As Integer

@@ -81,7 +81,6 @@ Partial Public Class modWordInput
     ByVal nDelStart As Integer, ByRef nDaOk As Integer, ByRef cDa As String, _
     ByVal aDaRGB() As Integer, ByVal aDaKeys() As String, ByRef nFs As Integer, _
     ByVal nFlag As Integer, ByVal cTiXh As String) As String
-        Dim cTi As String
         Dim oDocument_da As Object
         Dim cfirst_line As String '解答题首行
         Dim sr As IO.StringReader
@@ -142,8 +141,7 @@ Partial Public Class modWordInput
         End If
         z_SetDocFormat(oDocument_ti, 0)
         If Not zl_WordOk Then Return ""
-        cTi = z_SavTiOrDa(oDocument_ti, zc_TiFile)    '调试信息：z_SavTiandDa_in
-        Return cTi
+        Return z_SavTiOrDa(oDocument_ti, zc_TiFile)    '调试信息：z_SavTiandDa_in
     End Function
     Public Shared Sub z_CreaDocFile(ByVal cFile)
         Dim cFile_TempDocFile1, cTemDir As String
