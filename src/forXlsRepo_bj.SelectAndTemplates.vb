@@ -228,11 +228,12 @@ Partial Public Class forXlsRepo_bj
         If oDlgRslt = DialogResult.OK Then
             aBjSele = oBjSele.z_GetItemsSele_arr()
             nn_b = -1
+            ReDim aBjSeleKeys(nn_b)
             For i = 0 To aBjSele.Length - 1
                 If aBjSele(i) Then
                     nn_b += 1
                     ' Keys are collected in list order, and the array is resized to exactly the
-                    ' ticked count.
+                    ' ticked count (empty when nothing is ticked).
                     ReDim Preserve aBjSeleKeys(nn_b)
                     aBjSeleKeys(nn_b) = za_Bjkey(i)
                 End If
@@ -334,6 +335,7 @@ Partial Public Class forXlsRepo_bj
         If cYbgs0 = "" Then Return aZdmc_out '新添加行，未设置过...'
 
         aZdAll = namArrays.StrToArr(cYbgs0, False)
+        ReDim aBjSeleKeys(nn_b)
 
         For i = 0 To aZdAll.Length - 1
             If i <= 1 Then

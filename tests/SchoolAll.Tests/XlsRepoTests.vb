@@ -309,4 +309,29 @@ Public Class XlsRepoTests
         End Try
         Assert.Equal({"提示：将当前设置（科目、输出项、包含班级 ...）添加为新样板？"}, za_Mess)
     End Sub
+
+    '班级成绩表的包含班级：换到不含班级的样板时不沿用上一样板的班级；在对话框中全不选时为空
+    <Fact>
+    Public Sub ClassReport_ClassChoiceFollowsTemplateAndDialog()
+        Dim aText As New List(Of String)
+        Try
+            F.Ui(Sub()
+                     claDatumBusi.ChangeTable(F.Wj8RowV(2), "Insert Into wj1d (ybbh, ybmc, ybgs, uniquekey, bmc) Values (901, '甲样板', ?, 'T901', 'js1')", "0~,~XR1" & vbCrLf & "101" & vbCrLf & "01")
+                     claDatumBusi.ChangeTable(F.Wj8RowV(2), "Insert Into wj1d (ybbh, ybmc, ybgs, uniquekey, bmc) Values (902, '乙样板', ?, 'T902', 'js1')", "0~,~XR1" & vbCrLf & "101")
+                     Dim oForm As New forXlsRepo_bj
+                     oForm.Show()
+                     Dim oYbmc As ComboBox = z_Ctrl(Of ComboBox)(oForm, "CombYbmc1"), oBjSele As TextBox = z_Ctrl(Of TextBox)(oForm, "texBjSele1")
+                     For Each cYbmc As String In {"甲样板", "乙样板", "甲样板"}
+                         oYbmc.SelectedIndex = oYbmc.Items.IndexOf(cYbmc)
+                         aText.Add(oBjSele.Text)
+                     Next
+                     z_TickItems(oForm, "butBjSele1")
+                     aText.Add(oBjSele.Text)
+                     oForm.Close()
+                 End Sub)
+        Finally
+            F.Ui(Sub() claDatumBusi.ChangeTable(F.Wj8RowV(2), "Delete From wj1d Where bmc='js1' AND ybbh > 900"))
+        End Try
+        Assert.Equal({"一班", "", "一班", ""}, aText)
+    End Sub
 End Class
