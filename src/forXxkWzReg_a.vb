@@ -382,7 +382,11 @@ Public Class forXxkWzReg_a
         If System.IO.File.Exists(cDowFil) Then
             System.IO.File.Delete(cDowFil)
         End If
-        My.Computer.Network.DownloadFile(cWebFile, cDowFil, "", "", False, 500, True)
+        Try
+            My.Computer.Network.DownloadFile(cWebFile, cDowFil, "", "", False, 500, True)
+        Catch ex As System.Net.WebException
+            ' A slow or unreachable site leaves no file, and the check below returns.
+        End Try
         If Not System.IO.File.Exists(cDowFil) Then
             Return
         End If
