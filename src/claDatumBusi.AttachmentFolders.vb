@@ -272,7 +272,7 @@ Partial Public Class claDatumBusi
             End Select
         End If
 
-        nId = OpenLjwj_a(cXxkMM, cUrlDatumFile, cLjwjJ, cFileName, lReadonly)
+        nId = OpenLjwj_a(cXxkMM, cUrlDatumFile, cLjwjJ, cFileName, lReadonly, oWj8RowV.Item("xxkbh").ToString)
         ' OpenFjAdd is called only for files that opened without error and stay read-only.
         If nId <> -1 AndAlso lReadonly Then
             OpenFjAdd(oWj1Row, oWj8RowV, cFileName)
@@ -283,7 +283,7 @@ Partial Public Class claDatumBusi
                                        ByVal cUrlDatumFile As String, _
                                        ByVal cLjwjPath As String, _
                                        ByVal cFileName As String, _
-                                       ByVal lCanModify As Boolean) As Integer
+                                       ByVal lCanModify As Boolean, ByVal cXxkbh As String) As Integer
         '返回值：无操作=0，打开文件时出错=-1，成功打开=文件ID
 
         Dim cPath_1 As String
@@ -318,7 +318,7 @@ Partial Public Class claDatumBusi
                     & "若用户有修改编辑权限，当修改文件并关闭文件后，" _
                     & "按‘刷新’键、或变更查询数据、或关闭‘数据管理器’时，会自动上传修改过的文件。"
                 z_ShowMsgBox(zen_TsBh.提醒_用户输入文本, cPsMsg, True)
-                cPath_1 = z_WebModiFile(cUrlDatumFile, cPath_1c)
+                cPath_1 = z_WebModiFile(cUrlDatumFile, cPath_1c, cXxkbh)
 
                 ' A failed download returns -1, and no file is opened.
                 If cPath_1 Is Nothing OrElse cPath_1 = "" Then Return nId
@@ -329,7 +329,7 @@ Partial Public Class claDatumBusi
         Return nId
     End Function
 
-    Private Shared Function z_WebModiFile(ByVal cUrlDatumFile As String, ByVal cUrlFile As String) As String
+    Private Shared Function z_WebModiFile(ByVal cUrlDatumFile As String, ByVal cUrlFile As String, ByVal cXxkbh As String) As String
         Dim cErr1 As String
         Dim cFileName As String
         Dim cXmTep As String:    Dim cLjwjJ As String
@@ -339,11 +339,11 @@ Partial Public Class claDatumBusi
         cLjwjJ = Path.GetDirectoryName(cUrlFile)
         cXmTep = Path.GetFileName(cLjwjJ)
 
-        ' Example: for a URL ending in ".../R/a.doc", the local copy is
-        ' shaDataConllPath\TempWebModify\R\a.doc.
-        cTemp = shaDataConllPath & "\TempWebModify\" & cXmTep & "\" & cFileName
-        ' An existing local copy is reused without downloading again, so edits made in it since
-        ' the last open are not overwritten by a fresh copy from the server.
+        ' Example: for a URL ending in ".../R/a.doc" of library 5, the local copy is
+        ' shaDataConllPath\TempWebModify\5\R\a.doc.
+        cTemp = shaDataConllPath & "\TempWebModify\" & cXxkbh & "\" & cXmTep & "\" & cFileName
+        ' An existing local copy of the same library is reused without downloading again, so edits
+        ' made in it since the last open are not overwritten by a fresh copy from the server.
         If File.Exists(cTemp) Then Return cTemp
 
         cErr1 = DownLoad_win(cUrlDatumFile, cUrlFile, cTemp, False, "", True)

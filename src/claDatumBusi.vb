@@ -530,10 +530,10 @@ Partial Public Class claDatumBusi
         Dim wjcc As Integer = 0
         If cFileName.Length = 0 Then Return wjcc
         Dim fjPath As String
-        ' Web libraries keep attachments under TempWebModify\rqsj in the data folder instead
+        ' Web libraries keep attachments under TempWebModify\xxkbh\rqsj in the data folder instead
         ' of the library folder.
         If IsWebPath(oWj8RowV.Item("xxklj")) Then
-            fjPath = shaDataConllPath & "\TempWebModify\" & rqsj & "\" & cFileName
+            fjPath = shaDataConllPath & "\TempWebModify\" & nXxkbh & "\" & rqsj & "\" & cFileName
         Else
             fjPath = GetLjwjJ(oWj8RowV, bmc, rqsj) & "\" & cFileName
         End If

@@ -33,7 +33,7 @@ Public Module modCheckOpenFj
         Dim cRqsj As String = oRow("rqsj").ToString.Trim
         Dim cFolder As String
         If IsWebPath(oWj8RowV("xxklj").ToString) Then
-            cFolder = modGlobal.shaDataConllPath & "\TempWebModify\" & cRqsj
+            cFolder = modGlobal.shaDataConllPath & "\TempWebModify\" & oRow("xxkbh").ToString & "\" & cRqsj
         Else
             cFolder = claDatumBusi.GetLjwjJ(oWj8RowV, oRow("bmc").ToString.Trim, cRqsj)
         End If

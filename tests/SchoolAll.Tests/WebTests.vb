@@ -62,12 +62,12 @@ Public Class WebTests
         modXxkWzRegi.z_ServPara(S.cUrl, Enums.ServerPara.cInsert, String.Join(vbCrLf, {cUser, cPwd, "北京", "海淀", "张三", "zs@school.cn", "教师", "高一", "数学", ""}))
     End Sub
 
-    '同 forXxkWzReg_a.z_Wj8Add: 网站上的试题库 (tk) 登记到 wj8, 主界面加上其名称标签并连接
-    Private Function z_AddWebRow(ByVal cUser As String, ByVal cPwd As String) As Integer
+    '同 forXxkWzReg_a.z_Wj8Add: 网站上的试题库 (cXxk) 登记到 wj8, 主界面加上其名称标签并连接
+    Private Function z_AddWebRow(ByVal cUser As String, ByVal cPwd As String, Optional ByVal cXxk As String = "tk") As Integer
         z_Regi(cUser, cPwd)
         z_AddWebRow = F.Ui(Function()
                         Dim nXxkbh As Integer = modXxkEdit.z_GetNewXxkbh()
-                        Dim oRow As DataRow = modXxkEdit.NewWj8Row(nXxkbh, "网上试题库", S.cUrl & ":tk")
+                        Dim oRow As DataRow = modXxkEdit.NewWj8Row(nXxkbh, "网上试题库" & cXxk.Substring(2), S.cUrl & ":" & cXxk)
                         oRow("yhname") = cUser : oRow("AccessMm") = cPwd : oRow("ConnState_n") = 1 : oRow("PageRecNu_n") = 100
                         modGloba2.shaWJ8_v.Table.Rows.Add(oRow)
                         claDatumBusi.ChangeJlTable("Insert Into Wj8 " & DataBase.InsertFdValExpe(oRow, ",Tmp_nConn,Tmp_cXxkRelaPath,Tmp_nXxkFull,Tmp_nAcceKeepDays,"))
@@ -157,6 +157,27 @@ Public Class WebTests
         Assert.Equal(1, CInt(claDatumBusi.GetJlScalar("Select Count(*) From wj8 Where xxklj='" & S.cUrl & ":tk'")))
     End Sub
 
+    '网站在半秒内没有回应时，窗体照常打开，网上信息库列表为空
+    <Fact>
+    Public Sub SiteLibraryList_SlowSiteLeavesListEmpty()
+        z_Regi("wu", "pw7")
+        Dim aInfo() As String = dllCommon_cj.namArrays.StrToArr(modXxkWzRegi.z_ServPara(S.cUrl, Enums.ServerPara.cLogin, "wu" & vbCrLf & "pw7"), True)
+        Dim oListener As New TcpListener(IPAddress.Loopback, 0)      '接受连接而不回应
+        oListener.Start()
+        Dim nRows As Integer = -1
+        Try
+            z_CloseMsgBoxes(Sub()
+                                Dim oForm As New forXxkWzReg_a(Enums.ServerPara.cUpdate, "本机网站", "http://127.0.0.1:" & CType(oListener.LocalEndpoint, IPEndPoint).Port, aInfo)
+                                oForm.Show()
+                                nRows = CType(oForm.Controls.Find("DataGridView1", True)(0), DataGridView).Rows.Count
+                                oForm.Dispose()
+                            End Sub)
+        Finally
+            oListener.Stop()
+        End Try
+        Assert.Equal(0, nRows)
+    End Sub
+
     '在‘信息库设置’页按类别筛选时所勾选的信息库也登记到 wj8
     <Fact>
     Public Sub SiteLibraryList_TickUnderCategoryFilterSaved()
@@ -231,5 +252,27 @@ Public Class WebTests
                  End Sub)
             Directory.Delete(cLocal, True)
         End Try
+    End Sub
+
+    '两个网络信息库中同一记录 (复制来的记录 rqsj 相同) 的同名附件: 打开时各自下载到本地, 不用另一库的副本
+    <Fact>
+    Public Sub WebAttachment_SameRecordInTwoLibrariesKeepsOwnCopy()
+        Dim cLib2 As String = Path.Combine(S.cFolder, "tk2", "Slwl_wj.sdf")
+        Directory.CreateDirectory(Path.GetDirectoryName(cLib2))
+        File.Copy(Path.Combine(S.cFolder, "tk", "Slwl_wj.sdf"), cLib2, True)
+        For Each cXxk As String In {"tk", "tk2"}
+            Dim cFj As String = Path.Combine(S.cFolder, cXxk, "Slwl_fj", "Ljwj_002", F.a002(1), "同名.txt")
+            Directory.CreateDirectory(Path.GetDirectoryName(cFj))
+            File.WriteAllText(cFj, cXxk)
+        Next
+        Dim aXxkbh() As Integer = {z_AddWebRow("zhou", "pw6"), z_AddWebRow("zhou", "pw6", "tk2")}
+        z_CloseMsgBoxes(Sub()
+                            For Each nXxkbh As Integer In aXxkbh
+                                Dim oRow As DataRow = claDatumBusi.GetXxkTable("wj1_002", F.Wj8RowV(nXxkbh), "Select * From wj1_002").Select("rqsj='" & F.a002(1) & "'")(0)
+                                claDatumBusi.OpenLjwj(oRow, F.Wj8RowV(nXxkbh), "同名.txt")
+                            Next
+                        End Sub)
+        Dim aText() As String = Directory.GetFiles(Path.Combine(F.cDataPath, "TempWebModify"), "同名.txt", SearchOption.AllDirectories).Select(Function(c) File.ReadAllText(c)).ToArray
+        Assert.Equal({"tk", "tk2"}, aText.OrderBy(Function(c) c))
     End Sub
 End Class
